@@ -1,0 +1,9 @@
+Public Class Hilfe
+
+    ''' <summary>
+    ''' OK only closes the form and passes no choice back to the caller.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Me.Close()
+    End Sub
+End Class
