@@ -125,28 +125,28 @@ Partial Public Class MasterForm
             ' Left drops the last 10 characters, so "BLKENN" plus 10 more (16 in all) matches.
             ' Every m_Fehlername must have at least 10 characters, or Left gets a negative length
             ' and throws.
-            If Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "BLKENN" Then
+            If Strings.Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "BLKENN" Then
                 AktAnzahlFehler += 1
                 LText = "- BLKENNdaten sind nicht vorhanden. Sie können keine Stundenpläne erstellen." & vbCrLf
             End If
 
 
-            If Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "SPLANDAT" Then
+            If Strings.Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "SPLANDAT" Then
                 AktAnzahlFehler += 1
                 LText = LText & "- SPLANDATdaten sind nicht vorhanden. Sie können keinen Stundenplan importieren." & vbCrLf
             End If
 
-            If Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "LABVER" Then
+            If Strings.Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "LABVER" Then
                 AktAnzahlFehler += 1
                 LText = LText & "- LABVERdaten sind nicht vorhanden. Sie können keinen Vertretungsplan importieren." & vbCrLf
             End If
 
-            If Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "SCHULDAT" Then
+            If Strings.Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "SCHULDAT" Then
                 AktAnzahlFehler += 1
                 LText = LText & "- SCHULDATdaten sind nicht vorhanden. " & vbCrLf
             End If
 
-            If Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "KALENDER" Then
+            If Strings.Left(Fehler.m_Fehlername, Fehler.m_Fehlername.Length - 10) = "KALENDER" Then
                 AktAnzahlFehler += 1
                 LText = LText & "- KALENDERdaten sind nicht vorhanden." & vbCrLf
             End If

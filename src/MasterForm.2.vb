@@ -363,6 +363,7 @@ Partial Public Class MasterForm
             End If
 
             Me.lbxInfo.Items.Add(" S-Plan Prüfung ist abgeschlossen")
+            importOK = True
             Me.lbxInfo.SetSelected(Me.lbxInfo.Items.Count - 1, True)
 
             ' The summary and the silent export start right after the checks, inside the same Try.

@@ -29,6 +29,8 @@ Partial Public Class MasterForm
     Private m_IconGreen As System.Drawing.Icon
     Private m_IconYel As System.Drawing.Icon
     Private m_IconNoAct As System.Drawing.Icon
+    'Merker: die Prüfung hat die S-Plan-Tabellen eingelesen
+    Private importOK As Boolean
 
 
 

@@ -62,3 +62,12 @@ Public Structure merkerAssi4
 
     End Sub
 End Structure
+
+''' <summary>
+''' Step 1 (Assi1) and the last step (Assi3) have no entries to keep.
+''' </summary>
+Public Class merkerAssi1
+End Class
+
+Public Class merkerAssi3
+End Class
