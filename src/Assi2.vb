@@ -53,10 +53,10 @@ Public Class Assi2
 
         Try
             If System.IO.Directory.Exists(tbxSplan.Text) = True Then
-                ' The S-Plan folder counts as valid only if it has a subfolder D holding
+                ' The S-Plan folder counts as valid only if it has a subfolder d holding
                 ' KLASSEN.SBF. Only then is the path written to the registry.
-                If System.IO.Directory.Exists(tbxSplan.Text & "\D") = True Then
-                    If System.IO.File.Exists(tbxSplan.Text & "\D\KLASSEN.SBF") = True Then
+                If System.IO.Directory.Exists(tbxSplan.Text & "\d") = True Then
+                    If System.IO.File.Exists(tbxSplan.Text & "\d\KLASSEN.SBF") = True Then
                         m_SplanOrdner_Exists = True
                         btnBF.BackColor = Color.Green
                         mreg.SetValue("pathSPLAN", tbxSplan.Text)

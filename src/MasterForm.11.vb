@@ -543,10 +543,10 @@ Partial Public Class MasterForm
                 objWriter.Write(Firma & "~")
 
                 Try
-                    If IsDBNull(dr(" SprachfoerderJN")) Then
+                    If IsDBNull(dr("SprachfoerderJN")) Then
                         Berufsnr = "0"
                     Else
-                        Berufsnr = dr(" SprachfoerderJN")
+                        Berufsnr = dr("SprachfoerderJN")
                         ' This flag is inverted relative to the J-based flags: only "N" gives 0,
                         ' and any other value, including an unexpected one, gives 1. The same rule
                         ' applies to BehinderungJN and HeimJN.
@@ -1463,7 +1463,7 @@ Partial Public Class MasterForm
                 objWriter.Write(EStatIDBP1 & "~")
 
                 Try
-                    If IsDBNull(dr(" ESAdresseIDBP1")) Then ESAdresseIDBP1 = "0" Else ESAdresseIDBP1 = ca(dr(" ESAdresseIDBP1"))
+                    If IsDBNull(dr("ESAdresseIDBP1")) Then ESAdresseIDBP1 = "0" Else ESAdresseIDBP1 = ca(dr("ESAdresseIDBP1"))
                 Catch ex As Exception
                     ESAdresseIDBP1 = "0"
                 End Try

@@ -84,6 +84,7 @@ Partial Public Class MasterForm
                 fehlerSPlanStrukt.m_Fehlername = tblName & "_FileFehler"
                 fehlerSPlanStrukt.m_FehlerGrad = 2
             End If
+            Me.lbxFehlerSplanStrukt.Items.Add(fehlerSPlanStrukt)
         Catch ex As Exception
 
         Finally

@@ -26,9 +26,9 @@ Partial Public Class MasterForm
 
             Dim z As Integer = 1
 
-            ' Precondition: Raum.SBF must exist in the "d" folder under GetMerkerSplan().
+            ' Precondition: RAUM.SBF must exist in the "d" folder under GetMerkerSplan().
             ' Otherwise nothing is written.
-            If File.Exists(m_Steuerung.GetMerkerSplan() & "\d\Raum.SBF") Then
+            If File.Exists(m_Steuerung.GetMerkerSplan() & "\d\RAUM.SBF") Then
 
                 Me.Cursor = Cursors.WaitCursor
 

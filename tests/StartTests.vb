@@ -4,7 +4,7 @@ Public Class StartTests
     Public Sub MainFormOpensWithTheShippedValueLists()
         Ui.Messages.Clear()
         Dim form As New MasterForm
-        Ui.Drive(Sub() form.Show(), Function(f) False)
+        Ui.Drive(Sub() form.Show(), Sub(f) Return)
         Dim lists As DataSet = Ui.GetField(form, "m_DS_Referenzlisten")
         form.Dispose()
 

@@ -2,26 +2,26 @@ Imports System.Reflection
 
 ''' <summary>
 ''' Drives the program's modal dialogs as a user would: while an action runs, a timer on the test's
-''' thread hands every newly shown top form to the test's answer, and message boxes are read and closed.
+''' thread hands the topmost visible form to the test's answer until it closes; message boxes are read
+''' once and closed.
 ''' </summary>
 Public Module Ui
 
     Public ReadOnly Messages As New List(Of String)
 
-    Public Sub Drive(ByVal action As Action, ByVal answer As Func(Of Form, Boolean))
-        Dim answered As New HashSet(Of Form)
+    Public Sub Drive(ByVal action As Action, ByVal answer As Action(Of Form))
+        Dim read As New HashSet(Of Form)
         Using timer As New Timer With {.Interval = 50}
             AddHandler timer.Tick,
                 Sub()
                     If Application.OpenForms.Count = 0 Then Return
                     Dim top As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-                    If Not top.Visible OrElse answered.Contains(top) Then Return
+                    If Not top.Visible Then Return
                     If top.GetType.Name = "MessageBoxForm" Then
-                        Messages.Add(CStr(GetField(top, "msgbox_text")))
-                        answered.Add(top)
+                        If read.Add(top) Then Messages.Add(CStr(GetField(top, "msgbox_text")))
                         top.Close()
-                    ElseIf answer(top) Then
-                        answered.Add(top)
+                    Else
+                        answer(top)
                     End If
                 End Sub
             timer.Start()
@@ -29,17 +29,33 @@ Public Module Ui
         End Using
     End Sub
 
+    ''' <summary>Clicks a control as the mouse does, raising its Click event (a check box also toggles).</summary>
+    Public Sub Click(ByVal control As Control)
+        Invoke(control, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A path inside the repository, found upwards from the test's output folder.</summary>
+    Public Function RepoPath(ByVal relative As String) As String
+        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.Directory.Exists(IO.Path.Combine(folder, "stubs"))
+            folder = IO.Path.GetDirectoryName(folder.TrimEnd(IO.Path.DirectorySeparatorChar))
+        Loop
+        Return IO.Path.Combine(folder, relative)
+    End Function
+
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
-        Return FindField(target.GetType, name).GetValue(target)
+        Dim type As Type = target.GetType
+        Do While type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) Is Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(target)
     End Function
 
     Public Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return target.GetType.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
-    End Function
-
-    Private Function FindField(ByVal type As Type, ByVal name As String) As FieldInfo
-        Dim field As FieldInfo = type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-        If field Is Nothing Then Return FindField(type.BaseType, name)
-        Return field
+        Dim type As Type = target.GetType
+        Do While type.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly) Is Nothing
+            type = type.BaseType
+        Loop
+        Return type.GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly).Invoke(target, args)
     End Function
 End Module
