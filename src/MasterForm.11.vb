@@ -1516,6 +1516,7 @@ Partial Public Class MasterForm
                 lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
                 x = x + 1
             Next
+            objWriter.Close()
             ' The career data is exported only after all student rows have been written without a
             ' cancel or an error.
             laufbahn(dsExportLaufbahn)

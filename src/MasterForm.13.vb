@@ -289,11 +289,9 @@ Partial Public Class MasterForm
 
 
             ds_SVNSchueler.Tables.Add(popIT("ABIDATEN.SBF").Copy())
-            ' Added without Copy(), unlike the others. If popIT returns a table already held by a
-            ' DataSet, Add throws and the catch below ends the handler.
-            ds_OBKopf.Tables.Add(popIT("OBKOPF.SBF"))
+            ds_OBKopf.Tables.Add(popIT("OBKOPF.SBF").Copy())
             ds_Kurswahl.Tables.Add(popIT("FACHWAHL.SBF").Copy())
-            ds_SVNKurse.Tables.Add(popIT("KURSE.SBF"))
+            ds_SVNKurse.Tables.Add(popIT("KURSE.SBF").Copy())
             ds_KURWA.Tables.Add(popIT("KURSBELG.SBF").Copy())
         Catch ex As Exception
             If m_ErrMessage = True Then
@@ -361,6 +359,11 @@ Partial Public Class MasterForm
                 zw = dt_Ret.Columns("KW_SCH_SCHUELER_ID").ColumnName
             Catch ex As Exception
                 dt_Ret.Columns.Add("KW_SCH_SCHUELER_ID")
+            End Try
+            Try
+                zw = dt_Ret.Columns("KW_KST_KLASSE_STUNDENTAFEL_ID").ColumnName
+            Catch ex As Exception
+                dt_Ret.Columns.Add("KW_KST_KLASSE_STUNDENTAFEL_ID")
             End Try
             ' Ensures NBW_Mdl and NF exist on the source tables before they are passed to
             ' FillSVN_SCHUELER_KURSWAHL.

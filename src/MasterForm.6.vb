@@ -309,6 +309,7 @@ Partial Public Class MasterForm
                     Try
                         If IsDBNull(dtrR("Privatort")) Then
                             str_ortsteil = ""
+                            str_Ortsteil_anf = "''"
                         Else
                             ' The second part returned by getOrtsteil is always wrapped in single
                             ' quotes, so an empty one is written as ''. Failures inside the inner

@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports Microsoft.Win32
 
 ''' <summary>
@@ -13,6 +14,8 @@ Public Class ExportRun
     Public ReadOnly DialogHeaders As New List(Of String)
     Public ReadOnly Messages As New List(Of String)
     Public GoEnabledBeforePaths, GoEnabledAfterPaths As Boolean
+    Public HelpTitle As String
+    Public HelpImage As Image
     Public Info, Checks As New List(Of Object)
 
     Public Sub New()
@@ -31,11 +34,26 @@ Public Class ExportRun
         Messages.AddRange(Ui.Messages)
     End Sub
 
-    Private lastPage As Form
+    ''' <summary>The export file's lines: its header, then one line per row.</summary>
+    Public Function Lines(ByVal file As String) As String()
+        Return IO.File.ReadAllLines(IO.Path.Combine(Export, file))
+    End Function
+
+    ''' <summary>The fields of the export file's line that holds the given value, by header name.</summary>
+    Public Function Row(ByVal file As String, ByVal value As String) As Dictionary(Of String, String)
+        Dim header As String() = Lines(file)(0).Split("~"c)
+        Dim fields As String() = Lines(file).Skip(1).Single(Function(l) l.Split("~"c).Contains(value)).Split("~"c)
+        Dim result As New Dictionary(Of String, String)
+        For i As Integer = header.Length - 1 To 0 Step -1
+            result(header(i).Trim) = fields(i)
+        Next
+        Return result
+    End Function
+
+    Private ReadOnly seen As New HashSet(Of Form)
 
     Private Sub Answer(ByVal page As Form)
-        Dim first As Boolean = page IsNot lastPage
-        lastPage = page
+        Dim first As Boolean = seen.Add(page)
         If first Then Pages.Add(page.GetType.Name)
         Select Case page.GetType.Name
             Case "Assi1"
@@ -57,13 +75,25 @@ Public Class ExportRun
             Case "Assi3"
                 CType(page, Assi3).AssistentNavigator.btngo.PerformClick()
             Case "UniversalWL_Mapper"
-                Dim grid As DataGridView = CType(page, UniversalWL_Mapper).DataGridView1
-                If first Then DialogHeaders.Add(grid.Columns(1).HeaderText)
-                Dim choices As DataGridViewComboBoxColumn = grid.Columns(1)
-                For Each row As DataGridViewRow In grid.Rows
-                    row.Cells(1).Value = CType(choices.DataSource, DataTable).Rows(0)(choices.ValueMember)
+                Dim mapper As UniversalWL_Mapper = page
+                Dim choices As DataGridViewComboBoxColumn = mapper.DataGridView1.Columns(1)
+                If first Then DialogHeaders.Add(choices.HeaderText)
+                If first AndAlso choices.HeaderText.EndsWith("(39)") Then
+                    ' "?" first; the help is answered on a later tick.
+                    mapper.BeginInvoke(New Action(AddressOf mapper.btnHilfe.PerformClick))
+                    Return
+                End If
+                ' The entry whose short code is the S-Plan value, else the list's first entry.
+                Dim list As DataTable = choices.DataSource
+                For Each row As DataGridViewRow In mapper.DataGridView1.Rows
+                    Dim same As DataRow() = list.Select("WL_KUERZEL = '" & CStr(row.Cells(0).Value) & "'")
+                    row.Cells(1).Value = If(same.Length > 0, same(0), list.Rows(0))(choices.ValueMember)
                 Next
-                CType(page, UniversalWL_Mapper).ButtonFertig.PerformClick()
+                mapper.ButtonFertig.PerformClick()
+            Case "HilfeWL_Profil"
+                HelpTitle = page.Text
+                HelpImage = CType(page, HilfeWL_Profil).PictureBox1.Image
+                CType(page, HilfeWL_Profil).Button1.PerformClick()
             Case "UniversalTrans_Mapper"
                 If first Then DialogHeaders.Add(page.Text)
                 CType(page, UniversalTrans_Mapper).ButtonFertig.PerformClick()

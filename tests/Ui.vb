@@ -44,11 +44,19 @@ Public Module Ui
     End Function
 
     Public Function GetField(ByVal target As Object, ByVal name As String) As Object
+        Return FindField(target, name).GetValue(target)
+    End Function
+
+    Public Sub SetField(ByVal target As Object, ByVal name As String, ByVal value As Object)
+        FindField(target, name).SetValue(target, value)
+    End Sub
+
+    Private Function FindField(ByVal target As Object, ByVal name As String) As FieldInfo
         Dim type As Type = target.GetType
         Do While type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) Is Nothing
             type = type.BaseType
         Loop
-        Return type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(target)
+        Return type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
     End Function
 
     Public Function Invoke(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object

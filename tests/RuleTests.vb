@@ -1,0 +1,60 @@
+''' <summary>The rules the exports rest on, called on the main window as the exports call them.</summary>
+Public Class RuleTests
+    Implements IDisposable
+
+    Private ReadOnly form As New MasterForm
+
+    Public Sub New()
+        form.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        form.Dispose()
+    End Sub
+
+    <Theory>
+    <InlineData("Hauptstr. 12a", "Hauptstr.", "12a")>
+    <InlineData("Am Markt", "Am Markt", "")>
+    <InlineData("B3 7", "B3 7", "")>
+    Public Sub StreetIsSplitFromItsHouseNumber(ByVal street As String, ByVal expectedStreet As String, ByVal expectedNumber As String)
+        Dim args() As Object = {street}
+        Assert.Equal(expectedNumber, Ui.Invoke(form, "HausNr", args))
+        Assert.Equal(expectedStreet, args(0))
+    End Sub
+
+    <Fact>
+    Public Sub NationalityIsLookedUpByCodeOrName()
+        Assert.Equal("118", Ui.Invoke(form, "GetStaatsAngehID2", "000"))
+        Assert.Equal("163", Ui.Invoke(form, "GetStaatsAngehID2", "TR"))
+        Assert.Equal("137", Ui.Invoke(form, "GetStaatsAngehID2", "italienisch"))
+        Assert.Equal("0", Ui.Invoke(form, "GetStaatsAngehID2", "XX"))
+    End Sub
+
+    <Fact>
+    Public Sub ValueListEntryIsFoundInItsOwnListOnly()
+        Assert.Equal(1902, Ui.Invoke(form, "GetWerteliste_WL_WERTELISTE_ID", "verh.", "19"))
+        Assert.Equal(1902, Ui.Invoke(form, "GetWerteliste_WL_WERTELISTE_ID", "verheiratet", "19"))
+        Assert.Equal(0, Ui.Invoke(form, "GetWerteliste_WL_WERTELISTE_ID", "verh.", "26"))
+        Assert.Equal(700, Ui.Invoke(form, "GetKonfessionID", "unbekannt"))
+    End Sub
+
+    <Fact>
+    Public Sub AbbrechenStopsTheRunningExport()
+        Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(export)
+        Dim steuerung As New SteuerungAssistent(Ui.GetField(form, "m_DS_Referenzlisten"))
+        steuerung.SetMerkerSplan(Ui.RepoPath("stubs/splan"))
+        steuerung.SetMerkerMasterschool(export)
+        steuerung.m_merkerAssi4.blPersonal = True
+        Ui.SetField(form, "m_Steuerung", steuerung)
+        Ui.Invoke(form, "readIT", "LEHRER.SBF")
+
+        Ui.Invoke(form, "activateForm", False)
+        form.btnAbbrechen.PerformClick()
+        Ui.Invoke(form, "btnIMPLehrer_Click", form, EventArgs.Empty)
+
+        Assert.Equal("abbrechen....", form.btnAbbrechen.Text)
+        Assert.Contains("*****Lehrerimport abgebrochen*****", form.lbxInfo.Items.Cast(Of String))
+        Assert.Single(IO.File.ReadAllLines(IO.Path.Combine(export, "Lehrer.txt")))
+    End Sub
+End Class
