@@ -41,8 +41,9 @@ Public Class ExportRun
 
     ''' <summary>The fields of the export file's line that holds the given value, by header name.</summary>
     Public Function Row(ByVal file As String, ByVal value As String) As Dictionary(Of String, String)
-        Dim header As String() = Lines(file)(0).Split("~"c)
-        Dim fields As String() = Lines(file).Skip(1).Single(Function(l) l.Split("~"c).Contains(value)).Split("~"c)
+        Dim all As String() = Lines(file)
+        Dim header As String() = all(0).Split("~"c)
+        Dim fields As String() = all.Skip(1).Single(Function(l) l.Split("~"c).Contains(value)).Split("~"c)
         Dim result As New Dictionary(Of String, String)
         For i As Integer = header.Length - 1 To 0 Step -1
             result(header(i).Trim) = fields(i)
