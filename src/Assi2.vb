@@ -26,6 +26,7 @@ Public Class Assi2
             ' again. If the key is missing, the read fails and only a message is shown.
             tbxsb30.Text = CStr(mreg3.GetValue("pathSB30"))
             tbxSplan.Text = CStr(mreg3.GetValue("pathSPLAN"))
+            mreg3.Close()
         Catch ex As Exception
             MessageBox.Show("Fehler beim lesen der Registry.")
         End Try
@@ -51,6 +52,8 @@ Public Class Assi2
         End If
 
 
+        m_SplanOrdner_Exists = False
+        btnBF.BackColor = SystemColors.Control
         Try
             If System.IO.Directory.Exists(tbxSplan.Text) = True Then
                 ' The S-Plan folder counts as valid only if it has a subfolder d holding
@@ -69,6 +72,7 @@ Public Class Assi2
         Catch ex As Exception
         End Try
 
+        m_Estrella_Exists = False
         Try
             If System.IO.Directory.Exists(TextBox1.Text) = True Then
                 m_Estrella_Exists = True
@@ -92,11 +96,12 @@ Public Class Assi2
         End Try
 
 
+        m_Superbase_Exists = False
+        btnSb30.BackColor = SystemColors.Control
         Try
             If System.IO.File.Exists(tbxsb30.Text) = True Then
-                ' Contains is case-sensitive, so only these four spellings pass. "C:\sb\SB30.EXE"
-                ' passes, but "C:\sb\sb30.exe" does not, even though the file exists.
-                If tbxsb30.Text.Contains("SB30.EXE") Or tbxsb30.Text.Contains("Sb30.exe") Or tbxsb30.Text.Contains("SB30.exe") Or tbxsb30.Text.Contains("Sb30.EXE") Then
+                ' The name is compared in upper case, so "C:\sb\sb30.exe" passes as "C:\sb\SB30.EXE" does.
+                If tbxsb30.Text.ToUpper.Contains("SB30.EXE") Then
                     m_Superbase_Exists = True
                     btnSb30.BackColor = Color.Green
                     mreg.SetValue("pathSB30", tbxsb30.Text)
@@ -111,6 +116,8 @@ Public Class Assi2
         ' Weiter is enabled only when all three checks have passed.
         If m_SplanOrdner_Exists = True And m_Superbase_Exists = True And m_Estrella_Exists = True Then
             AssistentNavigator1.btngo.Enabled = True
+        Else
+            AssistentNavigator1.btngo.Enabled = False
         End If
         If AssistentNavigator1.btngo.Enabled = True Then
             Try
@@ -127,16 +134,14 @@ Public Class Assi2
 
     Private Sub btnBF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBF.Click
         FolderBrowserDialog1.ShowNewFolderButton = False
-        FolderBrowserDialog1.ShowDialog()
-        tbxSplan.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then tbxSplan.Text = FolderBrowserDialog1.SelectedPath
     End Sub
     Private Sub btnBrowse2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSb30.Click
         OpenFileDialog1.CheckPathExists = True
         OpenFileDialog1.Title = "Geben Sie den Pfad zur SB30.exe an."
         OpenFileDialog1.Filter = "Superbase|*.exe|Alle Dateien|*.*"
         OpenFileDialog1.FileName = "Sb30.exe"
-        OpenFileDialog1.ShowDialog()
-        tbxsb30.Text = OpenFileDialog1.FileName
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then tbxsb30.Text = OpenFileDialog1.FileName
 
         Apt_is_Ready()
     End Sub
@@ -150,7 +155,6 @@ Public Class Assi2
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         FolderBrowserDialog1.ShowNewFolderButton = False
-        FolderBrowserDialog1.ShowDialog()
-        TextBox1.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then TextBox1.Text = FolderBrowserDialog1.SelectedPath
     End Sub
 End Class

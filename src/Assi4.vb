@@ -18,15 +18,14 @@ Public Class Assi4
     End Sub
 
     Private Sub clicker(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxVertretung1.Click, cbxStammdaten.Click, CheckBoxOrtsnamenTrennen.Click, CheckBox31.Click, CheckBox21.Click
-        ' Only ever enables; unchecking Stammdaten afterwards leaves the button enabled.
-        If cbxStammdaten.Checked Then
-            AssistentNavigator1.btngo.Enabled = True
-        End If
+        ' Unchecking Stammdaten disables the button again.
+        AssistentNavigator1.btngo.Enabled = cbxStammdaten.Checked
         End Sub
 
     Private Sub btnHilfe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHilfe.Click
         Dim hi As New Hilfe
         hi.ShowDialog()
+        hi.Dispose()
     End Sub
 
 

@@ -120,12 +120,14 @@ Public Class SteuerungAssistent
 
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
+            asi.Dispose()
         ElseIf Me.m_int_Aktueller_Assi = 2 Then
             Dim asi = New Assi2()
             Call m_merkerAssi2.Apt_SetProp(asi)
             AddHandler asi.AssistentNavigator1.EveGetAClick, AddressOf Me.GetAClick
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
+            asi.Dispose()
 
         ElseIf Me.m_int_Aktueller_Assi = 3 Then
             Dim asi = New Assi4()
@@ -134,6 +136,7 @@ Public Class SteuerungAssistent
             AddHandler asi.AssistentNavigator1.EveGetAClick, AddressOf Me.GetAClick
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
+            asi.Dispose()
         ElseIf Me.m_int_Aktueller_Assi = 4 Then
             Dim asi = New Assi3()
 
@@ -141,6 +144,7 @@ Public Class SteuerungAssistent
             AddHandler asi.AssistentNavigator.EveGetAClick, AddressOf Me.GetAClick
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
+            asi.Dispose()
         ElseIf Me.m_int_Aktueller_Assi = 5 Then
             Dim asi = New Assi3()
 
@@ -148,6 +152,7 @@ Public Class SteuerungAssistent
             AddHandler asi.AssistentNavigator.EveGetAClick, AddressOf Me.GetAClick
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
+            asi.Dispose()
 
         End If
 

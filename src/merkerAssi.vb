@@ -41,7 +41,7 @@ Public Structure merkerAssi4
     Dim blPersonal As Boolean
 
     ''' <summary>
-    ''' blZeugnisse and blArchiv are read in Apt_GetProp but are not written back to the form here.
+    ''' Writes every choice read in Apt_GetProp back to the form.
     ''' </summary>
     Sub Apt_SetProp(ByRef obj_assi2 As Assi4)
         obj_assi2.cbxStammdaten.Checked = blStammdaten
@@ -49,6 +49,8 @@ Public Structure merkerAssi4
         obj_assi2.cbxAbteilungen.Checked = blAbteilung
         obj_assi2.cbxLehrer.Checked = blPersonal
         obj_assi2.cbxVertretung1.Checked = blVertretung
+        obj_assi2.CheckBox21.Checked = blZeugnisse
+        obj_assi2.CheckBox31.Checked = blArchiv
     End Sub
     Sub Apt_GetProp(ByRef obj_assi2 As Assi4)
         blStammdaten = obj_assi2.cbxStammdaten.Checked

@@ -39,4 +39,59 @@ Public Class WizardTests
         Assert.Equal({"Die Anwendung wird beendet."}, Ui.Messages)
         Assert.True(form.IsDisposed)
     End Sub
+
+    <Fact>
+    Public Sub WeiterFollowsEachPathAsItIsEdited()
+        Using assi As New Assi2
+            assi.Show()
+            assi.TextBox1.Text = run.Export
+            assi.Apt_is_Ready()
+            Assert.True(assi.AssistentNavigator1.btngo.Enabled)
+            assi.tbxSplan.Text = IO.Path.Combine(run.SPlan, "d")
+            Assert.False(assi.AssistentNavigator1.btngo.Enabled)
+            assi.tbxSplan.Text = run.SPlan
+            Assert.True(assi.AssistentNavigator1.btngo.Enabled)
+            assi.tbxsb30.Text = IO.Path.Combine(run.Export, "SB30.EXE")
+            Assert.False(assi.AssistentNavigator1.btngo.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StepThreeKeepsEveryChoiceWhenComingBack()
+        Dim steuerung As New SteuerungAssistent(New DataSet)
+        Dim seen As New HashSet(Of Form)
+        Dim kept As New List(Of Boolean)
+        Ui.Drive(Sub()
+                     Do Until steuerung.m_Stop
+                         steuerung.showVersion()
+                     Loop
+                 End Sub,
+                 Sub(page)
+                     If Not seen.Add(page) Then Return
+                     Select Case page.GetType.Name
+                         Case "Assi1"
+                             CType(page, Assi1).AssistentNavigator1.btngo.PerformClick()
+                         Case "Assi2"
+                             Dim assi As Assi2 = page
+                             assi.TextBox1.Text = run.Export
+                             assi.Apt_is_Ready()
+                             assi.AssistentNavigator1.btngo.PerformClick()
+                         Case "Assi4"
+                             Dim assi As Assi4 = page
+                             If kept.Count = 0 Then
+                                 assi.CheckBox21.Checked = True
+                                 assi.CheckBox31.Checked = True
+                                 Ui.Click(assi.cbxStammdaten)
+                                 kept.Add(assi.AssistentNavigator1.btngo.Enabled)
+                                 assi.AssistentNavigator1.btngo.PerformClick()
+                             Else
+                                 kept.AddRange({assi.CheckBox21.Checked, assi.CheckBox31.Checked})
+                                 assi.AssistentNavigator1.btnCancel.PerformClick()
+                             End If
+                         Case "Assi3"
+                             CType(page, Assi3).AssistentNavigator.btnback.PerformClick()
+                     End Select
+                 End Sub)
+        Assert.Equal({True, True, True}, kept)
+    End Sub
 End Class
