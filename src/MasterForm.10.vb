@@ -14,6 +14,7 @@ Partial Public Class MasterForm
         ' Writes Betriebe.txt in the GetRoot() folder: a header from WriteDefBetriebe, then one
         ' line per row of FIRMA.SBF. Every field ends in "~", and the house number is the last
         ' field before the line break.
+        Dim sw_Datei As StreamWriter = Nothing
         Try
             'die Buttons werden deaktiviert
             activateForm(False)
@@ -41,7 +42,7 @@ Partial Public Class MasterForm
                     a_DS.Tables.Add(popIT("FIRMA.SBF").Copy)
                     ' File.CreateText overwrites any Betriebe.txt already in that folder, so each
                     ' run starts a fresh file.
-                    Dim sw_Datei As StreamWriter = File.CreateText(GetRoot() & "Betriebe.txt")
+                    sw_Datei = File.CreateText(GetRoot() & "Betriebe.txt")
                     'schreibt die Feldnamen der Betriebsdefinition in eine Datei
                     Me.WriteDefBetriebe(sw_Datei)
                     'die Datenzeilen und ihre Werte werden eingetragen
@@ -218,13 +219,13 @@ Partial Public Class MasterForm
                                 ' Index 0 of the result is written as the place and index 1 as the
                                 ' district.
                                 Dim ort_tmp() As String = Tools.getOrtsteil(dr("Ort"))
+                                STR_ORT_TMP = Me.ca(ort_tmp(0))
                                 Try
                                     If ort_tmp(1) = "" Then
                                         hlp30 = ""
                                     Else
                                         hlp30 = Me.ca(ort_tmp(1))
                                     End If
-                                    STR_ORT_TMP = Me.ca(ort_tmp(0))
                                 Catch ex As Exception
                                     'No second member... so don't touch the hlp30 variable...
                                 End Try
@@ -641,9 +642,10 @@ Partial Public Class MasterForm
             End If
         Catch ex As Exception
             ' Every error not handled per field ends up here, such as reading FIRMA.SBF, creating
-            ' the file or a missing column. Whatever the cause, it is logged as "no data
-            ' available" and the export stops.
-            InfoProtokoll("Es sind keine Daten für den Ausbildungsbetriebe-Export vorhanden.")
+            ' the file or a missing column. It is logged with its cause, the file is closed and
+            ' the export stops.
+            If Not sw_Datei Is Nothing Then sw_Datei.Close()
+            InfoProtokoll("Es sind keine Daten für den Ausbildungsbetriebe-Export vorhanden." & vbCrLf & ex.Message)
         End Try
     End Sub
 #End Region

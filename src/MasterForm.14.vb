@@ -4,6 +4,7 @@ Partial Public Class MasterForm
     Inherits System.Windows.Forms.Form
 
     Private Sub btnIMPInventar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIMPInventar.Click
+        Dim xy As StreamWriter = Nothing
         Try
             Dim i As Integer
             Dim asvdbPath As String
@@ -30,7 +31,7 @@ Partial Public Class MasterForm
                 Cursor = Cursors.WaitCursor
                 ' CreateText overwrites an existing Inventar.txt. GetRoot must end with a path
                 ' separator because the file name is appended directly.
-                Dim xy As StreamWriter = File.CreateText(GetRoot() & "Inventar.txt")
+                xy = File.CreateText(GetRoot() & "Inventar.txt")
                 ' The header is written before any row, so it is present even when the table turns
                 ' out to be empty.
                 WriteDefInventar(xy)
@@ -219,7 +220,10 @@ Partial Public Class MasterForm
         Catch ex As Exception
             ' Only errors outside the per-field handlers reach this point, and they are reported
             ' with a generic message.
+            If Not xy Is Nothing Then xy.Close()
             System.Windows.Forms.MessageBox.Show("Es gab einen unbekannten Fehler.")
+        Finally
+            activateForm(True)
         End Try
     End Sub
 

@@ -22,6 +22,7 @@ Partial Public Class MasterForm
         ' Anything not caught closer to its source ends in the generic message at the end of this
         ' method. A failure before the loop (registry access, file creation, loading the table)
         ' therefore stops the export without showing a specific reason.
+        Dim Output As StreamWriter = Nothing
         Try
             Dim Reg As Microsoft.Win32.RegistryKey
             ' OpenSubKey returns Nothing when the key does not exist and does not throw. Opening a
@@ -32,7 +33,6 @@ Partial Public Class MasterForm
 
             Me.activateForm(False)
             Dim Directory As String
-            Dim Output As StreamWriter
             Directory = GetRoot()
 
             Dim NDaten As Integer = 1
@@ -1615,7 +1615,10 @@ Partial Public Class MasterForm
 
         Catch ex As Exception
             ' The exception detail is discarded, and only this fixed text reaches the user.
+            If Not Output Is Nothing Then Output.Close()
             MessageBox.Show("Es gab einen unbekannten Fehler.")
+        Finally
+            Me.activateForm(True)
         End Try
 
 

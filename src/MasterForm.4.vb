@@ -11,8 +11,9 @@ Partial Public Class MasterForm
 #Region "Hilfsfunktionen für Export"
     ''' <summary>
     ''' Maps a code to KB_KAMMERBEZIRK_ID by comparing it with the ID, KB_KUERZEL and KB_SCHLUESSEL
-    ''' of each row. The first matching row wins. It returns 0 when there is no match, when the
-    ''' table is empty, or on any exception, such as a missing table or a non-numeric ID.
+    ''' of each row. The first matching row wins. It returns 0 for an empty code, when there is no
+    ''' match, when the table is empty, or on any exception, such as a missing table or a
+    ''' non-numeric ID.
     ''' </summary>
     Private Function GetKammerbezirkID(ByVal szKammerbezirk As String) As Integer
         Try
@@ -21,11 +22,10 @@ Partial Public Class MasterForm
             Dim tblKammerbezirk As DataTable
 
             tblKammerbezirk = m_DS_Referenzlisten.Tables("SVN_SD_KAMMERBEZIRK")
-            If tblKammerbezirk.Rows.Count > 0 Then
+            If tblKammerbezirk.Rows.Count > 0 And szKammerbezirk <> "" Then
                 For Each RowIndex In tblKammerbezirk.Rows
-                    ' Values are compared as text, and DBNull.ToString() yields "". An empty code
-                    ' therefore matches the first row that has an empty or DBNull value in any of
-                    ' the three columns.
+                    ' Values are compared as text, and DBNull.ToString() yields "", which the
+                    ' non-empty code never equals.
                     If szKammerbezirk = RowIndex.Item("KB_KAMMERBEZIRK_ID").ToString() Or _
                        szKammerbezirk = RowIndex.Item("KB_KUERZEL").ToString() Or _
                        szKammerbezirk = RowIndex.Item("KB_SCHLUESSEL").ToString() Then
@@ -61,11 +61,11 @@ Partial Public Class MasterForm
                 End If
                 For Each RowIndex In tblStaatsange.Rows
                     ' The first row wins if any of the four columns equals the input. Short and
-                    ' long names are accepted as well as keys.
-                    If szStaatsAngeID = RowIndex.Item("SG_KURZ_BEZEICHNUNG") Or _
-                        szStaatsAngeID = RowIndex.Item("SG_LANG_BEZEICHNUNG") Or _
-                        szStaatsAngeID = RowIndex.Item("SG_KUERZEL") Or _
-                        szStaatsAngeID = RowIndex.Item("SG_SCHLUESSEL") Then
+                    ' long names are accepted as well as keys; DBNull compares as "".
+                    If szStaatsAngeID = RowIndex.Item("SG_KURZ_BEZEICHNUNG").ToString() Or _
+                        szStaatsAngeID = RowIndex.Item("SG_LANG_BEZEICHNUNG").ToString() Or _
+                        szStaatsAngeID = RowIndex.Item("SG_KUERZEL").ToString() Or _
+                        szStaatsAngeID = RowIndex.Item("SG_SCHLUESSEL").ToString() Then
                         szStaatsAngeID = CStr(RowIndex.Item("SG_STAATSANGEH_ID"))
                         Return (szStaatsAngeID)
                     End If
@@ -207,14 +207,14 @@ Partial Public Class MasterForm
             If szBerufsNr <> "" Then
                 Dim RowIndex As DataRow
                 Dim tblace_str As DataTable
-                ' There is no Try in this function. A missing table, a failed late-bound
-                ' comparison, or a non-numeric ID raises to the caller.
+                ' There is no Try in this function. A missing table or a non-numeric ID raises
+                ' to the caller; DBNull compares as "".
                 tblace_str = m_DS_Referenzlisten.Tables("SVN_SD_AUSBILDUNGSBERUF")
                 For Each RowIndex In tblace_str.Rows
-                    If szBerufsNr = RowIndex.Item("ABF_SCHLUESSEL") Or _
-                         szBerufsNr = RowIndex.Item("ABF_KURZ_BEZEICHNUNG") Or _
-                         szBerufsNr = RowIndex.Item("ABF_KUERZEL") Or _
-                         szBerufsNr = RowIndex.Item("ABF_LANG_BEZEICHNUNG") Then
+                    If szBerufsNr = RowIndex.Item("ABF_SCHLUESSEL").ToString() Or _
+                         szBerufsNr = RowIndex.Item("ABF_KURZ_BEZEICHNUNG").ToString() Or _
+                         szBerufsNr = RowIndex.Item("ABF_KUERZEL").ToString() Or _
+                         szBerufsNr = RowIndex.Item("ABF_LANG_BEZEICHNUNG").ToString() Then
                         BerufID = CStr(RowIndex.Item("ABF_AUSBILDUNGSBERUF_ID"))
                         Return CInt(BerufID)
                     End If
@@ -336,14 +336,14 @@ Partial Public Class MasterForm
     Private Function verifyUE(ByRef dsLehrerXML As DataTable, ByRef newUE As DataRow) As Boolean
         Dim row As DataRow
         For Each row In dsLehrerXML.Rows
-            ' The nested Ifs stop at the first field that differs. The values are compared
-            ' late-bound as Object.
-            If row.Item("Stunde") = newUE.Item("Stunde") Then
-                If newUE.Item("LehrerName") = row.Item("LehrerName") Then
-                    If newUE.Item("LehrerID") = row.Item("LehrerID") Then
-                        If newUE.Item("KursName") = row.Item("KursName") Then
-                            If newUE.Item("RaumName") = row.Item("RaumName") Then
-                                If newUE.Item("KursID") = row.Item("KursID") Then
+            ' The nested Ifs stop at the first field that differs. The values are compared as
+            ' text, so DBNull (no room, say) compares as "".
+            If row.Item("Stunde").ToString() = newUE.Item("Stunde").ToString() Then
+                If newUE.Item("LehrerName").ToString() = row.Item("LehrerName").ToString() Then
+                    If newUE.Item("LehrerID").ToString() = row.Item("LehrerID").ToString() Then
+                        If newUE.Item("KursName").ToString() = row.Item("KursName").ToString() Then
+                            If newUE.Item("RaumName").ToString() = row.Item("RaumName").ToString() Then
+                                If newUE.Item("KursID").ToString() = row.Item("KursID").ToString() Then
                                     Return True
                                 End If
                             End If

@@ -19,6 +19,7 @@ Partial Public Class MasterForm
     Private Sub btnIMPRaum_Click(ByVal sender As System.Object, _
             ByVal e As System.EventArgs) Handles btnIMPRaum.Click
 
+        Dim fs As StreamWriter = Nothing
         Try
             activateForm(False)
 
@@ -33,7 +34,6 @@ Partial Public Class MasterForm
                 Me.Cursor = Cursors.WaitCursor
 
 
-                Dim fs As StreamWriter
                 ' File.CreateText replaces an existing Raum.txt. GetRoot() is joined to the file
                 ' name with no separator, so it has to end with one.
                 fs = File.CreateText(GetRoot() & "Raum.txt")
@@ -462,7 +462,8 @@ Partial Public Class MasterForm
 
         Catch ex As System.Exception
             ' Catches anything not handled per field or per row, for example a failure to create
-            ' the output file, and shows a generic message.
+            ' the output file, closes the file if it was created and shows a generic message.
+            If Not fs Is Nothing Then fs.Close()
             MessageBox.Show("Es gab einen unbekannten Fehler.")
         End Try
 

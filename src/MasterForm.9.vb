@@ -67,8 +67,11 @@ Partial Public Class MasterForm
                                     Catch objExc As Exception
                                         objWriter.Write("~")
                                     End Try
-                                    lbxInfo.Items.Add("Abteilung " & oItem("AbtNr").ToString & " wurde hinzugefügt !")
-                                    lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
+                                    Try
+                                        lbxInfo.Items.Add("Abteilung " & oItem("AbtNr").ToString & " wurde hinzugefügt !")
+                                        lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
+                                    Catch objExc As Exception
+                                    End Try
                                     Try
                                         objWriter.Write(oItem("AbtBez").ToString & "~")
                                     Catch objExc As Exception
@@ -82,7 +85,7 @@ Partial Public Class MasterForm
                                     Try
                                         objWriter.WriteLine(oItem("NameAbtLeiter").ToString & "~")
                                     Catch objExc As Exception
-                                        objWriter.Write("~")
+                                        objWriter.WriteLine("~")
                                     End Try
                                 Catch objExc As Exception
                                 End Try
@@ -106,6 +109,7 @@ Partial Public Class MasterForm
                 End If
             End If
         Catch objExc As Exception
+            If Not objWriter Is Nothing Then objWriter.Close()
             MessageBox.Show("Es gab einen unbekannten Fehler.")
         End Try
     End Sub

@@ -39,6 +39,34 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub LookupsPassOverEmptyCellsOfTheValueLists()
+        Dim lists As DataSet = Ui.GetField(form, "m_DS_Referenzlisten")
+        For Each name As String In {"SVN_SD_STAATSANGEH", "SVN_SD_AUSBILDUNGSBERUF", "SVN_SD_KAMMERBEZIRK"}
+            Dim blank As DataRow = lists.Tables(name).NewRow
+            blank(0) = "99"
+            lists.Tables(name).Rows.InsertAt(blank, 0)
+        Next
+        Assert.Equal("163", Ui.Invoke(form, "GetStaatsAngehID2", "TR"))
+        Assert.Equal(1, Ui.Invoke(form, "getAberufiD", "6311"))
+        Assert.Equal(1, Ui.Invoke(form, "GetKammerbezirkID", "IHK-KA"))
+        Assert.Equal(0, Ui.Invoke(form, "GetKammerbezirkID", ""))
+    End Sub
+
+    <Fact>
+    Public Sub LessonWithoutRoomIsFoundAsDuplicate()
+        Dim lessons As New DataTable
+        For Each column As String In {"Stunde", "LehrerName", "LehrerID", "KursName", "RaumName", "KursID"}
+            lessons.Columns.Add(column)
+        Next
+        lessons.Rows.Add("1", "Müller", "7", "D", DBNull.Value, "11")
+        Dim lesson As DataRow = lessons.NewRow
+        lesson.ItemArray = lessons.Rows(0).ItemArray
+        Assert.True(Ui.Invoke(form, "verifyUE", lessons, lesson))
+        lesson("KursID") = "12"
+        Assert.False(Ui.Invoke(form, "verifyUE", lessons, lesson))
+    End Sub
+
+    <Fact>
     Public Sub AbbrechenStopsTheRunningExport()
         Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(export)
