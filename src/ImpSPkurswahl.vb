@@ -34,28 +34,29 @@ Public Class ImpSPkurswahl
         Dim Dop2 As String
 
 
-        ' These values are not reset inside the student loop. A student whose lookups find nothing
-        ' therefore inherits the previous student's subjects.
-        DeskPF = "" 'Fach im OBKOPF.PF - Feld
-        DeskNF = "" 'Fach im OBKOPF.NF - Feld
-        KKF1 = ""
-        KKF2 = ""
-        KKF3 = ""
-        SchrFach1 = ""
-        SchrFach2 = ""
-        SchrFach3 = ""
-        SchrFach4 = ""
-        SchrF4Kombi = ""
-        MdlFach = ""
-        MdlUKFFach = ""
-        Dop1 = ""
-        Dop2 = ""
         iID = 0
 
         Dim dummy1 As String
         Dim dummy2 As String
 
         For i As Integer = 0 To dtAbiDaten.Rows.Count - 1
+
+            ' These values are reset for every student, so a student whose lookups find nothing
+            ' gets no subjects of the student before.
+            DeskPF = "" 'Fach im OBKOPF.PF - Feld
+            DeskNF = "" 'Fach im OBKOPF.NF - Feld
+            KKF1 = ""
+            KKF2 = ""
+            KKF3 = ""
+            SchrFach1 = ""
+            SchrFach2 = ""
+            SchrFach3 = ""
+            SchrFach4 = ""
+            SchrF4Kombi = ""
+            MdlFach = ""
+            MdlUKFFach = ""
+            Dop1 = ""
+            Dop2 = ""
 
             '
             ' schriftl und Mdl Fächer aus ABidaten holen
@@ -525,7 +526,7 @@ Public Class ImpSPkurswahl
                             MdlFach1 = rw("NBWmundlFach").ToString()
                             ' When this column lookup throws, MdlFach1 keeps the value read on the
                             ' line above, and only MdlUKFFach is cleared.
-                            MdlUKFFach = rw("NBW_Mdl.ABIDATEN").ToString()
+                            MdlUKFFach = rw("NBW_Mdl").ToString()
                         Catch errv As Exception
                             MdlUKFFach = ""
                         End Try

@@ -144,9 +144,10 @@ Partial Public Class MasterForm
         Dim GeschlBezPers1 As String
         Dim BP2SorgJN1 As String
         Dim Jahrgang As String
+        Dim objWriter As System.IO.StreamWriter = Nothing
 
         ' Any error not caught by a field's own Try ends up here, where it is shown to the user
-        ' and written to the log, and the rest of the export stops.
+        ' and written to the log, the file is closed, and the rest of the export stops.
         Try
             Dim dsExcel As New DataSet
             Dim dsExportSchüler As New DataSet
@@ -200,7 +201,6 @@ Partial Public Class MasterForm
             End Try
 
 
-            Dim objWriter As System.IO.StreamWriter
             If archiv = True Then
                 ' File.CreateText creates or overwrites the file and writes UTF-8. Archive and
                 ' current students use different file names, so one export does not replace the
@@ -804,6 +804,9 @@ Partial Public Class MasterForm
 
                 Try
                     If IsDBNull(dr("ESFSFID1")) Then
+                        strSprache1 = "0"
+                    Else
+                        strSprache1 = ca(dr("ESFSFID1"))
                     End If
                 Catch ex As Exception
                     strSprache1 = "0"
@@ -811,7 +814,7 @@ Partial Public Class MasterForm
                 objWriter.Write(strSprache1 & "~")
 
                 Try
-                    If IsDBNull(dr("ESFSFID2")) Then strSprache = "0"
+                    If IsDBNull(dr("ESFSFID2")) Then strSprache = "0" Else strSprache = ca(dr("ESFSFID2"))
                 Catch ex As Exception
                     strSprache = "0"
                 End Try
@@ -819,6 +822,9 @@ Partial Public Class MasterForm
 
                 Try
                     If IsDBNull(dr("ESFSFID3")) Then
+                        strSprache2 = "0"
+                    Else
+                        strSprache2 = ca(dr("ESFSFID3"))
                     End If
                 Catch ex As Exception
                     strSprache2 = "0"
@@ -1341,7 +1347,7 @@ Partial Public Class MasterForm
                 Try
                     If IsDBNull(dr("VNameBezPers")) Then VNameBezPers1 = "" Else VNameBezPers1 = ca(dr("VNameBezPers"))
                 Catch ex As Exception
-                    VNameBezPers2 = ""
+                    VNameBezPers1 = ""
                 End Try
                 objWriter.Write(VNameBezPers1 & "~")
 
@@ -1529,6 +1535,7 @@ Partial Public Class MasterForm
             lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
 
         Catch ex As Exception
+            If Not objWriter Is Nothing Then objWriter.Close()
             MessageBox.Show("Es ist ein Fehler beim Schüler Export aufgetreten." & vbCrLf & ex.Message)
             InfoProtokoll("Es ist ein Fehler beim Schüler Export aufgetreten." & vbCrLf & ex.Message)
         End Try

@@ -378,13 +378,14 @@ Partial Public Class MasterForm
                 ds_OBKopf.Tables(0).Columns.Add("NF")
             End Try
             Dim dt_KURSTEMP As DataTable = New DataTable
-            ' If this throws, a message is shown and dt_KURSTEMP stays the empty table from above.
-            ' Kurswahl.txt then holds only what WriteDefKurswahl wrote.
+            ' If this throws, a message is shown and the export stops before Kurswahl.txt is
+            ' created, so an earlier export stays.
             Try
                 dt_KURSTEMP = ImpSPkurswahl.FillSVN_SCHUELER_KURSWAHL(ds_SVNSchueler.Tables(0), ds_OBKopf.Tables(0), ds_Kurswahl.Tables(0), ds_SVNKurse.Tables(0), ds_KURWA.Tables(0), dt_Ret)
 
             Catch ex As Exception
                 MessageBox.Show("class ImpSPKurswahl " & vbNewLine & ex.Message)
+                Exit Sub
             End Try
 
 

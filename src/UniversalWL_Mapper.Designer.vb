@@ -8,6 +8,7 @@ Partial Class UniversalWL_Mapper
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
+        If disposing Then frm.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

@@ -28,8 +28,8 @@ Public Class WL_Mapper_UniversalCLS
                 Dim _frmTRANSMapper As New UniversalTrans_Mapper(_WL_Source, bezValueItem)
                 _frmTRANSMapper.Text = "S-Plan Bezeichner der Werteliste zuordnen"
                 _frmTRANSMapper.ShowDialog()
-                _dic_MapResultTranslation.Add(WL_Nr, _frmTRANSMapper._dic_MapResult)
                 _frmTRANSMapper.Dispose()
+                _dic_MapResultTranslation.Add(WL_Nr, _frmTRANSMapper._dic_MapResult)
 
             End If
         Catch ex As Exception
@@ -56,8 +56,8 @@ Public Class WL_Mapper_UniversalCLS
                 Dim _frmWL_Mapper As New UniversalWL_Mapper(_WL_Source, _WL_Result, bezValueItem)
                 _frmWL_Mapper.Text = "S-Plan Bezeichner der Werteliste zuordnen"
                 _frmWL_Mapper.ShowDialog()
-                _dic_MapResultWL.Add(WL_Nr, _frmWL_Mapper._dic_MapResult)
                 _frmWL_Mapper.Dispose()
+                _dic_MapResultWL.Add(WL_Nr, _frmWL_Mapper._dic_MapResult)
             End If
         Catch ex As Exception
 

@@ -77,6 +77,8 @@ Public Class ExportTests
         Assert.Equal("3903", rossi("Muttersprache"))
         Assert.Equal("6402", rossi("ZugKZ"))
         Assert.Equal("05.06.2006", rossi("Geburtsdatum"))
+        Dim yilmaz = run.Row("Schueler.txt", "Emre")
+        Assert.Equal({"4711", "4712", "0"}, {yilmaz("ESFSFID1"), yilmaz("ESFSFID2"), yilmaz("ESFSFID3")})
         Assert.Equal("J~", lines(4).Substring(lines(4).Length - 2))
         Assert.Equal({"Werteliste SVN", "S-Plan Bezeichner der Werteliste zuordnen", "Werteliste Religionsunterricht(33)",
                       "Werteliste Konfession(26)", "Werteliste Fremdsprache(90)", "Werteliste Muttersprache(39)", "Werteliste Profil(64)"},

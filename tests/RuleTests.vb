@@ -66,6 +66,38 @@ Public Class RuleTests
         Assert.False(Ui.Invoke(form, "verifyUE", lessons, lesson))
     End Sub
 
+
+    <Fact>
+    Public Sub CourseChoiceFlagsComeFromEachStudentsOwnExamSubjects()
+        Dim abi As New DataTable, obkopf As New DataTable, fachwahl As New DataTable, kurse As New DataTable, belegt As New DataTable, kurswahl As New DataTable
+        For Each column As String In {"SchuelerID", "RegKZ", "NBW4schrFach", "NBWBLLmundlPF", "NBWmundlFach", "NBW_Mdl"}
+            abi.Columns.Add(column)
+        Next
+        abi.Rows.Add("3", "NGVOBW2001", "F", "N", "PH", "G")
+        abi.Rows.Add("4", "NGVOBW2001", "", "N", "", "")
+        obkopf.Columns.Add("SchuelerID")
+        obkopf.Columns.Add("JgStufe", GetType(Integer))
+        obkopf.Columns.Add("KKF1")
+        obkopf.Rows.Add("3", 13, "D")
+        obkopf.Rows.Add("3", 13, "D")
+        obkopf.Rows.Add("4", 13, "M")
+        For Each column As String In {"SchuelerID", "FachKZ", "In131"}
+            fachwahl.Columns.Add(column)
+        Next
+        fachwahl.Rows.Add("3", "G", "J")
+        fachwahl.Rows.Add("4", "D", "J")
+        kurse.Columns.Add("KursID")
+        belegt.Columns.Add("SchuelerId")
+        For Each column As String In {"KW_SCHUELER_KURSWAHL_ID", "KW_SCH_SCHUELER_ID", "SPLANFachKZ", "KW_IST_SCHRIFTL_PRUEFUNG", "KW_IST_MUENDL_PRUEFUNG", "KW_KURSNUMMER_GESAMT",
+                                      "KW_KURSNUMMER_1_1", "KW_KURSNUMMER_1_2", "KW_KURSNUMMER_2_1", "KW_KURSNUMMER_2_2", "KW_KST_KLASSE_STUNDENTAFEL_ID"}
+            kurswahl.Columns.Add(column)
+        Next
+
+        Dim rows = ImpSPkurswahl.FillSVN_SCHUELER_KURSWAHL(abi, obkopf, fachwahl, kurse, belegt, kurswahl).Rows.Cast(Of DataRow)
+        ' The second oral subject (NBW_Mdl) of pupil 3; pupil 4 has one year-13 row only, so no written subject.
+        Assert.Equal({"3:G:0:1", "4:D:0:0"}, rows.Select(Function(r) String.Join(":", r("KW_SCH_SCHUELER_ID"), r("SPLANFachKZ"), r("KW_IST_SCHRIFTL_PRUEFUNG"), r("KW_IST_MUENDL_PRUEFUNG"))))
+    End Sub
+
     <Fact>
     Public Sub AbbrechenStopsTheRunningExport()
         Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
