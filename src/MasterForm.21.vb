@@ -20,7 +20,7 @@ Partial Public Class MasterForm
             Dim ZEUGART As String
             Dim ZEUTEXT As String
 
-            If System.IO.File.Exists(GetRoot() & "Import\ZNOTEN.xml") = True Then
+            If System.IO.File.Exists(GetRoot() & "Import\ZEUGART.xml") = True Then
 
                 Dim dsobj As New DataSet
 
@@ -91,11 +91,12 @@ Partial Public Class MasterForm
             End If
 
         Catch ex As Exception
-            FehlerProtokoll("ImportZeugnisArt:Es wurden keine Export-Dateien gefunden.")
+            FehlerProtokoll("ImportZeugnisArt:" & ex.Message)
         End Try
     End Sub
 
     Private Sub ImportZDruckZeuDruck(ByVal tabellennamezeugnis As String)
+        Dim myStreamWriter As System.IO.StreamWriter = Nothing
         Try
             Dim datei As String
             If tabellennamezeugnis.ToUpper = "SZEUNOT.SBF" Then
@@ -103,7 +104,6 @@ Partial Public Class MasterForm
             Else
                 datei = "Zeugnisse_Archiv.txt"
             End If
-            Dim myStreamWriter As System.IO.StreamWriter
 
             myStreamWriter = System.IO.File.CreateText(GetRoot() & datei)
 
@@ -256,6 +256,7 @@ Partial Public Class MasterForm
             myStreamWriter.Close()
 
         Catch ex As Exception
+            If Not myStreamWriter Is Nothing Then myStreamWriter.Close()
             lbxInfo.Items.Add("Kein Zeugnisimport möglich")
             InfoProtokoll("Kein Zeugnisimport möglich")
         End Try

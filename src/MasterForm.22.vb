@@ -133,12 +133,13 @@ Partial Public Class MasterForm
 
 
             Try
-                tmpZ_Kopf.ZEK_ABSCHL_HAUPTSCHULE_JN = CBool(.Item("hSabschlußjn"))
                 If CBool(.Item("hSabschlußjn") = "J" Or .Item("hSabschlußjn") = "j") Then
                     tmpZ_Kopf.ZEK_ABSCHL_HAUPTSCHULE_JN = True
                 Else
                     tmpZ_Kopf.ZEK_ABSCHL_HAUPTSCHULE_JN = False
                 End If
+                ' A Boolean column converts after the J check; for J or N this throws and the flag stays.
+                tmpZ_Kopf.ZEK_ABSCHL_HAUPTSCHULE_JN = CBool(.Item("hSabschlußjn"))
             Catch ex As Exception
 
             End Try
@@ -150,24 +151,24 @@ Partial Public Class MasterForm
             End Try
 
             Try
-                tmpZ_Kopf.ZEK_ABSCHL_REALSCHULE_JN = CBool(.Item("RSAbschlußJN"))
                 If CBool(.Item("RSAbschlußJN") = "J" Or .Item("RSAbschlußJN") = "j") Then
                     tmpZ_Kopf.ZEK_ABSCHL_REALSCHULE_JN = True
                 Else
                     tmpZ_Kopf.ZEK_ABSCHL_REALSCHULE_JN = False
                 End If
+                tmpZ_Kopf.ZEK_ABSCHL_REALSCHULE_JN = CBool(.Item("RSAbschlußJN"))
             Catch ex As Exception
 
             End Try
 
 
             Try
-                tmpZ_Kopf.ZEK_FACHHOCHSCHULREIFE_JN = CBool(.Item("FHReifeJN"))
                 If CBool(.Item("FHReifeJN") = "J" Or .Item("FHReifeJN") = "j") Then
                     tmpZ_Kopf.ZEK_FACHHOCHSCHULREIFE_JN = True
                 Else
                     tmpZ_Kopf.ZEK_FACHHOCHSCHULREIFE_JN = False
                 End If
+                tmpZ_Kopf.ZEK_FACHHOCHSCHULREIFE_JN = CBool(.Item("FHReifeJN"))
             Catch ex As Exception
 
             End Try

@@ -66,7 +66,6 @@ Public Class RuleTests
         Assert.False(Ui.Invoke(form, "verifyUE", lessons, lesson))
     End Sub
 
-
     <Fact>
     Public Sub CourseChoiceFlagsComeFromEachStudentsOwnExamSubjects()
         Dim abi As New DataTable, obkopf As New DataTable, fachwahl As New DataTable, kurse As New DataTable, belegt As New DataTable, kurswahl As New DataTable
@@ -96,6 +95,16 @@ Public Class RuleTests
         Dim rows = ImpSPkurswahl.FillSVN_SCHUELER_KURSWAHL(abi, obkopf, fachwahl, kurse, belegt, kurswahl).Rows.Cast(Of DataRow)
         ' The second oral subject (NBW_Mdl) of pupil 3; pupil 4 has one year-13 row only, so no written subject.
         Assert.Equal({"3:G:0:1", "4:D:0:0"}, rows.Select(Function(r) String.Join(":", r("KW_SCH_SCHUELER_ID"), r("SPLANFachKZ"), r("KW_IST_SCHRIFTL_PRUEFUNG"), r("KW_IST_MUENDL_PRUEFUNG"))))
+    End Sub
+
+    <Fact>
+    Public Sub ReportCardHeadTakesJAsYes()
+        Dim zeugnis As New DataTable
+        For Each column As String In {"hSabschlußjn", "RSAbschlußJN", "FHReifeJN"}
+            zeugnis.Columns.Add(column)
+        Next
+        Dim kopf As APT_ZEUGNIS_KOPF = Ui.Invoke(form, "createZeugnis_Kopf", zeugnis.Rows.Add("J", "J", "J"), "1", "1", "1")
+        Assert.Equal({True, True, True}, {kopf.ZEK_ABSCHL_HAUPTSCHULE_JN, kopf.ZEK_ABSCHL_REALSCHULE_JN, kopf.ZEK_FACHHOCHSCHULREIFE_JN})
     End Sub
 
     <Fact>
