@@ -23,15 +23,17 @@ Partial Public Class MasterForm
         Dim tempCount As Integer
         Dim Datei As String
         anzahlModule = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
+        Dim SW As StreamWriter = Nothing
         Try
             tempCount = anzahlModule.Name.Length
             Datei = Application.StartupPath & "\ProtokollFehler.txt"
-            Dim SW As StreamWriter = File.AppendText(Datei)
+            SW = File.AppendText(Datei)
             s = Now & ": " & s
             SW.WriteLine(s)
             SW.Close()
             MessageBox.Show("Fehlerprotokoll:  " & s)
         Catch
+            If Not SW Is Nothing Then SW.Close()
             MessageBox.Show("Fehler beim FehlerProtokoll schreiben !!!")
         End Try
     End Sub
@@ -41,16 +43,18 @@ Partial Public Class MasterForm
         Dim tempCount As Integer
         Dim Datei As String
         anzahlModule = System.Reflection.Assembly.GetExecutingAssembly().GetModules()(0)
+        Dim SW As StreamWriter = Nothing
         Try
             tempCount = anzahlModule.Name.Length
             Datei = Application.StartupPath & "\ProtokollInfo.txt"
-            Dim SW As StreamWriter = File.AppendText(Datei)
+            SW = File.AppendText(Datei)
             s = Now & ": " & s
             SW.WriteLine(s)
             SW.Close()
 
 
         Catch
+            If Not SW Is Nothing Then SW.Close()
             ' On failure this falls back to the error log, a separate file that also shows a
             ' message box.
             FehlerProtokoll("class Basis sub InfoProtokoll 1:" & "Fehler beim InfoProtokoll schreiben")
@@ -165,7 +169,7 @@ Partial Public Class MasterForm
 #Region "//--Events--//"
 
 
-    Private Sub btnGenXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGENVertretung.Click
+    Private Sub btnGenXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
             If System.IO.Directory.Exists(GetRoot() & "XML\Vertretung") = True Then
                 ' The whole Vertretung folder is deleted recursively so no files from an earlier

@@ -84,6 +84,7 @@ Partial Public Class MasterForm
                     ' DoEvents lets the cancel click and list updates be handled while the
                     ' loop runs on the UI thread.
                     Application.DoEvents()
+                    Me.ToolStripProgressBar1.PerformStep()
                     If IsDBNull(myDr("Tag")) Then strTag = "" Else strTag = CStr(myDr("Tag"))
                     If IsDBNull(myDr("Stunde")) Then
                         strStunde = ""
@@ -126,6 +127,8 @@ Partial Public Class MasterForm
                             strKlasse = validKlasse
                         End If
                     End If
+                    ' A row reported above as not usable is skipped.
+                    If strStunde = "" Or strLehrerInhib = "" Or strKlasse = "" Then Continue For
                     If IsDBNull(myDr("FachKZ")) Then strFach = "" Else strFach = CStr(myDr("FachKZ"))
                     If IsDBNull(myDr("RaumNr")) Then strRaum = "" Else strRaum = CStr(myDr("RaumNr"))
                     If IsDBNull(myDr("BlockKennung")) Then strBlock = "" Else strBlock = CStr(myDr("BlockKennung"))
@@ -243,8 +246,9 @@ Partial Public Class MasterForm
                                 ' skipped by intZaehler < Tag, and days after DatumEnde by the
                                 ' second test. Example: with intZaehler 2, Tag 1 and 2 are
                                 ' skipped and Tag 3 (Wednesday) is written. A Monday start
-                                ' (-1) lets every day through.
-                                If intZaehler < CDbl(strTag) And strZeitBis >= strZeitVon Then
+                                ' (-1) lets every day through; a week without calendar row (0)
+                                ' writes nothing.
+                                If intZaehler <> 0 And intZaehler < CDbl(strTag) And strZeitBis >= strZeitVon Then
                                     ' The file name is "<class> <short date>.xml".
                                     ' ToShortDateString follows the current culture, so a run
                                     ' under another culture cannot find files written earlier.
@@ -350,11 +354,12 @@ Partial Public Class MasterForm
             Catch ex As Exception
                 MessageBox.Show("Es befinden sich keine verwertbaren Daten in der Tabelle SPlandat" & vbNewLine & "Es können keine Stundenpläne importiert werden.")
                 Me.lbxInfo.Items.Add("***Erstellen der Stundenpläne für Klassen  nicht möglich.*******")
-                Me.InfoProtokoll("***Erstellen der Stundenpläne für Klassen nicht möglich.*******")
+                Me.InfoProtokoll("***Erstellen der Stundenpläne für Klassen nicht möglich.*******" & vbNewLine & ex.Message)
                 Exit Sub
             End Try
         Else
             MessageBox.Show("Sie müssen zuerst SPlan Tabellen konvertieren.")
+            Exit Sub
         End If
         lbxInfo.Items.Add("***Erstellen der Stundenpläne für Klassen erfolgreich abgeschlossen.*******")
         Me.InfoProtokoll("***Erstellen der Stundenpläne für Klassen erfolgreich abgeschlossen.*******")

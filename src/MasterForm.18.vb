@@ -27,6 +27,8 @@ Partial Public Class MasterForm
             Dim objo As New objLehrer()
             Dim unregFiles As Int64 = 0
             For Each objo In lbxLehrer.Items
+                ' A teacher without abbreviation has no folder of his own; XML\STP itself is kept.
+                If objo.Kürzel = "" Then Continue For
                 If System.IO.Directory.Exists(GetRoot() & "XML\STP\" & objo.Kürzel) Then
                     ' Deleting and recreating the teacher folder discards earlier output, because
                     ' lessons below are appended to any existing file for the same date.
@@ -222,6 +224,7 @@ Partial Public Class MasterForm
     Private Sub btnLehrereinlesen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim StundenDS As New DataSet
         StundenDS.Tables.Add(popIT("_EHRER.SBF").Copy)
+        lbxLehrer.Items.Clear()
 
         For Each dri As DataRow In StundenDS.Tables(0).Rows
             Dim lehrer As New objLehrer

@@ -22,8 +22,8 @@ Partial Public Class MasterForm
             Dim str_SW, str_atag, str_Stunde, str_AbwLehrerKZ, str_LehrerUeber, str_FachKZ, str_SplanDatID, str_vfk, _
                 str_Raum, str_vRaum, str_KlassenKz, str_Ende, str_mldArt, str_LehrerVertretung, _
                 str_vsw, str_vtag, str_vstunde, str_vlhrkz, str_UnterRegel As String
-            ' d and w are declared outside the record loop, so they keep their value from one
-            ' record to the next unless a calendar row matches.
+            ' d and w are declared outside the record loop and set anew for every usable record;
+            ' a record whose school week has no calendar row is skipped.
             Dim d, w As Date
             Dim iAbwGrund As Integer
             ' alle and dtKL are handed on as text with CStr, so their decimal separator follows
@@ -342,6 +342,7 @@ Partial Public Class MasterForm
                     If bl = False Then 'abfrage ob die Daten verwertbar sind
 
                         'Datum anhand der SW aus dem Kalender ermitteln
+                        d = Nothing
                         For Each drwkalender As Data.DataRow In dsKalender.Tables(0).Rows
                             If drwkalender("SW") = str_SW Then
                                 d = drwkalender("DatumBeginn") ' je nach WTag das Datum anpassen
@@ -358,14 +359,19 @@ Partial Public Class MasterForm
                             End If
                         Next
 
-                        ' The replacement date w uses the same school week as the absence (str_SW)
-                        ' with VTag as the weekday, so a replacement always falls in the absence's
-                        ' week. w is only recomputed when VStunde is filled in. Otherwise it keeps
-                        ' the value from an earlier record.
+                        If d = Nothing Then
+                            InfoProtokoll("Fehler: In der Tabelle Kalender für Schulwoche: " & str_SW & " keine Entsprechung gefunden.")
+                            ToolStripProgressBar1.PerformStep()
+                            Continue For
+                        End If
+                        ' The replacement date w uses the school week VSW, or the absence's week
+                        ' (str_SW) when VSW is empty, with VTag as the weekday. w is only recomputed
+                        ' when VStunde is filled in. Otherwise it is the absence date d.
+                        w = d
                         If str_vstunde <> "" Then
 
                             For Each drwkalender As Data.DataRow In dsKalender.Tables(0).Rows
-                                If drwkalender("SW") = str_SW Then
+                                If drwkalender("SW") = If(str_vsw = "", str_SW, str_vsw) Then
                                     w = drwkalender("DatumBeginn") ' je nach WTag das Datum anpassen
                                     If w.DayOfWeek = DayOfWeek.Monday Then 'Montag
                                         w = w.AddDays(CInt(str_vtag - 1))
@@ -678,10 +684,13 @@ Partial Public Class MasterForm
                                             str_Ende = ljz
                                         End Try
                                         dsykl = vonUEnachChanges(dsykl, CInt(str_Stunde), str_KlassenKz, str_FachKZ, "vert", str_vstunde & "§" & CStr(w) & "§" & str_vlhrkz & "§" & CStr(iVLehrer) & "§" & getSplanABWGrund(iAbwGrund), str_Raum, str_KlassenKz, str_Ende, str_FachKZ, "Fehler", "", CStr(alle))
-                                        ' Unlike the other writes, this one has no Try of its own.
-                                        ' A failure here leaves the record loop through the outer
-                                        ' Catch, and the remaining LABVER rows are not processed.
-                                        dsykl.WriteXml(GetRoot() & "XML\STP\" & str_AbwLehrerKZ & "\" & str_AbwLehrerKZ & " " & d.ToShortDateString & ".xml")
+                                        ' A failure here is logged, and the remaining LABVER rows
+                                        ' are still processed.
+                                        Try
+                                            dsykl.WriteXml(GetRoot() & "XML\STP\" & str_AbwLehrerKZ & "\" & str_AbwLehrerKZ & " " & d.ToShortDateString & ".xml")
+                                        Catch ex As Exception
+                                            FehlerProtokoll("class Basis sub btnGENVertretung 19:" & vbCrLf & ex.Message)
+                                        End Try
                                         Try
                                             dsNLR.ReadXml(GetRoot() & "XML\STP\" & str_vlhrkz & "\" & str_vlhrkz & " " & w.ToShortDateString & ".xml")
                                         Catch ex As Exception
@@ -750,6 +759,7 @@ Partial Public Class MasterForm
             ' Selecting the last entry scrolls the list to the newest message.
             lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
         Catch ex As Exception
+            FehlerProtokoll("class Basis sub btnGENVertretung:" & vbCrLf & ex.Message)
             lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
         End Try
     End Sub

@@ -252,7 +252,7 @@ Partial Public Class MasterForm
                     ' The table is removed from the cache whether or not the check passed.
                     killDT("SZEUNOT")
                 Catch ex As Exception
-                    If m_ErrMessage = True Then MessageBox.Show("Fehler beim Export der Zeugnisse." + vbNewLine + ex.Message)
+                    If m_ErrMessage = False Then MessageBox.Show("Fehler beim Export der Zeugnisse." + vbNewLine + ex.Message)
                 End Try
             End If
 
@@ -323,7 +323,7 @@ Partial Public Class MasterForm
 
             'Archiv Bereinigung
             Try
-                ' Errors in the archive part are swallowed without any message.
+                ' Errors in the archive part are written to the error log.
                 If m_Steuerung.m_merkerAssi4.blArchiv = True Then
                     If chkSPLAN("SZEUARCH.SBF") = True Then ImportZDruckZeuDruck("SZEUARCH.SBF")
                     killDT("SZEUARCH")
@@ -332,6 +332,7 @@ Partial Public Class MasterForm
                     End If
                 End If
             Catch ex As Exception
+                FehlerProtokoll("class Basis sub btnSPlancheck Archiv:" + vbNewLine + ex.Message)
 
             End Try
 
