@@ -107,6 +107,26 @@ Public Class RuleTests
         Assert.Equal({True, True, True}, {kopf.ZEK_ABSCHL_HAUPTSCHULE_JN, kopf.ZEK_ABSCHL_REALSCHULE_JN, kopf.ZEK_FACHHOCHSCHULREIFE_JN})
     End Sub
 
+
+    <Fact>
+    Public Sub TeacherWithoutAbbreviationLeavesTheClassTimetables()
+        Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
+        Dim classDay As String = IO.Path.Combine(export, "XML", "STP", "5a", "5a.xml")
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(classDay))
+        IO.File.WriteAllText(classDay, "<NewDataSet />")
+        Dim steuerung As New SteuerungAssistent(Ui.GetField(form, "m_DS_Referenzlisten"))
+        steuerung.SetMerkerSplan(Ui.RepoPath("stubs/splan"))
+        steuerung.SetMerkerMasterschool(export)
+        Ui.SetField(form, "m_Steuerung", steuerung)
+        Ui.Invoke(form, "readIT", "KLASSEN.SBF")
+        Dim teachers As DataTable = Ui.Invoke(form, "readIT", "LEHRER.SBF")
+        teachers.Rows.Add(teachers.NewRow)
+
+        Ui.Drive(Sub() Ui.Invoke(form, "btnGENLehrerSTP_Click", form, EventArgs.Empty), Sub(f) Return)
+
+        Assert.True(IO.File.Exists(classDay))
+    End Sub
+
     <Fact>
     Public Sub AbbrechenStopsTheRunningExport()
         Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
