@@ -54,10 +54,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub LessonWithoutRoomIsFoundAsDuplicate()
-        Dim lessons As New DataTable
-        For Each column As String In {"Stunde", "LehrerName", "LehrerID", "KursName", "RaumName", "KursID"}
-            lessons.Columns.Add(column)
-        Next
+        Dim lessons As DataTable = Table("Stunde", "LehrerName", "LehrerID", "KursName", "RaumName", "KursID")
         lessons.Rows.Add("1", "Müller", "7", "D", DBNull.Value, "11")
         Dim lesson As DataRow = lessons.NewRow
         lesson.ItemArray = lessons.Rows(0).ItemArray
@@ -68,56 +65,38 @@ Public Class RuleTests
 
     <Fact>
     Public Sub CourseChoiceFlagsComeFromEachStudentsOwnExamSubjects()
-        Dim abi As New DataTable, obkopf As New DataTable, fachwahl As New DataTable, kurse As New DataTable, belegt As New DataTable, kurswahl As New DataTable
-        For Each column As String In {"SchuelerID", "RegKZ", "NBW4schrFach", "NBWBLLmundlPF", "NBWmundlFach", "NBW_Mdl"}
-            abi.Columns.Add(column)
-        Next
+        Dim abi As DataTable = Table("SchuelerID", "RegKZ", "NBW4schrFach", "NBWBLLmundlPF", "NBWmundlFach", "NBW_Mdl")
         abi.Rows.Add("3", "NGVOBW2001", "F", "N", "PH", "G")
         abi.Rows.Add("4", "NGVOBW2001", "", "N", "", "")
-        obkopf.Columns.Add("SchuelerID")
+        Dim obkopf As DataTable = Table("SchuelerID")
         obkopf.Columns.Add("JgStufe", GetType(Integer))
         obkopf.Columns.Add("KKF1")
         obkopf.Rows.Add("3", 13, "D")
         obkopf.Rows.Add("3", 13, "D")
         obkopf.Rows.Add("4", 13, "M")
-        For Each column As String In {"SchuelerID", "FachKZ", "In131"}
-            fachwahl.Columns.Add(column)
-        Next
+        Dim fachwahl As DataTable = Table("SchuelerID", "FachKZ", "In131")
         fachwahl.Rows.Add("3", "G", "J")
         fachwahl.Rows.Add("4", "D", "J")
-        kurse.Columns.Add("KursID")
-        belegt.Columns.Add("SchuelerId")
-        For Each column As String In {"KW_SCHUELER_KURSWAHL_ID", "KW_SCH_SCHUELER_ID", "SPLANFachKZ", "KW_IST_SCHRIFTL_PRUEFUNG", "KW_IST_MUENDL_PRUEFUNG", "KW_KURSNUMMER_GESAMT",
-                                      "KW_KURSNUMMER_1_1", "KW_KURSNUMMER_1_2", "KW_KURSNUMMER_2_1", "KW_KURSNUMMER_2_2", "KW_KST_KLASSE_STUNDENTAFEL_ID"}
-            kurswahl.Columns.Add(column)
-        Next
+        Dim kurswahl As DataTable = Table("KW_SCHUELER_KURSWAHL_ID", "KW_SCH_SCHUELER_ID", "SPLANFachKZ", "KW_IST_SCHRIFTL_PRUEFUNG", "KW_IST_MUENDL_PRUEFUNG", "KW_KURSNUMMER_GESAMT",
+                                          "KW_KURSNUMMER_1_1", "KW_KURSNUMMER_1_2", "KW_KURSNUMMER_2_1", "KW_KURSNUMMER_2_2", "KW_KST_KLASSE_STUNDENTAFEL_ID")
 
-        Dim rows = ImpSPkurswahl.FillSVN_SCHUELER_KURSWAHL(abi, obkopf, fachwahl, kurse, belegt, kurswahl).Rows.Cast(Of DataRow)
+        Dim rows = ImpSPkurswahl.FillSVN_SCHUELER_KURSWAHL(abi, obkopf, fachwahl, Table("KursID"), Table("SchuelerId"), kurswahl).Rows.Cast(Of DataRow)
         ' The second oral subject (NBW_Mdl) of pupil 3; pupil 4 has one year-13 row only, so no written subject.
         Assert.Equal({"3:G:0:1", "4:D:0:0"}, rows.Select(Function(r) String.Join(":", r("KW_SCH_SCHUELER_ID"), r("SPLANFachKZ"), r("KW_IST_SCHRIFTL_PRUEFUNG"), r("KW_IST_MUENDL_PRUEFUNG"))))
     End Sub
 
     <Fact>
     Public Sub ReportCardHeadTakesJAsYes()
-        Dim zeugnis As New DataTable
-        For Each column As String In {"hSabschlußjn", "RSAbschlußJN", "FHReifeJN"}
-            zeugnis.Columns.Add(column)
-        Next
+        Dim zeugnis As DataTable = Table("hSabschlußjn", "RSAbschlußJN", "FHReifeJN")
         Dim kopf As APT_ZEUGNIS_KOPF = Ui.Invoke(form, "createZeugnis_Kopf", zeugnis.Rows.Add("J", "J", "J"), "1", "1", "1")
         Assert.Equal({True, True, True}, {kopf.ZEK_ABSCHL_HAUPTSCHULE_JN, kopf.ZEK_ABSCHL_REALSCHULE_JN, kopf.ZEK_FACHHOCHSCHULREIFE_JN})
     End Sub
 
-
     <Fact>
     Public Sub TeacherWithoutAbbreviationLeavesTheClassTimetables()
-        Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
-        Dim classDay As String = IO.Path.Combine(export, "XML", "STP", "5a", "5a.xml")
+        Dim classDay As String = IO.Path.Combine(NewExport().GetMerkerMasterschool, "XML", "STP", "5a", "5a.xml")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(classDay))
         IO.File.WriteAllText(classDay, "<NewDataSet />")
-        Dim steuerung As New SteuerungAssistent(Ui.GetField(form, "m_DS_Referenzlisten"))
-        steuerung.SetMerkerSplan(Ui.RepoPath("stubs/splan"))
-        steuerung.SetMerkerMasterschool(export)
-        Ui.SetField(form, "m_Steuerung", steuerung)
         Ui.Invoke(form, "readIT", "KLASSEN.SBF")
         Dim teachers As DataTable = Ui.Invoke(form, "readIT", "LEHRER.SBF")
         teachers.Rows.Add(teachers.NewRow)
@@ -129,13 +108,8 @@ Public Class RuleTests
 
     <Fact>
     Public Sub AbbrechenStopsTheRunningExport()
-        Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(export)
-        Dim steuerung As New SteuerungAssistent(Ui.GetField(form, "m_DS_Referenzlisten"))
-        steuerung.SetMerkerSplan(Ui.RepoPath("stubs/splan"))
-        steuerung.SetMerkerMasterschool(export)
+        Dim steuerung As SteuerungAssistent = NewExport()
         steuerung.m_merkerAssi4.blPersonal = True
-        Ui.SetField(form, "m_Steuerung", steuerung)
         Ui.Invoke(form, "readIT", "LEHRER.SBF")
 
         Ui.Invoke(form, "activateForm", False)
@@ -144,6 +118,25 @@ Public Class RuleTests
 
         Assert.Equal("abbrechen....", form.btnAbbrechen.Text)
         Assert.Contains("*****Lehrerimport abgebrochen*****", form.lbxInfo.Items.Cast(Of String))
-        Assert.Single(IO.File.ReadAllLines(IO.Path.Combine(export, "Lehrer.txt")))
+        Assert.Single(IO.File.ReadAllLines(IO.Path.Combine(steuerung.GetMerkerMasterschool, "Lehrer.txt")))
     End Sub
+
+    ''' <summary>Points the main window at the sample S-Plan folder and a new export folder, as the wizard leaves them.</summary>
+    Private Function NewExport() As SteuerungAssistent
+        Dim export As String = IO.Path.Combine(IO.Path.GetTempPath, "rendavex-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(export)
+        Dim steuerung As New SteuerungAssistent(Ui.GetField(form, "m_DS_Referenzlisten"))
+        steuerung.SetMerkerSplan(Ui.RepoPath("stubs/splan"))
+        steuerung.SetMerkerMasterschool(export)
+        Ui.SetField(form, "m_Steuerung", steuerung)
+        Return steuerung
+    End Function
+
+    Private Shared Function Table(ByVal ParamArray columns() As String) As DataTable
+        Dim result As New DataTable
+        For Each column As String In columns
+            result.Columns.Add(column)
+        Next
+        Return result
+    End Function
 End Class
