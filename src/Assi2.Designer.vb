@@ -30,9 +30,9 @@ Partial Class Assi2
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
         Me.Label3 = New System.Windows.Forms.Label
         Me.AssistentNavigator1 = New RENDAVEX.AssistentNavigator
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.tbxMasterschool = New System.Windows.Forms.TextBox
         Me.Label7 = New System.Windows.Forms.Label
-        Me.Button1 = New System.Windows.Forms.Button
+        Me.btnMasterschool = New System.Windows.Forms.Button
         Me.rbtMARS = New System.Windows.Forms.RadioButton
         Me.rbtDEL = New System.Windows.Forms.RadioButton
         Me.Label2 = New System.Windows.Forms.Label
@@ -128,14 +128,14 @@ Partial Class Assi2
         Me.AssistentNavigator1.Size = New System.Drawing.Size(296, 37)
         Me.AssistentNavigator1.TabIndex = 60
         '
-        'TextBox1
+        'tbxMasterschool
         '
-        Me.TextBox1.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TextBox1.Location = New System.Drawing.Point(31, 157)
-        Me.TextBox1.Margin = New System.Windows.Forms.Padding(2)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(233, 22)
-        Me.TextBox1.TabIndex = 64
+        Me.tbxMasterschool.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.tbxMasterschool.Location = New System.Drawing.Point(31, 157)
+        Me.tbxMasterschool.Margin = New System.Windows.Forms.Padding(2)
+        Me.tbxMasterschool.Name = "tbxMasterschool"
+        Me.tbxMasterschool.Size = New System.Drawing.Size(233, 22)
+        Me.tbxMasterschool.TabIndex = 64
         '
         'Label7
         '
@@ -149,15 +149,15 @@ Partial Class Assi2
         Me.Label7.TabIndex = 65
         Me.Label7.Text = "Speicherpfad Exportdateien"
         '
-        'Button1
+        'btnMasterschool
         '
-        Me.Button1.BackColor = System.Drawing.SystemColors.GradientInactiveCaption
-        Me.Button1.Location = New System.Drawing.Point(208, 136)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(56, 20)
-        Me.Button1.TabIndex = 63
-        Me.Button1.Text = "Suchen"
-        Me.Button1.UseVisualStyleBackColor = False
+        Me.btnMasterschool.BackColor = System.Drawing.SystemColors.GradientInactiveCaption
+        Me.btnMasterschool.Location = New System.Drawing.Point(208, 136)
+        Me.btnMasterschool.Name = "btnMasterschool"
+        Me.btnMasterschool.Size = New System.Drawing.Size(56, 20)
+        Me.btnMasterschool.TabIndex = 63
+        Me.btnMasterschool.Text = "Suchen"
+        Me.btnMasterschool.UseVisualStyleBackColor = False
         '
         'rbtMARS
         '
@@ -219,9 +219,9 @@ Partial Class Assi2
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.rbtMARS)
         Me.Controls.Add(Me.rbtDEL)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.tbxMasterschool)
         Me.Controls.Add(Me.Label7)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnMasterschool)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.AssistentNavigator1)
         Me.Controls.Add(Me.tbxsb30)
@@ -250,9 +250,9 @@ Partial Class Assi2
     Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents tbxMasterschool As System.Windows.Forms.TextBox
     Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btnMasterschool As System.Windows.Forms.Button
     Friend WithEvents rbtMARS As System.Windows.Forms.RadioButton
     Friend WithEvents rbtDEL As System.Windows.Forms.RadioButton
     Friend WithEvents Label2 As System.Windows.Forms.Label

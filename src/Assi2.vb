@@ -42,13 +42,13 @@ Public Class Assi2
         ' When this fixed folder exists, it becomes the export path and its input controls are
         ' hidden.
         If System.IO.Directory.Exists("C:\Programme\svpbw10\basic\s-plan") = True Then
-            Button1.BackColor = Color.Green
-            TextBox1.Text = "C:\Programme\svpbw10\basic\s-plan"
-            Button1.Visible = False
-            TextBox1.Visible = False
+            btnMasterschool.BackColor = Color.Green
+            tbxMasterschool.Text = "C:\Programme\svpbw10\basic\s-plan"
+            btnMasterschool.Visible = False
+            tbxMasterschool.Visible = False
             Label7.Visible = False
         Else
-            Button1.BackColor = SystemColors.Control
+            btnMasterschool.BackColor = SystemColors.Control
         End If
 
 
@@ -74,17 +74,17 @@ Public Class Assi2
 
         m_Estrella_Exists = False
         Try
-            If System.IO.Directory.Exists(TextBox1.Text) = True Then
+            If System.IO.Directory.Exists(tbxMasterschool.Text) = True Then
                 m_Estrella_Exists = True
-                Button1.BackColor = Color.Green
+                btnMasterschool.BackColor = Color.Green
             Else
                 Try
                     ' An empty export path is skipped. Any other missing folder is created, and if
                     ' that fails the user is told to enter a valid path.
-                    If Not TextBox1.Text = "" Then
-                        System.IO.Directory.CreateDirectory(TextBox1.Text)
+                    If Not tbxMasterschool.Text = "" Then
+                        System.IO.Directory.CreateDirectory(tbxMasterschool.Text)
                         m_Estrella_Exists = True
-                        Button1.BackColor = Color.Green
+                        btnMasterschool.BackColor = Color.Green
                     End If
                 Catch ex As Exception
                     MessageBox.Show("Verzeichnis SVP-BW wurde nicht gefunden." & vbCrLf & "Geben Sie einen gültigen Pfad an.")
@@ -136,7 +136,7 @@ Public Class Assi2
         FolderBrowserDialog1.ShowNewFolderButton = False
         If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then tbxSplan.Text = FolderBrowserDialog1.SelectedPath
     End Sub
-    Private Sub btnBrowse2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSb30.Click
+    Private Sub btnSb30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSb30.Click
         OpenFileDialog1.CheckPathExists = True
         OpenFileDialog1.Title = "Geben Sie den Pfad zur SB30.exe an."
         OpenFileDialog1.Filter = "Superbase|*.exe|Alle Dateien|*.*"
@@ -145,7 +145,7 @@ Public Class Assi2
 
         Apt_is_Ready()
     End Sub
-    Private Sub tbxd_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbxSplan.TextChanged
+    Private Sub tbxSplan_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbxSplan.TextChanged
         Apt_is_Ready()
     End Sub
     Private Sub tbxsb30_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbxsb30.TextChanged
@@ -153,8 +153,8 @@ Public Class Assi2
     End Sub
 
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub btnMasterschool_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMasterschool.Click
         FolderBrowserDialog1.ShowNewFolderButton = False
-        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then TextBox1.Text = FolderBrowserDialog1.SelectedPath
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then tbxMasterschool.Text = FolderBrowserDialog1.SelectedPath
     End Sub
 End Class

@@ -1,6 +1,6 @@
 Public Class Assi3
 
-    Private Sub AssistentNavigator1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AssistentNavigator.Load
+    Private Sub AssistentNavigator_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AssistentNavigator.Load
         ' Each EveGetAClick from the navigator closes this page; the handler is registered when
         ' the navigator loads.
         AddHandler Me.AssistentNavigator.EveGetAClick, AddressOf getClickSub

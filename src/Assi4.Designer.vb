@@ -25,8 +25,8 @@ Partial Class Assi4
     Me.Label3 = New System.Windows.Forms.Label
     Me.AssistentNavigator1 = New AssistentNavigator
     Me.CheckBox11 = New System.Windows.Forms.CheckBox
-    Me.CheckBox21 = New System.Windows.Forms.CheckBox
-    Me.CheckBox31 = New System.Windows.Forms.CheckBox
+    Me.cbxZeugnisse = New System.Windows.Forms.CheckBox
+    Me.cbxArchiv = New System.Windows.Forms.CheckBox
     Me.cbxVertretung1 = New System.Windows.Forms.CheckBox
     Me.cbxLehrer = New System.Windows.Forms.CheckBox
     Me.cbxAbteilungen = New System.Windows.Forms.CheckBox
@@ -70,27 +70,27 @@ Partial Class Assi4
     Me.CheckBox11.UseVisualStyleBackColor = True
     Me.CheckBox11.Visible = False
     '
-    'CheckBox21
+    'cbxZeugnisse
     '
-    Me.CheckBox21.AutoSize = True
-    Me.CheckBox21.Location = New System.Drawing.Point(14, 155)
-    Me.CheckBox21.Name = "CheckBox21"
-    Me.CheckBox21.Size = New System.Drawing.Size(75, 17)
-    Me.CheckBox21.TabIndex = 64
-    Me.CheckBox21.Text = "Zeugnisse"
-    Me.CheckBox21.UseVisualStyleBackColor = True
-    Me.CheckBox21.Visible = False
+    Me.cbxZeugnisse.AutoSize = True
+    Me.cbxZeugnisse.Location = New System.Drawing.Point(14, 155)
+    Me.cbxZeugnisse.Name = "cbxZeugnisse"
+    Me.cbxZeugnisse.Size = New System.Drawing.Size(75, 17)
+    Me.cbxZeugnisse.TabIndex = 64
+    Me.cbxZeugnisse.Text = "Zeugnisse"
+    Me.cbxZeugnisse.UseVisualStyleBackColor = True
+    Me.cbxZeugnisse.Visible = False
     '
-    'CheckBox31
+    'cbxArchiv
     '
-    Me.CheckBox31.AutoSize = True
-    Me.CheckBox31.Location = New System.Drawing.Point(14, 178)
-    Me.CheckBox31.Name = "CheckBox31"
-    Me.CheckBox31.Size = New System.Drawing.Size(56, 17)
-    Me.CheckBox31.TabIndex = 65
-    Me.CheckBox31.Text = "Archiv"
-    Me.CheckBox31.UseVisualStyleBackColor = True
-    Me.CheckBox31.Visible = False
+    Me.cbxArchiv.AutoSize = True
+    Me.cbxArchiv.Location = New System.Drawing.Point(14, 178)
+    Me.cbxArchiv.Name = "cbxArchiv"
+    Me.cbxArchiv.Size = New System.Drawing.Size(56, 17)
+    Me.cbxArchiv.TabIndex = 65
+    Me.cbxArchiv.Text = "Archiv"
+    Me.cbxArchiv.UseVisualStyleBackColor = True
+    Me.cbxArchiv.Visible = False
     '
     'cbxVertretung1
     '
@@ -166,8 +166,8 @@ Partial Class Assi4
     Me.Controls.Add(Me.cbxAbteilungen)
     Me.Controls.Add(Me.cbxLehrer)
     Me.Controls.Add(Me.cbxVertretung1)
-    Me.Controls.Add(Me.CheckBox31)
-    Me.Controls.Add(Me.CheckBox21)
+    Me.Controls.Add(Me.cbxArchiv)
+    Me.Controls.Add(Me.cbxZeugnisse)
     Me.Controls.Add(Me.CheckBox11)
     Me.Controls.Add(Me.Label3)
     Me.Controls.Add(Me.AssistentNavigator1)
@@ -186,8 +186,8 @@ Partial Class Assi4
   Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
   Friend WithEvents Label3 As System.Windows.Forms.Label
   Friend WithEvents CheckBox11 As System.Windows.Forms.CheckBox
-  Friend WithEvents CheckBox21 As System.Windows.Forms.CheckBox
-  Friend WithEvents CheckBox31 As System.Windows.Forms.CheckBox
+  Friend WithEvents cbxZeugnisse As System.Windows.Forms.CheckBox
+  Friend WithEvents cbxArchiv As System.Windows.Forms.CheckBox
   Friend WithEvents cbxVertretung1 As System.Windows.Forms.CheckBox
   Friend WithEvents cbxLehrer As System.Windows.Forms.CheckBox
   Friend WithEvents cbxAbteilungen As System.Windows.Forms.CheckBox

@@ -17,7 +17,7 @@ Public Class Assi4
         Me.Close()
     End Sub
 
-    Private Sub clicker(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxVertretung1.Click, cbxStammdaten.Click, CheckBoxOrtsnamenTrennen.Click, CheckBox31.Click, CheckBox21.Click
+    Private Sub clicker(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxVertretung1.Click, cbxStammdaten.Click, CheckBoxOrtsnamenTrennen.Click, cbxArchiv.Click, cbxZeugnisse.Click
         ' Unchecking Stammdaten disables the button again.
         AssistentNavigator1.btngo.Enabled = cbxStammdaten.Checked
         End Sub

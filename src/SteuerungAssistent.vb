@@ -145,7 +145,7 @@ Public Class SteuerungAssistent
             m_obj_Aktueller_Assi = asi
             asi.ShowDialog()
             asi.Dispose()
-        ElseIf Me.m_int_Aktueller_Assi = 5 Then
+        ElseIf Me.m_int_Aktueller_Assi = m_letzerASSi Then
             Dim asi = New Assi3()
 
 

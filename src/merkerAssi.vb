@@ -15,14 +15,14 @@ Public Structure merkerAssi2
     Sub Apt_SetProp(ByRef obj_assi2 As Assi2)
         obj_assi2.tbxsb30.Text = tbxSuperbaseText
         obj_assi2.tbxSplan.Text = tbxSplanText
-        obj_assi2.TextBox1.Text = tbxMasterschool
+        obj_assi2.tbxMasterschool.Text = tbxMasterschool
         obj_assi2.rbtDEL.Checked = blReorg
 
     End Sub
     Sub Apt_GetProp(ByRef obj_assi2 As Assi2)
         tbxSuperbaseText = obj_assi2.tbxsb30.Text
         tbxSplanText = obj_assi2.tbxSplan.Text
-        tbxMasterschool = obj_assi2.TextBox1.Text
+        tbxMasterschool = obj_assi2.tbxMasterschool.Text
         blReorg = obj_assi2.rbtDEL.Checked
     End Sub
 End Structure
@@ -43,23 +43,23 @@ Public Structure merkerAssi4
     ''' <summary>
     ''' Writes every choice read in Apt_GetProp back to the form.
     ''' </summary>
-    Sub Apt_SetProp(ByRef obj_assi2 As Assi4)
-        obj_assi2.cbxStammdaten.Checked = blStammdaten
-        obj_assi2.CheckBoxOrtsnamenTrennen.Checked = blOrtsnamenTrennen
-        obj_assi2.cbxAbteilungen.Checked = blAbteilung
-        obj_assi2.cbxLehrer.Checked = blPersonal
-        obj_assi2.cbxVertretung1.Checked = blVertretung
-        obj_assi2.CheckBox21.Checked = blZeugnisse
-        obj_assi2.CheckBox31.Checked = blArchiv
+    Sub Apt_SetProp(ByRef obj_assi4 As Assi4)
+        obj_assi4.cbxStammdaten.Checked = blStammdaten
+        obj_assi4.CheckBoxOrtsnamenTrennen.Checked = blOrtsnamenTrennen
+        obj_assi4.cbxAbteilungen.Checked = blAbteilung
+        obj_assi4.cbxLehrer.Checked = blPersonal
+        obj_assi4.cbxVertretung1.Checked = blVertretung
+        obj_assi4.cbxZeugnisse.Checked = blZeugnisse
+        obj_assi4.cbxArchiv.Checked = blArchiv
     End Sub
-    Sub Apt_GetProp(ByRef obj_assi2 As Assi4)
-        blStammdaten = obj_assi2.cbxStammdaten.Checked
-        blOrtsnamenTrennen = obj_assi2.CheckBoxOrtsnamenTrennen.Checked
-        blZeugnisse = obj_assi2.CheckBox21.Checked
-        blArchiv = obj_assi2.CheckBox31.Checked ''keine Keybindungen zum Archiv in der Zieldatenbank
-        blVertretung = obj_assi2.cbxVertretung1.Checked
-        blAbteilung = obj_assi2.cbxAbteilungen.Checked
-        blPersonal = obj_assi2.cbxLehrer.Checked
+    Sub Apt_GetProp(ByRef obj_assi4 As Assi4)
+        blStammdaten = obj_assi4.cbxStammdaten.Checked
+        blOrtsnamenTrennen = obj_assi4.CheckBoxOrtsnamenTrennen.Checked
+        blZeugnisse = obj_assi4.cbxZeugnisse.Checked
+        blArchiv = obj_assi4.cbxArchiv.Checked ''keine Keybindungen zum Archiv in der Zieldatenbank
+        blVertretung = obj_assi4.cbxVertretung1.Checked
+        blAbteilung = obj_assi4.cbxAbteilungen.Checked
+        blPersonal = obj_assi4.cbxLehrer.Checked
 
 
     End Sub

@@ -62,7 +62,7 @@ Public Class ExportRun
             Case "Assi2"
                 Dim assi As Assi2 = page
                 If first Then GoEnabledBeforePaths = assi.AssistentNavigator1.btngo.Enabled
-                assi.TextBox1.Text = Export
+                assi.tbxMasterschool.Text = Export
                 assi.tbxSplan.Text = SPlan
                 assi.tbxsb30.Text = Superbase
                 GoEnabledAfterPaths = assi.AssistentNavigator1.btngo.Enabled

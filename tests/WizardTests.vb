@@ -44,7 +44,7 @@ Public Class WizardTests
     Public Sub WeiterFollowsEachPathAsItIsEdited()
         Using assi As New Assi2
             assi.Show()
-            assi.TextBox1.Text = run.Export
+            assi.tbxMasterschool.Text = run.Export
             assi.Apt_is_Ready()
             Assert.True(assi.AssistentNavigator1.btngo.Enabled)
             assi.tbxSplan.Text = IO.Path.Combine(run.SPlan, "d")
@@ -73,19 +73,19 @@ Public Class WizardTests
                              CType(page, Assi1).AssistentNavigator1.btngo.PerformClick()
                          Case "Assi2"
                              Dim assi As Assi2 = page
-                             assi.TextBox1.Text = run.Export
+                             assi.tbxMasterschool.Text = run.Export
                              assi.Apt_is_Ready()
                              assi.AssistentNavigator1.btngo.PerformClick()
                          Case "Assi4"
                              Dim assi As Assi4 = page
                              If kept.Count = 0 Then
-                                 assi.CheckBox21.Checked = True
-                                 assi.CheckBox31.Checked = True
+                                 assi.cbxZeugnisse.Checked = True
+                                 assi.cbxArchiv.Checked = True
                                  Ui.Click(assi.cbxStammdaten)
                                  kept.Add(assi.AssistentNavigator1.btngo.Enabled)
                                  assi.AssistentNavigator1.btngo.PerformClick()
                              Else
-                                 kept.AddRange({assi.CheckBox21.Checked, assi.CheckBox31.Checked})
+                                 kept.AddRange({assi.cbxZeugnisse.Checked, assi.cbxArchiv.Checked})
                                  assi.AssistentNavigator1.btnCancel.PerformClick()
                              End If
                          Case "Assi3"
