@@ -1,5 +1,5 @@
 Imports System.IO
-Imports WELNEVIO.sbfreader
+Imports JMJ.sbfreader
 Partial Public Class MasterForm
     Inherits System.Windows.Forms.Form
 
@@ -414,7 +414,7 @@ Partial Public Class MasterForm
 
 #Region "Button Click"
     ' Anzeige Protokolle des Reorganigssplauns
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonProtokolle.Click
+    Private Sub ButtonProtokolle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonProtokolle.Click
 
         ' Each log is checked on its own, so one click can open both files or show up to two
         ' messages.
