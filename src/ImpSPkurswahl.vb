@@ -36,7 +36,7 @@ Public Class ImpSPkurswahl
 
         iID = 0
 
-        Dim dummy1 As String
+        Dim strSchuelerID As String
         Dim dummy2 As String
 
         For i As Integer = 0 To dtAbiDaten.Rows.Count - 1
@@ -62,9 +62,9 @@ Public Class ImpSPkurswahl
             ' schriftl und Mdl Fächer aus ABidaten holen
             '
 
-            dummy1 = CStr(dtAbiDaten.Rows(i)("SchuelerID"))
+            strSchuelerID = CStr(dtAbiDaten.Rows(i)("SchuelerID"))
 
-            iEstatID = GetEstatIDFromSchuelerID(dummy1)
+            iEstatID = GetEstatIDFromSchuelerID(strSchuelerID)
 
             strSP_JGST = "13"
 
@@ -150,7 +150,7 @@ Public Class ImpSPkurswahl
                 dtObkopf.Columns.Add("PF")
             End Try
 
-            NOSBGVOPrfFaD(KKF1, KKF2, KKF3, DeskPF, DeskNF, SchrFach1, SchrFach2, SchrFach3, SchrFach4, SchrF4Kombi, MdlFach, MdlUKFFach, Dop1, Dop2, dummy1, strSP_JGST, dtAbiDaten, dtObkopf)
+            NOSBGVOPrfFaD(KKF1, KKF2, KKF3, DeskPF, DeskNF, SchrFach1, SchrFach2, SchrFach3, SchrFach4, SchrF4Kombi, MdlFach, MdlUKFFach, Dop1, Dop2, strSchuelerID, strSP_JGST, dtAbiDaten, dtObkopf)
 
 
             ' schriftl und Mdl Fächer aus ABidaten holen
@@ -160,7 +160,7 @@ Public Class ImpSPkurswahl
             '
             ' Suche alle Einträge für Schüler in dtFachwahl        (alle Fächer des Schülers würde ich nehmen)
             '
-            strFilter = "SchuelerID = '" + dummy1 + "'"
+            strFilter = "SchuelerID = '" + strSchuelerID + "'"
             rowsSPKurse = dtFachwahl.Select(strFilter)
 
             '
@@ -210,13 +210,13 @@ Public Class ImpSPkurswahl
 
                     ' Only the total course number is filled. The four half-year numbers are
                     ' always 0.
-                    raKURSWAHL("KW_KURSNUMMER_GESAMT") = GetKursNummer(dummy1, strSP_JGST, strSPFachKZ, dtKURSE, dtKURSBELG)
+                    raKURSWAHL("KW_KURSNUMMER_GESAMT") = GetKursNummer(strSchuelerID, strSP_JGST, strSPFachKZ, dtKURSE, dtKURSBELG)
                     raKURSWAHL("KW_KURSNUMMER_1_1") = 0
                     raKURSWAHL("KW_KURSNUMMER_1_2") = 0
                     raKURSWAHL("KW_KURSNUMMER_2_1") = 0
                     raKURSWAHL("KW_KURSNUMMER_2_2") = 0
 
-                    raKURSWAHL("KW_KST_KLASSE_STUNDENTAFEL_ID") = GetKW_KST_KLASSE_STUNDENTAFEL_ID(strSPFachKZ, dummy1)
+                    raKURSWAHL("KW_KST_KLASSE_STUNDENTAFEL_ID") = GetKW_KST_KLASSE_STUNDENTAFEL_ID(strSPFachKZ, strSchuelerID)
 
                     dtSVN_SCHUELER_KURSWAHL.Rows.Add(raKURSWAHL)
 

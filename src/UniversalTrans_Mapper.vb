@@ -64,7 +64,6 @@ Public Class UniversalTrans_Mapper
 
     Private Sub ButtonFertig_Click(sender As System.Object, e As System.EventArgs) Handles ButtonFertig.Click
 
-        Dim str() As String
         For Each dr As DataGridViewRow In DataGridView1.Rows
 
             Try
@@ -75,11 +74,9 @@ Public Class UniversalTrans_Mapper
                     val(0) = dr.Cells(1).Value
                     val(1) = dr.Cells(2).Value
 
-
-                    str = val
                     ' The key is the source name. A duplicate makes Add throw, so the first
                     ' mapping is kept and the loop continues.
-                    _dic_MapResult.Add(dr.Cells(0).Value, str)
+                    _dic_MapResult.Add(dr.Cells(0).Value, val)
                 End If
             Catch ex As Exception
 
