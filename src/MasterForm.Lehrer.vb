@@ -93,16 +93,12 @@ Partial Public Class MasterForm
                         Exit Sub
                     End If
                     Dim KZ As String
-                    Dim GSCH As String
-                    Dim Titel As String
                     Dim Name As String
                     Dim Vorname As String
                     Dim Strasse As String
                     Dim HausNummer As String
-                    Dim lVORT As String
                     Dim lBuLand As String
                     Dim lRegion As String
-                    Dim lNation As String
                     Dim LNr As String
                     Dim Telefon As String
                     Dim Mobil As String
@@ -119,7 +115,6 @@ Partial Public Class MasterForm
                     Dim Familienstand As String
                     Dim Kinder As String
                     Dim Ansparphase As String
-                    Dim Ansparradikation As String
                     Dim AnsparDatumV As String
                     Dim AnsparDatumB As String
                     Dim Geburtstag As String
@@ -133,8 +128,6 @@ Partial Public Class MasterForm
                     Dim LehrStat As String
                     Dim DienstArtKZ As String
                     Dim StatKZiff As String
-                    Dim Vorausg As String
-                    Dim TatsaechlichG As String
                     Dim MutterA As String
                     Dim MutterB As String
                     Dim Ausfall_v As String
@@ -151,16 +144,11 @@ Partial Public Class MasterForm
 
                     Dim sattstnr As String
                     Dim APersNr As String
-                    Dim lNatip As String
-                    Dim NatioNum As String
-                    Dim Geb_Datum As String
+                    Dim lGeschlecht As String
                     Dim lPLZ As String
-                    Dim PLZ As String
-                    Dim NatioNatio As String
+                    Dim lStaatsAngehID As String
                     Dim NatKZRD As String
-                    Dim NatKZLand As String
 
-                    Dim DienstStat As String
                     Dim kein_lbv_lehrerJN As String
                     Dim statistiktext As String
                     Dim Ermes_stunden1 As String
@@ -210,7 +198,6 @@ Partial Public Class MasterForm
                     Dim PoolRD4 As String
                     Dim PoolRD5 As String
 
-                    Dim vorlaufig_entgeld As String
 
                     ' Every field from here on follows one pattern: it has its own Try, and both
                     ' the normal path and the Catch write exactly one tilde-terminated field. This
@@ -233,17 +220,17 @@ Partial Public Class MasterForm
 
                     Try
                         If IsDBNull(dtrR("Geschlecht")) Then
-                            lNatip = "0"
+                            lGeschlecht = "0"
                         Else
-                            lNatip = ca(dtrR("Geschlecht"))
+                            lGeschlecht = ca(dtrR("Geschlecht"))
                             ' Geschlecht is turned into a 0/1 flag. "1" becomes "0", and every
                             ' other value, including an empty one, becomes "1". A null or
                             ' unreadable value gives "0".
-                            If lNatip = "1" Then lNatip = "0" Else lNatip = "1"
+                            If lGeschlecht = "1" Then lGeschlecht = "0" Else lGeschlecht = "1"
                         End If
-                        swLE.Write(lNatip + "~")
+                        swLE.Write(lGeschlecht + "~")
                     Catch ex As Exception
-                        lNatip = "0"
+                        lGeschlecht = "0"
                         swLE.Write("0~")
                     End Try
 
@@ -353,25 +340,25 @@ Partial Public Class MasterForm
                     ' instead, so the two fallbacks differ.
                     Try
                         If IsDBNull(dtrR("NationKZ")) Then
-                            NatioNatio = "118"
+                            lStaatsAngehID = "118"
                         Else
                             NatKZRD = ca(dtrR("NationKZ"))
 
                             If NatKZRD = "000" Or NatKZRD.ToLower = "d" Or NatKZRD.ToLower = "dt" Then
-                                NatioNatio = "118"
+                                lStaatsAngehID = "118"
                             Else
 
                                 Dim strKom3 As String = "SELECT SG_SCHLUESSEL, SG_STAATSANGEH_ID FROM  SD_STAATSANGEH WHERE (SG_SCHLUESSEL = '" & NatKZRD & "')"
                                 Try
-                                    NatioNatio = GetStaatsAngehID2(NatKZRD)
+                                    lStaatsAngehID = GetStaatsAngehID2(NatKZRD)
                                 Catch e1 As Exception
-                                    NatioNatio = "118"
+                                    lStaatsAngehID = "118"
                                 End Try
                             End If
                         End If
-                        swLE.Write(NatioNatio + "~")
+                        swLE.Write(lStaatsAngehID + "~")
                     Catch ex As Exception
-                        NatioNatio = "1"
+                        lStaatsAngehID = "1"
                         swLE.Write("1~")
                     End Try
                     Try

@@ -206,11 +206,11 @@ Partial Public Class MasterForm
             Dim BerufID As String = ""
             If szBerufsNr <> "" Then
                 Dim RowIndex As DataRow
-                Dim tblace_str As DataTable
+                Dim tblAusbildungsberuf As DataTable
                 ' There is no Try in this function. A missing table or a non-numeric ID raises
                 ' to the caller; DBNull compares as "".
-                tblace_str = m_DS_Referenzlisten.Tables("SVN_SD_AUSBILDUNGSBERUF")
-                For Each RowIndex In tblace_str.Rows
+                tblAusbildungsberuf = m_DS_Referenzlisten.Tables("SVN_SD_AUSBILDUNGSBERUF")
+                For Each RowIndex In tblAusbildungsberuf.Rows
                     If szBerufsNr = RowIndex.Item("ABF_SCHLUESSEL").ToString() Or _
                          szBerufsNr = RowIndex.Item("ABF_KURZ_BEZEICHNUNG").ToString() Or _
                          szBerufsNr = RowIndex.Item("ABF_KUERZEL").ToString() Or _

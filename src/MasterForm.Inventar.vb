@@ -4,11 +4,10 @@ Partial Public Class MasterForm
     Inherits System.Windows.Forms.Form
 
     Private Sub btnIMPInventar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIMPInventar.Click
-        Dim xy As StreamWriter = Nothing
+        Dim swInventar As StreamWriter = Nothing
         Try
             Dim i As Integer
             Dim asvdbPath As String
-            Dim EinrichtungID As String
             Dim InventarID As String
             Dim AbtNr As String
             Dim BeschaffDatum As String
@@ -31,10 +30,10 @@ Partial Public Class MasterForm
                 Cursor = Cursors.WaitCursor
                 ' CreateText overwrites an existing Inventar.txt. GetRoot must end with a path
                 ' separator because the file name is appended directly.
-                xy = File.CreateText(GetRoot() & "Inventar.txt")
+                swInventar = File.CreateText(GetRoot() & "Inventar.txt")
                 ' The header is written before any row, so it is present even when the table turns
                 ' out to be empty.
-                WriteDefInventar(xy)
+                WriteDefInventar(swInventar)
                 ds = New DataSet
                 ds.Tables.Add(popIT("INVENTAR.SBF").Copy)
 
@@ -69,7 +68,7 @@ Partial Public Class MasterForm
                                 ToolStripProgressBar1.Value = 0
                                 lbxInfo.Items.Add("*****Der Export des Inventars wurde abgebrochen*****")
                                 lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
-                                xy.Close()
+                                swInventar.Close()
                                 Exit Sub
                             End If
                             ToolStripProgressBar1.PerformStep()
@@ -87,11 +86,11 @@ Partial Public Class MasterForm
                                     ' Every record has nine fields, each followed by "~",
                                     ' including the last. A full line looks like
                                     ' "12~3~01.09.2015~R1~7~Tisch~2~80~J~".
-                                    xy.Write(InventarID & "~")
+                                    swInventar.Write(InventarID & "~")
                                     lbxInfo.SetSelected(lbxInfo.Items.Count - 1, True)
                                 Catch ex As Exception
                                     InventarID = ""
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("AbtNr")) Then
@@ -99,10 +98,10 @@ Partial Public Class MasterForm
                                     Else
                                         AbtNr = ca(dr.Item("AbtNr"))
                                     End If
-                                    xy.Write(AbtNr & "~")
+                                    swInventar.Write(AbtNr & "~")
                                 Catch ex As Exception
                                     AbtNr = ""
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("BeschaffDatum")) Then
@@ -113,9 +112,9 @@ Partial Public Class MasterForm
                                         ' using the current culture.
                                         BeschaffDatum = Format(CDate(dr.Item("BeschaffDatum")), "dd.MM.yyyy")
                                     End If
-                                    xy.Write(BeschaffDatum & "~")
+                                    swInventar.Write(BeschaffDatum & "~")
                                 Catch ex As Exception
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("RaumNr")) Then
@@ -123,10 +122,10 @@ Partial Public Class MasterForm
                                     Else
                                         RaumNr = ca(dr.Item("RaumNr"))
                                     End If
-                                    xy.Write(RaumNr & "~")
+                                    swInventar.Write(RaumNr & "~")
                                 Catch ex As Exception
                                     RaumNr = ""
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("InventarNr")) Then
@@ -134,10 +133,10 @@ Partial Public Class MasterForm
                                     Else
                                         InventarNr = ca(dr.Item("InventarNr"))
                                     End If
-                                    xy.Write(InventarNr & "~")
+                                    swInventar.Write(InventarNr & "~")
                                 Catch ex As Exception
                                     InventarNr = ""
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("Gegenstand")) Then
@@ -145,10 +144,10 @@ Partial Public Class MasterForm
                                     Else
                                         Gegenstand = ca(dr.Item("Gegenstand"))
                                     End If
-                                    xy.Write(Gegenstand & "~")
+                                    swInventar.Write(Gegenstand & "~")
                                 Catch ex As Exception
                                     Gegenstand = ""
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 ' Logged after the Gegenstand field is written. If that field
                                 ' failed, the entry shows an empty name.
@@ -164,9 +163,9 @@ Partial Public Class MasterForm
                                         ' settings.
                                         Anzahl = dr.Item("Anzahl")
                                     End If
-                                    xy.Write(Anzahl & "~")
+                                    swInventar.Write(Anzahl & "~")
                                 Catch ex As Exception
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("Kaufpreis")) Then
@@ -174,9 +173,9 @@ Partial Public Class MasterForm
                                     Else
                                         Kaufpreis = dr.Item("Kaufpreis")
                                     End If
-                                    xy.Write(Kaufpreis & "~")
+                                    swInventar.Write(Kaufpreis & "~")
                                 Catch ex As Exception
-                                    xy.Write("~")
+                                    swInventar.Write("~")
                                 End Try
                                 Try
                                     If IsDBNull(dr.Item("VDEPruefgJN")) Then
@@ -187,9 +186,9 @@ Partial Public Class MasterForm
                                     ' WriteLine ends the record. The handler below also uses
                                     ' WriteLine, so a failure in this last field still terminates
                                     ' the line.
-                                    xy.WriteLine(VDEPruefgJN & "~")
+                                    swInventar.WriteLine(VDEPruefgJN & "~")
                                 Catch ex As Exception
-                                    xy.WriteLine("~")
+                                    swInventar.WriteLine("~")
                                 End Try
                             Catch ex As Exception
                             End Try
@@ -206,7 +205,7 @@ Partial Public Class MasterForm
                 Else
                     System.Windows.Forms.MessageBox.Show("Es sind keine Inventardaten zum importieren vorhanden. (keine Tabelle gefunden)")
                 End If
-                xy.Close()
+                swInventar.Close()
             Else
                 ' The missing-files message appears only once, because the shown code sets
                 ' m_ErrMessage and never resets it.
@@ -220,7 +219,7 @@ Partial Public Class MasterForm
         Catch ex As Exception
             ' Only errors outside the per-field handlers reach this point, and they are reported
             ' with a generic message.
-            If Not xy Is Nothing Then xy.Close()
+            If Not swInventar Is Nothing Then swInventar.Close()
             System.Windows.Forms.MessageBox.Show("Es gab einen unbekannten Fehler.")
         Finally
             activateForm(True)
