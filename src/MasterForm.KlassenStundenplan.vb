@@ -65,9 +65,9 @@ Partial Public Class MasterForm
                 Me.ToolStripProgressBar1.Step = 1
                 Dim myDr As DataRow
                 Dim schuldr As DataRow
-                Dim StringWochenTypen, tmpMyWochenTyp, strTag, strStunde, strLehrzeit, strSchulwoche, strWertung, strKlasse, strFach, strRaum, strBlock, strUDX As String
+                Dim StringWochenTypen, tmpMyWochenTyp, strTag, strStunde, strWertung, strKlasse, strFach, strRaum, strBlock, strUDX As String
                 Dim dblWertung As Double
-                Dim datSchuljahr, strZeitVon, strZeitBis As Date
+                Dim strZeitVon, strZeitBis As Date
                 Dim strLehrerInhib As String
                 Dim _strLehrerId As String = ""
                 Dim blqu As Boolean
@@ -217,7 +217,7 @@ Partial Public Class MasterForm
                                         Exit For
                                     End If
                                 Next
-                                Dim myTD, myUE As DataRow
+                                Dim myUE As DataRow
                                 If intZaehler = 0 Then
 
                                     Fehlerzaehler += 1

@@ -62,12 +62,12 @@ Partial Public Class MasterForm
                         If System.IO.Directory.Exists(GetRoot() & "XML\STP\" & klasse) Then
                             ' Each file in a class folder is one day. Its date comes from the
                             ' first TagDerKlasse row.
-                            Dim FJEAr = System.IO.Directory.GetFiles(GetRoot() & "XML\STP\" & klasse)
-                            For Each Jeins As String In FJEAr
+                            Dim klassenDateien = System.IO.Directory.GetFiles(GetRoot() & "XML\STP\" & klasse)
+                            For Each klassenDatei As String In klassenDateien
                                 Dim txmlds As New DataSet
                                 Try
-                                    If System.IO.File.Exists(Jeins) Then
-                                        txmlds.ReadXml(Jeins)
+                                    If System.IO.File.Exists(klassenDatei) Then
+                                        txmlds.ReadXml(klassenDatei)
                                         Application.DoEvents()
                                         Dim datum As String = txmlds.Tables("TagDerKlasse").Rows(0)("Datum")
                                         'nachschauen ob lehrer enthalten ist
