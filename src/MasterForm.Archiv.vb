@@ -129,16 +129,16 @@ Partial Public Class MasterForm
                                     ' Item with an unknown column name throws an
                                     ' ArgumentException, which the Catch below turns into an empty
                                     ' field. DBNull is tested first so that a database null
-                                    ' becomes an empty field without ca being called.
+                                    ' becomes an empty field without RemoveLineBreaks being called.
                                     If IsDBNull(drArchiv.Item("SchuelerId")) Then
                                         SchuelerId = ""
                                     Else
-                                        ' Values are written exactly as ca returns them, and
+                                        ' Values are written exactly as RemoveLineBreaks returns them, and
                                         ' nothing escapes "~" or line breaks. Such characters
                                         ' inside a value shift the columns of that line or split
                                         ' it into two. This precondition holds for every field
                                         ' below.
-                                        SchuelerId = ca(drArchiv.Item("SchuelerId"))
+                                        SchuelerId = RemoveLineBreaks(drArchiv.Item("SchuelerId"))
                                     End If
 
                                     Output.Write(SchuelerId & "~")
@@ -160,7 +160,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drArchiv.Item("SchuelerName")) Then
                                         SchuelerName = ""
                                     Else
-                                        SchuelerName = ca(drArchiv.Item("SchuelerName"))
+                                        SchuelerName = RemoveLineBreaks(drArchiv.Item("SchuelerName"))
                                     End If
 
                                     Output.Write(SchuelerName & "~")
@@ -180,7 +180,7 @@ Partial Public Class MasterForm
                                         Vorname = ""
                                     Else
                                         ' Unlike the neighbouring fields, this value is not passed
-                                        ' through ca. Under Option Strict Off the Object is
+                                        ' through RemoveLineBreaks. Under Option Strict Off the Object is
                                         ' converted to String implicitly, and a value that cannot
                                         ' be converted throws into the Catch below, leaving the
                                         ' field empty.
@@ -196,7 +196,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drArchiv.Item("Geburtsname")) Then
                                         Geburtsname = ""
                                     Else
-                                        Geburtsname = ca(drArchiv.Item("Geburtsname"))
+                                        Geburtsname = RemoveLineBreaks(drArchiv.Item("Geburtsname"))
                                     End If
                                     Output.Write(Geburtsname & "~")
                                 Catch ex As Exception
@@ -227,7 +227,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drArchiv.Item("Geburtsort")) Then
                                         Geburtsort = ""
                                     Else
-                                        Geburtsort = ca(drArchiv.Item("Geburtsort"))
+                                        Geburtsort = RemoveLineBreaks(drArchiv.Item("Geburtsort"))
                                     End If
                                     Output.Write(Geburtsort & "~")
                                 Catch ex As Exception
@@ -240,7 +240,7 @@ Partial Public Class MasterForm
                                     ' for a non-null value. This gives the same output as the
                                     ' If/Else form above.
                                     If Not IsDBNull(drArchiv.Item("Geburtsland")) Then
-                                        Geburtsland = ca(drArchiv.Item("Geburtsland"))
+                                        Geburtsland = RemoveLineBreaks(drArchiv.Item("Geburtsland"))
                                     End If
                                     Output.Write(Geburtsland & "~")
                                 Catch ex As Exception
@@ -250,7 +250,7 @@ Partial Public Class MasterForm
                                 Dim Geschlecht As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Geschlecht")) Then
-                                        Geschlecht = ca(drArchiv.Item("Geschlecht"))
+                                        Geschlecht = RemoveLineBreaks(drArchiv.Item("Geschlecht"))
                                     End If
                                     Output.Write(Geschlecht & "~")
                                 Catch ex As Exception
@@ -260,7 +260,7 @@ Partial Public Class MasterForm
                                 Dim Anrede As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Anrede")) Then
-                                        Anrede = ca(drArchiv.Item("Anrede"))
+                                        Anrede = RemoveLineBreaks(drArchiv.Item("Anrede"))
                                     End If
                                     Output.Write(Anrede & "~")
                                 Catch ex As Exception
@@ -270,7 +270,7 @@ Partial Public Class MasterForm
                                 Dim PLZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PLZ")) Then
-                                        PLZ = ca(drArchiv.Item("PLZ"))
+                                        PLZ = RemoveLineBreaks(drArchiv.Item("PLZ"))
                                     End If
                                     Output.Write(PLZ & "~")
                                 Catch ex As Exception
@@ -280,7 +280,7 @@ Partial Public Class MasterForm
                                 Dim Wohnort As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Wohnort")) Then
-                                        Wohnort = ca(drArchiv.Item("Wohnort"))
+                                        Wohnort = RemoveLineBreaks(drArchiv.Item("Wohnort"))
                                     End If
                                     Output.Write(Wohnort & "~")
                                 Catch ex As Exception
@@ -290,7 +290,7 @@ Partial Public Class MasterForm
                                 Dim LandWohnort As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("LandWohnort")) Then
-                                        LandWohnort = ca(drArchiv.Item("LandWohnort"))
+                                        LandWohnort = RemoveLineBreaks(drArchiv.Item("LandWohnort"))
                                     End If
                                     Output.Write(LandWohnort & "~")
                                 Catch ex As Exception
@@ -300,7 +300,7 @@ Partial Public Class MasterForm
                                 Dim BlandWohnOrt As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BlandWohnOrt")) Then
-                                        BlandWohnOrt = ca(drArchiv.Item("BlandWohnOrt"))
+                                        BlandWohnOrt = RemoveLineBreaks(drArchiv.Item("BlandWohnOrt"))
                                     End If
                                     Output.Write(BlandWohnOrt & "~")
                                 Catch ex As Exception
@@ -310,7 +310,7 @@ Partial Public Class MasterForm
                                 Dim KreisWohnort As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KreisWohnort")) Then
-                                        KreisWohnort = ca(drArchiv.Item("KreisWohnort"))
+                                        KreisWohnort = RemoveLineBreaks(drArchiv.Item("KreisWohnort"))
                                     End If
                                     Output.Write(KreisWohnort & "~")
                                 Catch ex As Exception
@@ -320,7 +320,7 @@ Partial Public Class MasterForm
                                 Dim Bundland As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Bundland")) Then
-                                        Bundland = ca(drArchiv.Item("Bundland"))
+                                        Bundland = RemoveLineBreaks(drArchiv.Item("Bundland"))
                                     End If
                                     Output.Write(Bundland & "~")
                                 Catch ex As Exception
@@ -330,7 +330,7 @@ Partial Public Class MasterForm
                                 Dim Strasse As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Strasse")) Then
-                                        Strasse = ca(drArchiv.Item("Strasse"))
+                                        Strasse = RemoveLineBreaks(drArchiv.Item("Strasse"))
                                     End If
                                     Output.Write(Strasse & "~")
                                 Catch ex As Exception
@@ -340,7 +340,7 @@ Partial Public Class MasterForm
                                 Dim Telefon As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Telefon")) Then
-                                        Telefon = ca(drArchiv.Item("Telefon"))
+                                        Telefon = RemoveLineBreaks(drArchiv.Item("Telefon"))
                                     End If
                                     Output.Write(Telefon & "~")
                                 Catch ex As Exception
@@ -350,7 +350,7 @@ Partial Public Class MasterForm
                                 Dim Telefax As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Telefax")) Then
-                                        Telefax = ca(drArchiv.Item("Telefax"))
+                                        Telefax = RemoveLineBreaks(drArchiv.Item("Telefax"))
                                     End If
                                     Output.Write(Telefax & "~")
                                 Catch ex As Exception
@@ -361,7 +361,7 @@ Partial Public Class MasterForm
                                 Dim SchuelerStatus As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("SchuelerStatus")) Then
-                                        SchuelerStatus = ca(drArchiv.Item("SchuelerStatus"))
+                                        SchuelerStatus = RemoveLineBreaks(drArchiv.Item("SchuelerStatus"))
                                     End If
                                     Output.Write(SchuelerStatus & "~")
                                 Catch ex As Exception
@@ -371,7 +371,7 @@ Partial Public Class MasterForm
                                 Dim Familienstand As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Familienstand")) Then
-                                        Familienstand = ca(drArchiv.Item("Familienstand"))
+                                        Familienstand = RemoveLineBreaks(drArchiv.Item("Familienstand"))
                                     End If
                                     Output.Write(Familienstand & "~")
                                 Catch ex As Exception
@@ -381,7 +381,7 @@ Partial Public Class MasterForm
                                 Dim KonfessKnz As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KonfessKnz")) Then
-                                        KonfessKnz = ca(drArchiv.Item("KonfessKnz"))
+                                        KonfessKnz = RemoveLineBreaks(drArchiv.Item("KonfessKnz"))
                                     End If
                                     Output.Write(KonfessKnz & "~")
                                 Catch ex As Exception
@@ -391,7 +391,7 @@ Partial Public Class MasterForm
                                 Dim Muttersprache As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Muttersprache")) Then
-                                        Muttersprache = ca(drArchiv.Item("Muttersprache"))
+                                        Muttersprache = RemoveLineBreaks(drArchiv.Item("Muttersprache"))
                                     End If
                                     Output.Write(Muttersprache & "~")
                                 Catch ex As Exception
@@ -401,7 +401,7 @@ Partial Public Class MasterForm
                                 Dim TelefaxBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("TelefaxBezPers")) Then
-                                        TelefaxBezPers = ca(drArchiv.Item("TelefaxBezPers"))
+                                        TelefaxBezPers = RemoveLineBreaks(drArchiv.Item("TelefaxBezPers"))
                                     End If
                                     Output.Write(TelefaxBezPers & "~")
                                 Catch ex As Exception
@@ -411,7 +411,7 @@ Partial Public Class MasterForm
                                 Dim NationKZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NationKZ")) Then
-                                        NationKZ = ca(drArchiv.Item("NationKZ"))
+                                        NationKZ = RemoveLineBreaks(drArchiv.Item("NationKZ"))
                                     End If
                                     Output.Write(NationKZ & "~")
                                 Catch ex As Exception
@@ -421,7 +421,7 @@ Partial Public Class MasterForm
                                 Dim Abzeitverkuerzg As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("ABZeitVerkuerzg")) Then
-                                        Abzeitverkuerzg = ca(drArchiv.Item("ABZeitVerkuerzg"))
+                                        Abzeitverkuerzg = RemoveLineBreaks(drArchiv.Item("ABZeitVerkuerzg"))
                                     End If
                                     Output.Write(Abzeitverkuerzg & "~")
                                 Catch ex As Exception
@@ -431,7 +431,7 @@ Partial Public Class MasterForm
                                 Dim AsylbewerberJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AsylbewerberJN")) Then
-                                        AsylbewerberJN = ca(drArchiv.Item("AsylbewerberJN"))
+                                        AsylbewerberJN = RemoveLineBreaks(drArchiv.Item("AsylbewerberJN"))
                                     End If
                                     Output.Write(AsylbewerberJN & "~")
                                 Catch ex As Exception
@@ -441,7 +441,7 @@ Partial Public Class MasterForm
                                 Dim AussiedlerJn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AussiedlerJN")) Then
-                                        AussiedlerJn = ca(drArchiv.Item("AussiedlerJN"))
+                                        AussiedlerJn = RemoveLineBreaks(drArchiv.Item("AussiedlerJN"))
                                     End If
                                     Output.Write(AussiedlerJn & "~")
                                 Catch ex As Exception
@@ -451,7 +451,7 @@ Partial Public Class MasterForm
                                 Dim BafoegJn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BafoegJN")) Then
-                                        BafoegJn = ca(drArchiv.Item("BafoegJN"))
+                                        BafoegJn = RemoveLineBreaks(drArchiv.Item("BafoegJN"))
                                     End If
                                     Output.Write(BafoegJn & "~")
                                 Catch ex As Exception
@@ -461,7 +461,7 @@ Partial Public Class MasterForm
                                 Dim BehinderungJn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BehinderungJN")) Then
-                                        BehinderungJn = ca(drArchiv.Item("BehinderungJN"))
+                                        BehinderungJn = RemoveLineBreaks(drArchiv.Item("BehinderungJN"))
                                     End If
                                     Output.Write(BehinderungJn & "~")
                                 Catch ex As Exception
@@ -471,7 +471,7 @@ Partial Public Class MasterForm
                                 Dim ArtBehinderung As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("ArtBehinderung")) Then
-                                        ArtBehinderung = ca(drArchiv.Item("ArtBehinderung"))
+                                        ArtBehinderung = RemoveLineBreaks(drArchiv.Item("ArtBehinderung"))
                                     End If
                                     Output.Write(ArtBehinderung & "~")
                                 Catch ex As Exception
@@ -481,7 +481,7 @@ Partial Public Class MasterForm
                                 Dim GastschuelerJn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GastschuelerJN")) Then
-                                        GastschuelerJn = ca(drArchiv.Item("GastschuelerJN"))
+                                        GastschuelerJn = RemoveLineBreaks(drArchiv.Item("GastschuelerJN"))
                                     End If
                                     Output.Write(GastschuelerJn & "~")
                                 Catch ex As Exception
@@ -491,7 +491,7 @@ Partial Public Class MasterForm
                                 Dim UmschuelerJn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("UmschuelerJN")) Then
-                                        UmschuelerJn = ca(drArchiv.Item("UmschuelerJN"))
+                                        UmschuelerJn = RemoveLineBreaks(drArchiv.Item("UmschuelerJN"))
                                     End If
                                     Output.Write(UmschuelerJn & "~")
                                 Catch ex As Exception
@@ -501,7 +501,7 @@ Partial Public Class MasterForm
                                 Dim PflichtFreiwill As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PflichtFreiwill")) Then
-                                        PflichtFreiwill = ca(drArchiv.Item("PflichtFreiwill"))
+                                        PflichtFreiwill = RemoveLineBreaks(drArchiv.Item("PflichtFreiwill"))
                                     End If
                                     Output.Write(PflichtFreiwill & "~")
                                 Catch ex As Exception
@@ -511,7 +511,7 @@ Partial Public Class MasterForm
                                 Dim GeschlBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GeschlBezPers")) Then
-                                        GeschlBezPers = ca(drArchiv.Item("GeschlBezPers"))
+                                        GeschlBezPers = RemoveLineBreaks(drArchiv.Item("GeschlBezPers"))
                                     End If
                                     Output.Write(GeschlBezPers & "~")
                                 Catch ex As Exception
@@ -521,7 +521,7 @@ Partial Public Class MasterForm
                                 Dim TitelBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("TitelBezPers")) Then
-                                        TitelBezPers = ca(drArchiv.Item("TitelBezPers"))
+                                        TitelBezPers = RemoveLineBreaks(drArchiv.Item("TitelBezPers"))
                                     End If
                                     Output.Write(TitelBezPers & "~")
                                 Catch ex As Exception
@@ -532,7 +532,7 @@ Partial Public Class MasterForm
                                 Dim StatusBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("StatusBezPers")) Then
-                                        StatusBezPers = ca(drArchiv.Item("StatusBezPers"))
+                                        StatusBezPers = RemoveLineBreaks(drArchiv.Item("StatusBezPers"))
                                     End If
                                     Output.Write(StatusBezPers & "~")
                                 Catch ex As Exception
@@ -543,7 +543,7 @@ Partial Public Class MasterForm
                                 Dim NameBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NameBezPers")) Then
-                                        NameBezPers = ca(drArchiv.Item("NameBezPers"))
+                                        NameBezPers = RemoveLineBreaks(drArchiv.Item("NameBezPers"))
                                     End If
                                     Output.Write(NameBezPers & "~")
 
@@ -554,7 +554,7 @@ Partial Public Class MasterForm
                                 Dim VNameBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VNameBezPers")) Then
-                                        VNameBezPers = ca(drArchiv.Item("VNameBezPers"))
+                                        VNameBezPers = RemoveLineBreaks(drArchiv.Item("VNameBezPers"))
                                     End If
                                     Output.Write(VNameBezPers & "~")
                                 Catch ex As Exception
@@ -564,7 +564,7 @@ Partial Public Class MasterForm
                                 Dim MobilTelBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("MobilTelBezPers")) Then
-                                        MobilTelBezPers = ca(drArchiv.Item("MobilTelBezPers"))
+                                        MobilTelBezPers = RemoveLineBreaks(drArchiv.Item("MobilTelBezPers"))
                                     End If
                                     Output.Write(MobilTelBezPers & "~")
                                 Catch ex As Exception
@@ -574,7 +574,7 @@ Partial Public Class MasterForm
                                 Dim StrasseBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("StrasseBezPers")) Then
-                                        StrasseBezPers = ca(drArchiv.Item("StrasseBezPers"))
+                                        StrasseBezPers = RemoveLineBreaks(drArchiv.Item("StrasseBezPers"))
                                     End If
                                     Output.Write(StrasseBezPers & "~")
                                 Catch ex As Exception
@@ -584,7 +584,7 @@ Partial Public Class MasterForm
                                 Dim PlzBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PlzBezPers")) Then
-                                        PlzBezPers = ca(drArchiv.Item("PlzBezPers"))
+                                        PlzBezPers = RemoveLineBreaks(drArchiv.Item("PlzBezPers"))
                                     End If
                                     Output.Write(PlzBezPers & "~")
                                 Catch ex As Exception
@@ -594,7 +594,7 @@ Partial Public Class MasterForm
                                 Dim OrtBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("OrtBezPers")) Then
-                                        OrtBezPers = ca(drArchiv.Item("OrtBezPers"))
+                                        OrtBezPers = RemoveLineBreaks(drArchiv.Item("OrtBezPers"))
                                     End If
                                     Output.Write(OrtBezPers & "~")
                                 Catch ex As Exception
@@ -604,7 +604,7 @@ Partial Public Class MasterForm
                                 Dim BemerkBezPers As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BemerkBezPers")) Then
-                                        BemerkBezPers = ca(drArchiv.Item("BemerkBezPers"))
+                                        BemerkBezPers = RemoveLineBreaks(drArchiv.Item("BemerkBezPers"))
                                     End If
                                     Output.Write(BemerkBezPers & "~")
                                 Catch ex As Exception
@@ -615,7 +615,7 @@ Partial Public Class MasterForm
                                 Dim KlassenKZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KlassenKZ")) Then
-                                        KlassenKZ = ca(drArchiv.Item("KlassenKZ"))
+                                        KlassenKZ = RemoveLineBreaks(drArchiv.Item("KlassenKZ"))
                                     End If
                                     Output.Write(KlassenKZ & "~")
                                 Catch ex As Exception
@@ -626,7 +626,7 @@ Partial Public Class MasterForm
                                 Dim KLLehrerKZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KLLehrerKZ")) Then
-                                        KLLehrerKZ = ca(drArchiv.Item("KLLehrerKZ"))
+                                        KLLehrerKZ = RemoveLineBreaks(drArchiv.Item("KLLehrerKZ"))
                                     End If
                                     Output.Write(KLLehrerKZ & "~")
                                 Catch ex As Exception
@@ -637,7 +637,7 @@ Partial Public Class MasterForm
                                 Dim EintrittKlasse As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("EintrittKlasse")) Then
-                                        EintrittKlasse = ca(drArchiv.Item("EintrittKlasse"))
+                                        EintrittKlasse = RemoveLineBreaks(drArchiv.Item("EintrittKlasse"))
                                     End If
                                     Output.Write(EintrittKlasse & "~")
                                 Catch ex As Exception
@@ -648,7 +648,7 @@ Partial Public Class MasterForm
                                 Dim KlassenGruppe As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KlassenGruppe")) Then
-                                        KlassenGruppe = ca(drArchiv.Item("KlassenGruppe"))
+                                        KlassenGruppe = RemoveLineBreaks(drArchiv.Item("KlassenGruppe"))
                                     End If
                                     Output.Write(KlassenGruppe & "~")
                                 Catch ex As Exception
@@ -659,7 +659,7 @@ Partial Public Class MasterForm
                                 Dim SchulArtKZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("SchulArtKZ")) Then
-                                        SchulArtKZ = ca(drArchiv.Item("SchulArtKZ"))
+                                        SchulArtKZ = RemoveLineBreaks(drArchiv.Item("SchulArtKZ"))
                                     End If
                                     Output.Write(SchulArtKZ & "~")
                                 Catch ex As Exception
@@ -670,7 +670,7 @@ Partial Public Class MasterForm
                                 Dim VzTzBlock As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VzTzBlock")) Then
-                                        VzTzBlock = ca(drArchiv.Item("VzTzBlock"))
+                                        VzTzBlock = RemoveLineBreaks(drArchiv.Item("VzTzBlock"))
                                     End If
                                     Output.Write(VzTzBlock & "~")
                                 Catch ex As Exception
@@ -680,7 +680,7 @@ Partial Public Class MasterForm
                                 Dim Jahrgang As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Jahrgang")) Then
-                                        Jahrgang = ca(drArchiv.Item("Jahrgang"))
+                                        Jahrgang = RemoveLineBreaks(drArchiv.Item("Jahrgang"))
                                     End If
                                     Output.Write(Jahrgang & "~")
                                 Catch ex As Exception
@@ -690,7 +690,7 @@ Partial Public Class MasterForm
                                 Dim Sprache1 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Sprache1")) Then
-                                        Sprache1 = ca(drArchiv.Item("Sprache1"))
+                                        Sprache1 = RemoveLineBreaks(drArchiv.Item("Sprache1"))
                                     End If
                                     Output.Write(Sprache1 & "~")
                                 Catch ex As Exception
@@ -700,7 +700,7 @@ Partial Public Class MasterForm
                                 Dim Sprache2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Sprache2")) Then
-                                        Sprache2 = ca(drArchiv.Item("Sprache2"))
+                                        Sprache2 = RemoveLineBreaks(drArchiv.Item("Sprache2"))
                                     End If
                                     Output.Write(Sprache2 & "~")
                                 Catch ex As Exception
@@ -710,7 +710,7 @@ Partial Public Class MasterForm
                                 Dim AnzahlVersStd As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AnzahlVersStd")) Then
-                                        AnzahlVersStd = ca(drArchiv.Item("AnzahlVersStd"))
+                                        AnzahlVersStd = RemoveLineBreaks(drArchiv.Item("AnzahlVersStd"))
                                     End If
                                     Output.Write(AnzahlVersStd & "~")
                                 Catch ex As Exception
@@ -721,7 +721,7 @@ Partial Public Class MasterForm
                                 Dim VersStdkrank As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VersStdkrank")) Then
-                                        VersStdkrank = ca(drArchiv.Item("VersStdkrank"))
+                                        VersStdkrank = RemoveLineBreaks(drArchiv.Item("VersStdkrank"))
                                     End If
                                     Output.Write(VersStdkrank & "~")
                                 Catch ex As Exception
@@ -731,7 +731,7 @@ Partial Public Class MasterForm
                                 Dim VersStduentsch As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VersStduentsch")) Then
-                                        VersStduentsch = ca(drArchiv.Item("VersStduentsch"))
+                                        VersStduentsch = RemoveLineBreaks(drArchiv.Item("VersStduentsch"))
                                     End If
                                     Output.Write(VersStduentsch & "~")
                                 Catch ex As Exception
@@ -741,7 +741,7 @@ Partial Public Class MasterForm
                                 Dim VersStdSonst As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VersStdSonst")) Then
-                                        VersStdSonst = ca(drArchiv.Item("VersStdSonst"))
+                                        VersStdSonst = RemoveLineBreaks(drArchiv.Item("VersStdSonst"))
                                     End If
                                     Output.Write(VersStdSonst & "~")
                                 Catch ex As Exception
@@ -751,7 +751,7 @@ Partial Public Class MasterForm
                                 Dim Schwerpunkt As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Schwerpunkt")) Then
-                                        Schwerpunkt = ca(drArchiv.Item("Schwerpunkt"))
+                                        Schwerpunkt = RemoveLineBreaks(drArchiv.Item("Schwerpunkt"))
                                     End If
                                     Output.Write(Schwerpunkt & "~")
                                 Catch ex As Exception
@@ -787,7 +787,7 @@ Partial Public Class MasterForm
                                 Dim Vorbildung As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Vorbildung")) Then
-                                        Vorbildung = ca(drArchiv.Item("Vorbildung"))
+                                        Vorbildung = RemoveLineBreaks(drArchiv.Item("Vorbildung"))
                                     End If
                                     Output.Write(Vorbildung & "~")
                                 Catch ex As Exception
@@ -797,7 +797,7 @@ Partial Public Class MasterForm
                                 Dim USchulId As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("USCHULID")) Then
-                                        USchulId = ca(drArchiv.Item("USCHULID"))
+                                        USchulId = RemoveLineBreaks(drArchiv.Item("USCHULID"))
                                     End If
                                     Output.Write(USchulId & "~")
                                 Catch ex As Exception
@@ -807,7 +807,7 @@ Partial Public Class MasterForm
                                 Dim AngBildAbschlus As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AngBildAbschlus")) Then
-                                        AngBildAbschlus = ca(drArchiv.Item("AngBildAbschlus"))
+                                        AngBildAbschlus = RemoveLineBreaks(drArchiv.Item("AngBildAbschlus"))
                                     End If
                                     Output.Write(AngBildAbschlus & "~")
                                 Catch ex As Exception
@@ -818,7 +818,7 @@ Partial Public Class MasterForm
                                 Dim EntlassAusSchul As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("EntlassAusSchul")) Then
-                                        EntlassAusSchul = ca(drArchiv.Item("EntlassAusSchul"))
+                                        EntlassAusSchul = RemoveLineBreaks(drArchiv.Item("EntlassAusSchul"))
                                     End If
                                     Output.Write(EntlassAusSchul & "~")
                                 Catch ex As Exception
@@ -842,7 +842,7 @@ Partial Public Class MasterForm
                                 Dim PruefungsNote As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PruefungsNote")) Then
-                                        PruefungsNote = ca(drArchiv.Item("PruefungsNote"))
+                                        PruefungsNote = RemoveLineBreaks(drArchiv.Item("PruefungsNote"))
                                     End If
                                     Output.Write(PruefungsNote & "~")
                                 Catch ex As Exception
@@ -853,7 +853,7 @@ Partial Public Class MasterForm
                                 Dim PruefungsPunkte As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PruefungsPunkte")) Then
-                                        PruefungsPunkte = ca(drArchiv.Item("PruefungsPunkte"))
+                                        PruefungsPunkte = RemoveLineBreaks(drArchiv.Item("PruefungsPunkte"))
                                     End If
                                     Output.Write(PruefungsPunkte & "~")
                                 Catch ex As Exception
@@ -864,7 +864,7 @@ Partial Public Class MasterForm
                                 Dim PruefBestandJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PruefBestandJN")) Then
-                                        PruefBestandJN = ca(drArchiv.Item("PruefBestandJN"))
+                                        PruefBestandJN = RemoveLineBreaks(drArchiv.Item("PruefBestandJN"))
                                     End If
                                     Output.Write(PruefBestandJN & "~")
                                 Catch ex As Exception
@@ -914,7 +914,7 @@ Partial Public Class MasterForm
                                 Dim VorVertragJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VorVertragJN")) Then
-                                        VorVertragJN = ca(drArchiv.Item("VorVertragJN"))
+                                        VorVertragJN = RemoveLineBreaks(drArchiv.Item("VorVertragJN"))
                                     End If
                                     Output.Write(VorVertragJN & "~")
                                 Catch ex As Exception
@@ -925,7 +925,7 @@ Partial Public Class MasterForm
                                 Dim FirmaId As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("FirmaId")) Then
-                                        FirmaId = ca(drArchiv.Item("FirmaId"))
+                                        FirmaId = RemoveLineBreaks(drArchiv.Item("FirmaId"))
                                     End If
                                     Output.Write(FirmaId & "~")
                                 Catch ex As Exception
@@ -936,7 +936,7 @@ Partial Public Class MasterForm
                                 Dim BerufsNr As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BerufsNr")) Then
-                                        BerufsNr = ca(drArchiv.Item("BerufsNr"))
+                                        BerufsNr = RemoveLineBreaks(drArchiv.Item("BerufsNr"))
                                     End If
                                     Output.Write(BerufsNr & "~")
                                 Catch ex As Exception
@@ -946,7 +946,7 @@ Partial Public Class MasterForm
                                 Dim BerufsBezeichng As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BerufsBezeichng")) Then
-                                        BerufsBezeichng = ca(drArchiv.Item("BerufsBezeichng"))
+                                        BerufsBezeichng = RemoveLineBreaks(drArchiv.Item("BerufsBezeichng"))
                                     End If
                                     Output.Write(BerufsBezeichng & "~")
                                 Catch ex As Exception
@@ -957,7 +957,7 @@ Partial Public Class MasterForm
                                 Dim IHK_KAMMER As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("IHK_KAMMER")) Then
-                                        IHK_KAMMER = ca(drArchiv.Item("IHK_KAMMER"))
+                                        IHK_KAMMER = RemoveLineBreaks(drArchiv.Item("IHK_KAMMER"))
                                     End If
                                     Output.Write(IHK_KAMMER & "~")
                                 Catch ex As Exception
@@ -968,7 +968,7 @@ Partial Public Class MasterForm
                                 Dim NationBez As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NationBez")) Then
-                                        NationBez = ca(drArchiv.Item("NationBez"))
+                                        NationBez = RemoveLineBreaks(drArchiv.Item("NationBez"))
                                     End If
                                     Output.Write(NationBez & "~")
                                 Catch ex As Exception
@@ -979,7 +979,7 @@ Partial Public Class MasterForm
                                 Dim KonfessBez As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("KonfessBez")) Then
-                                        KonfessBez = ca(drArchiv.Item("KonfessBez"))
+                                        KonfessBez = RemoveLineBreaks(drArchiv.Item("KonfessBez"))
                                     End If
                                     Output.Write(KonfessBez & "~")
                                 Catch ex As Exception
@@ -990,7 +990,7 @@ Partial Public Class MasterForm
                                 Dim VorbildBez As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VorbildBez")) Then
-                                        VorbildBez = ca(drArchiv.Item("VorbildBez"))
+                                        VorbildBez = RemoveLineBreaks(drArchiv.Item("VorbildBez"))
                                     End If
                                     Output.Write(VorbildBez & "~")
                                 Catch ex As Exception
@@ -1001,7 +1001,7 @@ Partial Public Class MasterForm
                                 Dim UGSchulName As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("UGSchulName")) Then
-                                        UGSchulName = ca(drArchiv.Item("UGSchulName"))
+                                        UGSchulName = RemoveLineBreaks(drArchiv.Item("UGSchulName"))
                                     End If
                                     Output.Write(UGSchulName & "~")
                                 Catch ex As Exception
@@ -1012,7 +1012,7 @@ Partial Public Class MasterForm
                                 Dim AngBildBez As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AngBildBez")) Then
-                                        AngBildBez = ca(drArchiv.Item("AngBildBez"))
+                                        AngBildBez = RemoveLineBreaks(drArchiv.Item("AngBildBez"))
                                     End If
                                     Output.Write(AngBildBez & "~")
                                 Catch ex As Exception
@@ -1023,7 +1023,7 @@ Partial Public Class MasterForm
                                 Dim ErreichtBildBez As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("ErreichtBildBez")) Then
-                                        ErreichtBildBez = ca(drArchiv.Item("ErreichtBildBez"))
+                                        ErreichtBildBez = RemoveLineBreaks(drArchiv.Item("ErreichtBildBez"))
                                     End If
                                     Output.Write(ErreichtBildBez & "~")
                                 Catch ex As Exception
@@ -1034,7 +1034,7 @@ Partial Public Class MasterForm
                                 Dim Betrieb As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Betrieb")) Then
-                                        Betrieb = ca(drArchiv.Item("Betrieb"))
+                                        Betrieb = RemoveLineBreaks(drArchiv.Item("Betrieb"))
                                     End If
                                     Output.Write(Betrieb & "~")
                                 Catch ex As Exception
@@ -1058,7 +1058,7 @@ Partial Public Class MasterForm
                                 Dim ErrBildAbschlus As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("ErrBildAbschlus")) Then
-                                        ErrBildAbschlus = ca(drArchiv.Item("ErrBildAbschlus"))
+                                        ErrBildAbschlus = RemoveLineBreaks(drArchiv.Item("ErrBildAbschlus"))
                                     End If
                                     Output.Write(ErrBildAbschlus & "~")
                                 Catch ex As Exception
@@ -1069,7 +1069,7 @@ Partial Public Class MasterForm
                                 Dim TeilnAmReligUnt As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("TeilnAmReligUnt")) Then
-                                        TeilnAmReligUnt = ca(drArchiv.Item("TeilnAmReligUnt"))
+                                        TeilnAmReligUnt = RemoveLineBreaks(drArchiv.Item("TeilnAmReligUnt"))
                                     End If
                                     Output.Write(TeilnAmReligUnt & "~")
                                 Catch ex As Exception
@@ -1093,7 +1093,7 @@ Partial Public Class MasterForm
                                 Dim Berufsart As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BerufsArt")) Then
-                                        Berufsart = ca(drArchiv.Item("BerufsArt"))
+                                        Berufsart = RemoveLineBreaks(drArchiv.Item("BerufsArt"))
                                     End If
                                     Output.Write(Berufsart & "~")
                                 Catch ex As Exception
@@ -1104,7 +1104,7 @@ Partial Public Class MasterForm
                                 Dim Berufsfeld As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Berufsfeld")) Then
-                                        Berufsfeld = ca(drArchiv.Item("Berufsfeld"))
+                                        Berufsfeld = RemoveLineBreaks(drArchiv.Item("Berufsfeld"))
                                     End If
                                     Output.Write(Berufsfeld & "~")
                                 Catch ex As Exception
@@ -1115,7 +1115,7 @@ Partial Public Class MasterForm
                                 Dim TeilnReligionIn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("TeilnReligionIn")) Then
-                                        TeilnReligionIn = ca(drArchiv.Item("TeilnReligionIn"))
+                                        TeilnReligionIn = RemoveLineBreaks(drArchiv.Item("TeilnReligionIn"))
                                     End If
                                     Output.Write(TeilnReligionIn & "~")
                                 Catch ex As Exception
@@ -1138,7 +1138,7 @@ Partial Public Class MasterForm
                                 Dim Sprache3 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Sprache3")) Then
-                                        Sprache3 = ca(drArchiv.Item("Sprache3"))
+                                        Sprache3 = RemoveLineBreaks(drArchiv.Item("Sprache3"))
                                     End If
                                     Output.Write(Sprache3 & "~")
                                 Catch ex As Exception
@@ -1149,7 +1149,7 @@ Partial Public Class MasterForm
                                 Dim GeschlBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GeschlBezPers2")) Then
-                                        GeschlBezPers2 = ca(drArchiv.Item("GeschlBezPers2"))
+                                        GeschlBezPers2 = RemoveLineBreaks(drArchiv.Item("GeschlBezPers2"))
                                     End If
                                     Output.Write(GeschlBezPers2 & "~")
                                 Catch ex As Exception
@@ -1160,7 +1160,7 @@ Partial Public Class MasterForm
                                 Dim AnredeBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("AnredeBezPers2")) Then
-                                        AnredeBezPers2 = ca(drArchiv.Item("AnredeBezPers2"))
+                                        AnredeBezPers2 = RemoveLineBreaks(drArchiv.Item("AnredeBezPers2"))
                                     End If
                                     Output.Write(AnredeBezPers2 & "~")
                                 Catch ex As Exception
@@ -1171,7 +1171,7 @@ Partial Public Class MasterForm
                                 Dim StatusBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("StatusBezPers2")) Then
-                                        StatusBezPers2 = ca(drArchiv.Item("StatusBezPers2"))
+                                        StatusBezPers2 = RemoveLineBreaks(drArchiv.Item("StatusBezPers2"))
                                     End If
                                     Output.Write(StatusBezPers2 & "~")
                                 Catch ex As Exception
@@ -1182,7 +1182,7 @@ Partial Public Class MasterForm
                                 Dim NameBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NameBezPers2")) Then
-                                        NameBezPers2 = ca(drArchiv.Item("NameBezPers2"))
+                                        NameBezPers2 = RemoveLineBreaks(drArchiv.Item("NameBezPers2"))
                                     End If
                                     Output.Write(NameBezPers2 & "~")
                                 Catch ex As Exception
@@ -1193,7 +1193,7 @@ Partial Public Class MasterForm
                                 Dim VNameBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("VNameBezPers2")) Then
-                                        VNameBezPers2 = ca(drArchiv.Item("VNameBezPers2"))
+                                        VNameBezPers2 = RemoveLineBreaks(drArchiv.Item("VNameBezPers2"))
                                     End If
                                     Output.Write(VNameBezPers2 & "~")
                                 Catch ex As Exception
@@ -1204,7 +1204,7 @@ Partial Public Class MasterForm
                                 Dim StrasseBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("StrasseBezPers2")) Then
-                                        StrasseBezPers2 = ca(drArchiv.Item("StrasseBezPers2"))
+                                        StrasseBezPers2 = RemoveLineBreaks(drArchiv.Item("StrasseBezPers2"))
                                     End If
                                     Output.Write(StrasseBezPers2 & "~")
                                 Catch ex As Exception
@@ -1215,7 +1215,7 @@ Partial Public Class MasterForm
                                 Dim PlzBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PlzBezPers2")) Then
-                                        PlzBezPers2 = ca(drArchiv.Item("PlzBezPers2"))
+                                        PlzBezPers2 = RemoveLineBreaks(drArchiv.Item("PlzBezPers2"))
                                     End If
                                     Output.Write(PlzBezPers2 & "~")
                                 Catch ex As Exception
@@ -1226,7 +1226,7 @@ Partial Public Class MasterForm
                                 Dim OrtBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("OrtBezPers2")) Then
-                                        OrtBezPers2 = ca(drArchiv.Item("OrtBezPers2"))
+                                        OrtBezPers2 = RemoveLineBreaks(drArchiv.Item("OrtBezPers2"))
                                     End If
                                     Output.Write(OrtBezPers2 & "~")
                                 Catch ex As Exception
@@ -1237,7 +1237,7 @@ Partial Public Class MasterForm
                                 Dim MobilTelBezP2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("MobilTelBezP2")) Then
-                                        MobilTelBezP2 = ca(drArchiv.Item("MobilTelBezP2"))
+                                        MobilTelBezP2 = RemoveLineBreaks(drArchiv.Item("MobilTelBezP2"))
                                     End If
                                     Output.Write(MobilTelBezP2 & "~")
                                 Catch ex As Exception
@@ -1248,7 +1248,7 @@ Partial Public Class MasterForm
                                 Dim TelefonBezPers2 As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("TelefonBezPers2")) Then
-                                        TelefonBezPers2 = ca(drArchiv.Item("TelefonBezPers2"))
+                                        TelefonBezPers2 = RemoveLineBreaks(drArchiv.Item("TelefonBezPers2"))
                                     End If
                                     Output.Write(TelefonBezPers2 & "~")
                                 Catch ex As Exception
@@ -1258,7 +1258,7 @@ Partial Public Class MasterForm
                                 Dim ZugKZ As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("ZugKZ")) Then
-                                        ZugKZ = ca(drArchiv.Item("ZugKZ"))
+                                        ZugKZ = RemoveLineBreaks(drArchiv.Item("ZugKZ"))
                                     End If
                                     Output.Write(ZugKZ & "~")
                                 Catch ex As Exception
@@ -1268,7 +1268,7 @@ Partial Public Class MasterForm
                                 Dim Sprachenfolge As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Sprachenfolge")) Then
-                                        Sprachenfolge = ca(drArchiv.Item("Sprachenfolge"))
+                                        Sprachenfolge = RemoveLineBreaks(drArchiv.Item("Sprachenfolge"))
                                     End If
                                     Output.Write(Sprachenfolge & "~")
                                 Catch ex As Exception
@@ -1279,7 +1279,7 @@ Partial Public Class MasterForm
                                 Dim noteDeutsch As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NoteDeutsch")) Then
-                                        noteDeutsch = ca(drArchiv.Item("NoteDeutsch"))
+                                        noteDeutsch = RemoveLineBreaks(drArchiv.Item("NoteDeutsch"))
                                     End If
                                     Output.Write(noteDeutsch & "~")
                                 Catch ex As Exception
@@ -1289,7 +1289,7 @@ Partial Public Class MasterForm
                                 Dim NoteMath As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NoteMath")) Then
-                                        NoteMath = ca(drArchiv.Item("NoteMath"))
+                                        NoteMath = RemoveLineBreaks(drArchiv.Item("NoteMath"))
                                     End If
                                     Output.Write(NoteMath & "~")
                                 Catch ex As Exception
@@ -1300,7 +1300,7 @@ Partial Public Class MasterForm
                                 Dim NoteEnglisch As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NoteEnglisch")) Then
-                                        NoteEnglisch = ca(drArchiv.Item("NoteEnglisch"))
+                                        NoteEnglisch = RemoveLineBreaks(drArchiv.Item("NoteEnglisch"))
                                     End If
                                     Output.Write(NoteEnglisch & "~")
                                 Catch ex As Exception
@@ -1310,7 +1310,7 @@ Partial Public Class MasterForm
                                 Dim DurchHauptfach As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("DurchHauptfach")) Then
-                                        DurchHauptfach = ca(drArchiv.Item("DurchHauptfach"))
+                                        DurchHauptfach = RemoveLineBreaks(drArchiv.Item("DurchHauptfach"))
                                     End If
                                     Output.Write(DurchHauptfach & "~")
                                 Catch ex As Exception
@@ -1321,7 +1321,7 @@ Partial Public Class MasterForm
                                 Dim GesamtDurchschn As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GesamtDurchschn")) Then
-                                        GesamtDurchschn = ca(drArchiv.Item("GesamtDurchschn"))
+                                        GesamtDurchschn = RemoveLineBreaks(drArchiv.Item("GesamtDurchschn"))
                                     End If
                                     Output.Write(GesamtDurchschn & "~")
                                 Catch ex As Exception
@@ -1332,7 +1332,7 @@ Partial Public Class MasterForm
                                 Dim GymTyp As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GymTyp")) Then
-                                        GymTyp = ca(drArchiv.Item("GymTyp"))
+                                        GymTyp = RemoveLineBreaks(drArchiv.Item("GymTyp"))
                                     End If
                                     Output.Write(GymTyp & "~")
                                 Catch ex As Exception
@@ -1343,7 +1343,7 @@ Partial Public Class MasterForm
                                 Dim Latinum As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Latinum")) Then
-                                        Latinum = ca(drArchiv.Item("Latinum"))
+                                        Latinum = RemoveLineBreaks(drArchiv.Item("Latinum"))
                                     End If
                                     Output.Write(Latinum & "~")
                                 Catch ex As Exception
@@ -1354,7 +1354,7 @@ Partial Public Class MasterForm
                                 Dim LatinumNote As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("LatinumNote")) Then
-                                        LatinumNote = ca(drArchiv.Item("LatinumNote"))
+                                        LatinumNote = RemoveLineBreaks(drArchiv.Item("LatinumNote"))
                                     End If
                                     Output.Write(LatinumNote & "~")
                                 Catch ex As Exception
@@ -1365,7 +1365,7 @@ Partial Public Class MasterForm
                                 Dim noteFranz As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("NoteFranz")) Then
-                                        noteFranz = ca(drArchiv.Item("NoteFranz"))
+                                        noteFranz = RemoveLineBreaks(drArchiv.Item("NoteFranz"))
                                     End If
                                     Output.Write(noteFranz & "~")
                                 Catch ex As Exception
@@ -1376,7 +1376,7 @@ Partial Public Class MasterForm
                                 Dim Graecum As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Graecum")) Then
-                                        Graecum = ca(drArchiv.Item("Graecum"))
+                                        Graecum = RemoveLineBreaks(drArchiv.Item("Graecum"))
                                     End If
                                     Output.Write(Graecum & "~")
                                 Catch ex As Exception
@@ -1387,7 +1387,7 @@ Partial Public Class MasterForm
                                 Dim GsEmpfehlungJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GsEmpfehlungJN")) Then
-                                        GsEmpfehlungJN = ca(drArchiv.Item("GsEmpfehlungJN"))
+                                        GsEmpfehlungJN = RemoveLineBreaks(drArchiv.Item("GsEmpfehlungJN"))
                                     End If
                                     Output.Write(GsEmpfehlungJN & "~")
                                 Catch ex As Exception
@@ -1398,7 +1398,7 @@ Partial Public Class MasterForm
                                 Dim GemBildEmpfJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("GemBildEmpfJN")) Then
-                                        GemBildEmpfJN = ca(drArchiv.Item("GemBildEmpfJN"))
+                                        GemBildEmpfJN = RemoveLineBreaks(drArchiv.Item("GemBildEmpfJN"))
                                     End If
                                     Output.Write(GemBildEmpfJN & "~")
                                 Catch ex As Exception
@@ -1410,7 +1410,7 @@ Partial Public Class MasterForm
                                 Dim PruefBescheidJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("PruefBescheidJN")) Then
-                                        PruefBescheidJN = ca(drArchiv.Item("PruefBescheidJN"))
+                                        PruefBescheidJN = RemoveLineBreaks(drArchiv.Item("PruefBescheidJN"))
                                     End If
                                     Output.Write(PruefBescheidJN & "~")
                                 Catch ex As Exception
@@ -1433,7 +1433,7 @@ Partial Public Class MasterForm
                                 Dim LetzteKlasseGS As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("LetzteKlasseGS")) Then
-                                        LetzteKlasseGS = ca(drArchiv.Item("LetzteKlasseGS"))
+                                        LetzteKlasseGS = RemoveLineBreaks(drArchiv.Item("LetzteKlasseGS"))
                                     End If
                                     Output.Write(LetzteKlasseGS & "~")
                                 Catch ex As Exception
@@ -1444,7 +1444,7 @@ Partial Public Class MasterForm
                                 Dim Gym8JN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Gym8JN")) Then
-                                        Gym8JN = ca(drArchiv.Item("Gym8JN"))
+                                        Gym8JN = RemoveLineBreaks(drArchiv.Item("Gym8JN"))
                                     End If
                                     Output.Write(Gym8JN & "~")
                                 Catch ex As Exception
@@ -1455,7 +1455,7 @@ Partial Public Class MasterForm
                                 Dim Gym9JN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Gym9JN")) Then
-                                        Gym9JN = ca(drArchiv.Item("Gym9JN"))
+                                        Gym9JN = RemoveLineBreaks(drArchiv.Item("Gym9JN"))
                                     End If
                                     Output.Write(Gym9JN & "~")
                                 Catch ex As Exception
@@ -1465,7 +1465,7 @@ Partial Public Class MasterForm
                                 Dim BilingualerZug As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BilingualerZug")) Then
-                                        BilingualerZug = ca(drArchiv.Item("BilingualerZug"))
+                                        BilingualerZug = RemoveLineBreaks(drArchiv.Item("BilingualerZug"))
                                     End If
                                     Output.Write(BilingualerZug & "~")
                                 Catch ex As Exception
@@ -1476,7 +1476,7 @@ Partial Public Class MasterForm
                                 Dim SchulForm As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("SchulForm")) Then
-                                        SchulForm = ca(drArchiv.Item("SchulForm"))
+                                        SchulForm = RemoveLineBreaks(drArchiv.Item("SchulForm"))
                                     End If
                                     Output.Write(SchulForm & "~")
                                 Catch ex As Exception
@@ -1487,7 +1487,7 @@ Partial Public Class MasterForm
                                 Dim RealschuleJN As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("RealschuleJN")) Then
-                                        RealschuleJN = ca(drArchiv.Item("RealschuleJN"))
+                                        RealschuleJN = RemoveLineBreaks(drArchiv.Item("RealschuleJN"))
                                     End If
                                     Output.Write(RealschuleJN & "~")
                                 Catch ex As Exception
@@ -1510,7 +1510,7 @@ Partial Public Class MasterForm
                                 Dim Schulpflicht As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Schulpflicht")) Then
-                                        Schulpflicht = ca(drArchiv.Item("Schulpflicht"))
+                                        Schulpflicht = RemoveLineBreaks(drArchiv.Item("Schulpflicht"))
                                     End If
                                     Output.Write(Schulpflicht & "~")
                                 Catch ex As Exception
@@ -1521,7 +1521,7 @@ Partial Public Class MasterForm
                                 Dim Betreuungsart As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BetreuungsArt")) Then
-                                        Betreuungsart = ca(drArchiv.Item("BetreuungsArt"))
+                                        Betreuungsart = RemoveLineBreaks(drArchiv.Item("BetreuungsArt"))
                                     End If
                                     Output.Write(Betreuungsart & "~")
                                 Catch ex As Exception
@@ -1532,7 +1532,7 @@ Partial Public Class MasterForm
                                 Dim Betreuungsumf As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BetreuungsUmf")) Then
-                                        Betreuungsumf = ca(drArchiv.Item("BetreuungsUmf"))
+                                        Betreuungsumf = RemoveLineBreaks(drArchiv.Item("BetreuungsUmf"))
                                     End If
                                     Output.Write(Betreuungsumf & "~")
                                 Catch ex As Exception
@@ -1543,7 +1543,7 @@ Partial Public Class MasterForm
                                 Dim Herkunftsart As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("Herkunftsart")) Then
-                                        Herkunftsart = ca(drArchiv.Item("Herkunftsart"))
+                                        Herkunftsart = RemoveLineBreaks(drArchiv.Item("Herkunftsart"))
                                     End If
                                     Output.Write(Herkunftsart & "~")
                                 Catch ex As Exception
@@ -1553,7 +1553,7 @@ Partial Public Class MasterForm
                                 Dim Benoetigtsonpu As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("BenoetigtSonPU")) Then
-                                        Benoetigtsonpu = ca(drArchiv.Item("BenoetigtSonPU"))
+                                        Benoetigtsonpu = RemoveLineBreaks(drArchiv.Item("BenoetigtSonPU"))
                                     End If
                                     Output.Write(Benoetigtsonpu & "~")
                                 Catch ex As Exception
@@ -1564,7 +1564,7 @@ Partial Public Class MasterForm
                                 Dim HatSonderPU As String = ""
                                 Try
                                     If Not IsDBNull(drArchiv.Item("HatSonderPU")) Then
-                                        HatSonderPU = ca(drArchiv.Item("HatSonderPU"))
+                                        HatSonderPU = RemoveLineBreaks(drArchiv.Item("HatSonderPU"))
                                     End If
                                     ' The only place a line is ended. Both this line and its Catch
                                     ' use WriteLine, so a failure in the last field still ends the

@@ -93,7 +93,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("FirmaId")) Then
                                 hlp01 = "0"
                             Else
-                                hlp01 = Me.ca(dr("FirmaId"))
+                                hlp01 = Me.RemoveLineBreaks(dr("FirmaId"))
                             End If
                             sw_Datei.Write(hlp01 & "~")
                         Catch exc As Exception
@@ -104,7 +104,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("FirmenName1")) Then
                                 hlp02 = ""
                             Else
-                                hlp02 = Me.ca(dr("FirmenName1"))
+                                hlp02 = Me.RemoveLineBreaks(dr("FirmenName1"))
                             End If
                             sw_Datei.Write(hlp02 & "~")
                             ' One log entry per company, taken from the first name line, with the
@@ -119,7 +119,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("FirmenName2")) Then
                                 hlp03 = ""
                             Else
-                                hlp03 = Me.ca(dr("FirmenName2"))
+                                hlp03 = Me.RemoveLineBreaks(dr("FirmenName2"))
                             End If
                             sw_Datei.Write(hlp03 & "~")
                         Catch exc As Exception
@@ -130,7 +130,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("FirmenName3")) Then
                                 hlp04 = ""
                             Else
-                                hlp04 = Me.ca(dr("FirmenName3"))
+                                hlp04 = Me.RemoveLineBreaks(dr("FirmenName3"))
                             End If
                             sw_Datei.Write(hlp04 & "~")
                         Catch exc As Exception
@@ -141,13 +141,13 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("Strasse")) Then
                                 hlp16 = ""
                             Else
-                                ' The house number is taken from the raw street value before ca is
+                                ' The house number is taken from the raw street value before RemoveLineBreaks is
                                 ' applied. It is written only as the last column of the line. If
                                 ' Strasse is null it stays "".
                                 hlp16 = dr("Strasse")
                                 str_Hausnummer = HausNr(hlp16)
-                                hlp16 = Me.ca(hlp16)
-                                str_Hausnummer = Me.ca(str_Hausnummer)
+                                hlp16 = Me.RemoveLineBreaks(hlp16)
+                                str_Hausnummer = Me.RemoveLineBreaks(str_Hausnummer)
                             End If
                             sw_Datei.Write(hlp16 & "~")
                         Catch exc As Exception
@@ -158,7 +158,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("PLZ")) Then
                                 hlp20 = ""
                             Else
-                                hlp20 = Me.ca(dr("PLZ"))
+                                hlp20 = Me.RemoveLineBreaks(dr("PLZ"))
                             End If
                             sw_Datei.Write(hlp20 & "~")
                         Catch exc As Exception
@@ -169,7 +169,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("Bemerkung")) Then
                                 hlp23 = ""
                             Else
-                                hlp23 = Me.ca(dr("Bemerkung"))
+                                hlp23 = Me.RemoveLineBreaks(dr("Bemerkung"))
                             End If
                             sw_Datei.Write(hlp23 & "~")
                         Catch exc As Exception
@@ -180,7 +180,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("ArbeitsamtsBez")) Then
                                 hlp26 = ""
                             Else
-                                hlp26 = Me.ca(dr("ArbeitsamtsBez"))
+                                hlp26 = Me.RemoveLineBreaks(dr("ArbeitsamtsBez"))
                             End If
                             sw_Datei.Write(hlp26 & "~")
                         Catch exc As Exception
@@ -188,14 +188,14 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            ' The J/N flags become "1" only when ca returns exactly "J". Null and
+                            ' The J/N flags become "1" only when RemoveLineBreaks returns exactly "J". Null and
                             ' every other value become "0". The same rule applies to AusbilderJN,
                             ' VerlagJN, LieferantJN, SchuleJN, KammerJN, FoerderVerJN and
                             ' sonstigeJN.
                             If IsDBNull(dr("IHKJN")) Then
                                 hlp27 = "0"
                             Else
-                                hlp27 = Me.ca(dr("IHKJN"))
+                                hlp27 = Me.RemoveLineBreaks(dr("IHKJN"))
                                 If hlp27 = "J" Then
                                     hlp27 = "1"
                                 Else
@@ -219,12 +219,12 @@ Partial Public Class MasterForm
                                 ' Index 0 of the result is written as the place and index 1 as the
                                 ' district.
                                 Dim ort_tmp() As String = Tools.getOrtsteil(dr("Ort"))
-                                STR_ORT_TMP = Me.ca(ort_tmp(0))
+                                STR_ORT_TMP = Me.RemoveLineBreaks(ort_tmp(0))
                                 Try
                                     If ort_tmp(1) = "" Then
                                         hlp30 = ""
                                     Else
-                                        hlp30 = Me.ca(ort_tmp(1))
+                                        hlp30 = Me.RemoveLineBreaks(ort_tmp(1))
                                     End If
                                 Catch ex As Exception
                                     'No second member... so don't touch the hlp30 variable...
@@ -242,7 +242,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("Postfach")) Then
                                 hlp31 = ""
                             Else
-                                hlp31 = Me.ca(dr("Postfach"))
+                                hlp31 = Me.RemoveLineBreaks(dr("Postfach"))
                             End If
                             sw_Datei.Write(hlp31 & "~")
                         Catch exc As Exception
@@ -253,7 +253,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("PLZ_Postfach")) Then
                                 hlp32 = ""
                             Else
-                                hlp32 = Me.ca(dr("PLZ_Postfach"))
+                                hlp32 = Me.RemoveLineBreaks(dr("PLZ_Postfach"))
                             End If
                             sw_Datei.Write(hlp32 & "~")
                         Catch exc As Exception
@@ -264,7 +264,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("Land")) Then
                                 hlp34 = ""
                             Else
-                                hlp34 = Me.ca(dr("Land"))
+                                hlp34 = Me.RemoveLineBreaks(dr("Land"))
                             End If
                             sw_Datei.Write(hlp34 & "~")
                         Catch exc As Exception
@@ -275,7 +275,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("AusbilderJN")) Then
                                 hlp42 = "0"
                             Else
-                                hlp42 = Me.ca(dr("AusbilderJN"))
+                                hlp42 = Me.RemoveLineBreaks(dr("AusbilderJN"))
                                 If hlp42 = "J" Then
                                     hlp42 = "1"
                                 Else
@@ -291,7 +291,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("TelefonZentrale")) Then
                                 hlp43 = ""
                             Else
-                                hlp43 = Me.ca(dr("TelefonZentrale"))
+                                hlp43 = Me.RemoveLineBreaks(dr("TelefonZentrale"))
                             End If
                             sw_Datei.Write(hlp43 & "~")
                         Catch exc As Exception
@@ -302,7 +302,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("TelefaxZentrale")) Then
                                 hlp47 = ""
                             Else
-                                hlp47 = Me.ca(dr("TelefaxZentrale"))
+                                hlp47 = Me.RemoveLineBreaks(dr("TelefaxZentrale"))
                             End If
                             sw_Datei.Write(hlp47 & "~")
                         Catch exc As Exception
@@ -313,7 +313,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("eMail")) Then
                                 hlp58 = ""
                             Else
-                                hlp58 = Me.ca(dr("eMail"))
+                                hlp58 = Me.RemoveLineBreaks(dr("eMail"))
                             End If
                             sw_Datei.Write(hlp58 & "~")
                         Catch exc As Exception
@@ -324,7 +324,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("VerlagJN")) Then
                                 hlp61 = "0"
                             Else
-                                hlp61 = Me.ca(dr("VerlagJN"))
+                                hlp61 = Me.RemoveLineBreaks(dr("VerlagJN"))
                                 If hlp61 = "J" Then
                                     hlp61 = "1"
                                 Else
@@ -340,7 +340,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("LieferantJN")) Then
                                 hlp10 = "0"
                             Else
-                                hlp10 = Me.ca(dr("LieferantJN"))
+                                hlp10 = Me.RemoveLineBreaks(dr("LieferantJN"))
                                 If hlp10 = "J" Then
                                     hlp10 = "1"
                                 Else
@@ -356,7 +356,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("SchuleJN")) Then
                                 hlp17 = "0"
                             Else
-                                hlp17 = Me.ca(dr("SchuleJN"))
+                                hlp17 = Me.RemoveLineBreaks(dr("SchuleJN"))
                                 If hlp17 = "J" Then
                                     hlp17 = "1"
                                 Else
@@ -372,7 +372,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("KammerJN")) Then
                                 hlp08 = "0"
                             Else
-                                hlp08 = Me.ca(dr("KammerJN"))
+                                hlp08 = Me.RemoveLineBreaks(dr("KammerJN"))
                                 If hlp08 = "J" Then
                                     hlp08 = "1"
                                 Else
@@ -388,7 +388,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("FoerderVerJN")) Then
                                 hlp09 = "0"
                             Else
-                                hlp09 = Me.ca(dr("FoerderVerJN"))
+                                hlp09 = Me.RemoveLineBreaks(dr("FoerderVerJN"))
                                 If hlp09 = "J" Then
                                     hlp09 = "1"
                                 Else
@@ -404,7 +404,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("sonstigeJN")) Then
                                 hlp18 = "0"
                             Else
-                                hlp18 = Me.ca(dr("sonstigeJN"))
+                                hlp18 = Me.RemoveLineBreaks(dr("sonstigeJN"))
                                 If hlp18 = "J" Then
                                     hlp18 = "1"
                                 Else
@@ -420,7 +420,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("InternetAdresse")) Then
                                 hlp36 = ""
                             Else
-                                hlp36 = Me.ca(dr("InternetAdresse"))
+                                hlp36 = Me.RemoveLineBreaks(dr("InternetAdresse"))
                             End If
                             sw_Datei.Write(hlp36 & "~")
                         Catch exc As Exception
@@ -435,7 +435,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("SuchbegriffName")) Then
                                 hlp44 = ""
                             Else
-                                hlp44 = Me.ca(dr("SuchbegriffName"))
+                                hlp44 = Me.RemoveLineBreaks(dr("SuchbegriffName"))
                             End If
                             sw_Datei.Write(hlp44 & "~")
                         Catch exc As Exception
@@ -446,7 +446,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("SuchbegriffBran")) Then
                                 hlp41 = ""
                             Else
-                                hlp41 = Me.ca(dr("SuchbegriffBran"))
+                                hlp41 = Me.RemoveLineBreaks(dr("SuchbegriffBran"))
                             End If
                             sw_Datei.Write(hlp41 & "~")
                         Catch exc As Exception
@@ -457,7 +457,7 @@ Partial Public Class MasterForm
                             If IsDBNull(dr("Anrede")) Then
                                 hlp05 = ""
                             Else
-                                hlp05 = Me.ca(dr("Anrede"))
+                                hlp05 = Me.RemoveLineBreaks(dr("Anrede"))
                             End If
                             sw_Datei.Write(hlp05 & "~")
                         Catch exc As Exception
@@ -465,12 +465,12 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         'die Namen der FirmenLeiter in eine Liste aufnehmen
-                        hlp06 = Me.ca(dr("NameFirmenleite").ToString)
-                        hlp07 = Me.ca(dr("NameAusbild1").ToString)
-                        hlp11 = Me.ca(dr("NameAusbild2").ToString)
-                        hlp12 = Me.ca(dr("NameAusbild3").ToString)
-                        hlp13 = Me.ca(dr("NameAusbild4").ToString)
-                        hlp14 = Me.ca(dr("NameAusbild5").ToString)
+                        hlp06 = Me.RemoveLineBreaks(dr("NameFirmenleite").ToString)
+                        hlp07 = Me.RemoveLineBreaks(dr("NameAusbild1").ToString)
+                        hlp11 = Me.RemoveLineBreaks(dr("NameAusbild2").ToString)
+                        hlp12 = Me.RemoveLineBreaks(dr("NameAusbild3").ToString)
+                        hlp13 = Me.RemoveLineBreaks(dr("NameAusbild4").ToString)
+                        hlp14 = Me.RemoveLineBreaks(dr("NameAusbild5").ToString)
                         'die Firmenleiter wird in der Reihenfolge Firmenleiter; Ausbildver1; -2; -3;-4; -5 gleich besetzt
                         If hlp06 = "" Then
                             If Not hlp07 = "" Then
@@ -491,7 +491,7 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp33 = Me.ca(dr("DurchFleiter"))
+                            hlp33 = Me.RemoveLineBreaks(dr("DurchFleiter"))
                             sw_Datei.Write(hlp33 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -505,7 +505,7 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp38 = Me.ca(dr("DurchwahlAB1"))
+                            hlp38 = Me.RemoveLineBreaks(dr("DurchwahlAB1"))
                             sw_Datei.Write(hlp38 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -516,7 +516,7 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp28 = Me.ca(dr("DurchwahlAB2"))
+                            hlp28 = Me.RemoveLineBreaks(dr("DurchwahlAB2"))
                             sw_Datei.Write(hlp28 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -527,7 +527,7 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp39 = Me.ca(dr("DurchwahlAB3"))
+                            hlp39 = Me.RemoveLineBreaks(dr("DurchwahlAB3"))
                             sw_Datei.Write(hlp39 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -538,7 +538,7 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp35 = Me.ca(dr("DurchwahlAB4"))
+                            hlp35 = Me.RemoveLineBreaks(dr("DurchwahlAB4"))
                             sw_Datei.Write(hlp35 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -549,32 +549,32 @@ Partial Public Class MasterForm
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp25 = Me.ca(dr("DurchwahlAB5"))
+                            hlp25 = Me.RemoveLineBreaks(dr("DurchwahlAB5"))
                             sw_Datei.Write(hlp25 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
                         End Try
                         Try
                             ' The remark columns follow in the order head, then trainer 1 to 5.
-                            hlp56 = Me.ca(dr("BemLeiter"))
+                            hlp56 = Me.RemoveLineBreaks(dr("BemLeiter"))
                             sw_Datei.Write(hlp56 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp15 = Me.ca(dr("BemAusb1"))
+                            hlp15 = Me.RemoveLineBreaks(dr("BemAusb1"))
                             sw_Datei.Write(hlp15 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp22 = Me.ca(dr("BemAusb2"))
+                            hlp22 = Me.RemoveLineBreaks(dr("BemAusb2"))
                             sw_Datei.Write(hlp22 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp24 = Me.ca(dr("BemAusb3"))
+                            hlp24 = Me.RemoveLineBreaks(dr("BemAusb3"))
                             sw_Datei.Write(hlp24 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
@@ -582,13 +582,13 @@ Partial Public Class MasterForm
                         Try
                             ' hlp36 held the web address, which is already written. Reusing it
                             ' here changes only this column.
-                            hlp36 = Me.ca(dr("BemAusb4"))
+                            hlp36 = Me.RemoveLineBreaks(dr("BemAusb4"))
                             sw_Datei.Write(hlp36 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")
                         End Try
                         Try
-                            hlp37 = Me.ca(dr("BemAusb5"))
+                            hlp37 = Me.RemoveLineBreaks(dr("BemAusb5"))
                             sw_Datei.Write(hlp37 & "~")
                         Catch exc As Exception
                             sw_Datei.Write("~")

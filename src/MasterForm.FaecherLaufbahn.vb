@@ -45,7 +45,7 @@ Partial Public Class MasterForm
                 ' empty field. The line then still has seven tilde-terminated fields in this
                 ' order.
                 Try
-                    Inhalt = ca(itemLb("LAUFBAHNID").ToString() & "~")
+                    Inhalt = RemoveLineBreaks(itemLb("LAUFBAHNID").ToString() & "~")
                 Catch exABID
 
                     Inhalt = "~"
@@ -53,7 +53,7 @@ Partial Public Class MasterForm
                 End Try
 
                 Try
-                    Inhalt = Inhalt & ca(itemLb("KLLEHRERKZ").ToString() & "~")
+                    Inhalt = Inhalt & RemoveLineBreaks(itemLb("KLLEHRERKZ").ToString() & "~")
                 Catch exKLL
                     Inhalt = Inhalt & "~"
 
@@ -61,13 +61,13 @@ Partial Public Class MasterForm
 
 
                 Try
-                    Inhalt = Inhalt & ca(itemLb("SCHUELERID").ToString() & "~")
+                    Inhalt = Inhalt & RemoveLineBreaks(itemLb("SCHUELERID").ToString() & "~")
                 Catch exSCHUELERID
                     Inhalt = Inhalt & "~"
                 End Try
 
                 Try
-                    Inhalt = Inhalt & ca(itemLb("KlassenKZ").ToString() & "~")
+                    Inhalt = Inhalt & RemoveLineBreaks(itemLb("KlassenKZ").ToString() & "~")
                 Catch exKLASSENKZ
                     Inhalt = Inhalt & "~"
                 End Try
@@ -88,7 +88,7 @@ Partial Public Class MasterForm
                 End Try
 
                 Try
-                    Inhalt = Inhalt & ca(itemLb("LaufbahnTxt").ToString() & "~")
+                    Inhalt = Inhalt & RemoveLineBreaks(itemLb("LaufbahnTxt").ToString() & "~")
                 Catch exLAUFBAHNTEXT
                     Inhalt = Inhalt & "~"
                 End Try
@@ -202,7 +202,7 @@ Partial Public Class MasterForm
                         If IsDBNull(ItemFAECHER("FachKZ")) Then
                             Fachkz = ""
                         Else
-                            Fachkz = ca(ItemFAECHER("FachKZ"))
+                            Fachkz = RemoveLineBreaks(ItemFAECHER("FachKZ"))
                         End If
                     Catch exFachkz
                         Fachkz = ""
@@ -217,7 +217,7 @@ Partial Public Class MasterForm
                         If IsDBNull(ItemFAECHER("FachLangName")) Then
                             ExamTitle = ""
                         Else
-                            ExamTitle = ca(ItemFAECHER("FachLangName"))
+                            ExamTitle = RemoveLineBreaks(ItemFAECHER("FachLangName"))
                         End If
                     Catch exExamTitle
                         ExamTitle = ""
@@ -231,7 +231,7 @@ Partial Public Class MasterForm
                             StatiskKZ = ""
                         Else
 
-                            StatiskKZ = ca(ItemFAECHER("StatistKZ"))
+                            StatiskKZ = RemoveLineBreaks(ItemFAECHER("StatistKZ"))
                         End If
                     Catch exStatiskKZ
                         StatiskKZ = ""
@@ -244,7 +244,7 @@ Partial Public Class MasterForm
                             Editlevel = ""
                         Else
 
-                            Editlevel = ca(ItemFAECHER("Editlevel"))
+                            Editlevel = RemoveLineBreaks(ItemFAECHER("Editlevel"))
                         End If
                     Catch exEditlevel
                         Editlevel = ""
@@ -257,7 +257,7 @@ Partial Public Class MasterForm
                             Kennung = ""
                         Else
 
-                            Kennung = ca(ItemFAECHER("Kennung"))
+                            Kennung = RemoveLineBreaks(ItemFAECHER("Kennung"))
                         End If
                     Catch exKennung
                         Kennung = ""
@@ -270,7 +270,7 @@ Partial Public Class MasterForm
                             StatSubject = ""
                         Else
 
-                            StatSubject = ca(ItemFAECHER("StatistFachName"))
+                            StatSubject = RemoveLineBreaks(ItemFAECHER("StatistFachName"))
                         End If
                     Catch exStatSubject
                         StatSubject = ""
@@ -285,7 +285,7 @@ Partial Public Class MasterForm
                             UnterrichtJN = "0"
                         Else
 
-                            UnterrichtJN = ca(ItemFAECHER("UnterrichtJN"))
+                            UnterrichtJN = RemoveLineBreaks(ItemFAECHER("UnterrichtJN"))
                             ' Only "J" becomes "1". Any other value, DBNull or a read error gives
                             ' "0".
                             If UnterrichtJN = "J" Then
@@ -307,7 +307,7 @@ Partial Public Class MasterForm
                             FremdSpracheJN = "0"
                         Else
 
-                            FremdSpracheJN = ca(ItemFAECHER("FremdSpracheJN"))
+                            FremdSpracheJN = RemoveLineBreaks(ItemFAECHER("FremdSpracheJN"))
                             ' Same mapping as UnterrichtJN: "J" gives "1", everything else gives
                             ' "0".
                             If FremdSpracheJN = "J" Then
@@ -327,7 +327,7 @@ Partial Public Class MasterForm
                             Fachgruppe = ""
                         Else
 
-                            Fachgruppe = ca(ItemFAECHER("Facharten"))
+                            Fachgruppe = RemoveLineBreaks(ItemFAECHER("Facharten"))
                         End If
                     Catch exStatGroup
                         Fachgruppe = ""
@@ -340,7 +340,7 @@ Partial Public Class MasterForm
                             StatGroup = ""
                         Else
 
-                            StatGroup = ca(ItemFAECHER("StatReihenfolge"))
+                            StatGroup = RemoveLineBreaks(ItemFAECHER("StatReihenfolge"))
                         End If
 
                     Catch exStandardjn
@@ -355,7 +355,7 @@ Partial Public Class MasterForm
                             Bei = ""
                         Else
 
-                            Bei = ca(ItemFAECHER("Bemerkung"))
+                            Bei = RemoveLineBreaks(ItemFAECHER("Bemerkung"))
                         End If
                     Catch exBei
                         Bei = ""
@@ -368,7 +368,7 @@ Partial Public Class MasterForm
                             Reason = ""
                         Else
 
-                            Reason = ca(ItemFAECHER("LehrbereichKZ"))
+                            Reason = RemoveLineBreaks(ItemFAECHER("LehrbereichKZ"))
                         End If
                     Catch exReason
                         Reason = ""

@@ -81,7 +81,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("InventarID")) Then
                                         InventarID = ""
                                     Else
-                                        InventarID = ca(dr.Item("InventarID"))
+                                        InventarID = RemoveLineBreaks(dr.Item("InventarID"))
                                     End If
                                     ' Every record has nine fields, each followed by "~",
                                     ' including the last. A full line looks like
@@ -96,7 +96,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("AbtNr")) Then
                                         AbtNr = ""
                                     Else
-                                        AbtNr = ca(dr.Item("AbtNr"))
+                                        AbtNr = RemoveLineBreaks(dr.Item("AbtNr"))
                                     End If
                                     swInventar.Write(AbtNr & "~")
                                 Catch ex As Exception
@@ -120,7 +120,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("RaumNr")) Then
                                         RaumNr = ""
                                     Else
-                                        RaumNr = ca(dr.Item("RaumNr"))
+                                        RaumNr = RemoveLineBreaks(dr.Item("RaumNr"))
                                     End If
                                     swInventar.Write(RaumNr & "~")
                                 Catch ex As Exception
@@ -131,7 +131,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("InventarNr")) Then
                                         InventarNr = ""
                                     Else
-                                        InventarNr = ca(dr.Item("InventarNr"))
+                                        InventarNr = RemoveLineBreaks(dr.Item("InventarNr"))
                                     End If
                                     swInventar.Write(InventarNr & "~")
                                 Catch ex As Exception
@@ -142,7 +142,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("Gegenstand")) Then
                                         Gegenstand = ""
                                     Else
-                                        Gegenstand = ca(dr.Item("Gegenstand"))
+                                        Gegenstand = RemoveLineBreaks(dr.Item("Gegenstand"))
                                     End If
                                     swInventar.Write(Gegenstand & "~")
                                 Catch ex As Exception
@@ -157,7 +157,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("Anzahl")) Then
                                         Anzahl = ""
                                     Else
-                                        ' Anzahl and Kaufpreis skip ca and are converted to String
+                                        ' Anzahl and Kaufpreis skip RemoveLineBreaks and are converted to String
                                         ' implicitly. A decimal price therefore follows the
                                         ' current culture, e.g. 12.5 becomes "12,5" under German
                                         ' settings.
@@ -181,7 +181,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(dr.Item("VDEPruefgJN")) Then
                                         VDEPruefgJN = ""
                                     Else
-                                        VDEPruefgJN = ca(dr.Item("VDEPruefgJN"))
+                                        VDEPruefgJN = RemoveLineBreaks(dr.Item("VDEPruefgJN"))
                                     End If
                                     ' WriteLine ends the record. The handler below also uses
                                     ' WriteLine, so a failure in this last field still terminates

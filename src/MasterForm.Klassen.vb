@@ -135,7 +135,7 @@ Partial Public Class MasterForm
 
                     ' KlassenKZ is required. CStr on a DBNull throws, and the row is then
                     ' skipped with a message box before anything of it is written.
-                    strKlId_NR = MyClass.ca(CStr(row("KlassenKZ")))
+                    strKlId_NR = MyClass.RemoveLineBreaks(CStr(row("KlassenKZ")))
 
                     strsql = ""
                     str_GS_LO_NR = ""
@@ -228,7 +228,7 @@ Partial Public Class MasterForm
 
                             ' FolgeKlasse is written as the ID that GetFolgeklasseID returns,
                             ' not as the raw value.
-                            str_SL_Bildungsgang = GetFolgeklasseID(MyClass.ca(row("FolgeKlasse")))
+                            str_SL_Bildungsgang = GetFolgeklasseID(MyClass.RemoveLineBreaks(row("FolgeKlasse")))
                         End If
                     Catch
                         str_SL_Bildungsgang = ""
@@ -243,7 +243,7 @@ Partial Public Class MasterForm
                             str_GS_LO_NR = "0"
                         Else
 
-                            str_GS_LO_NR = MyClass.ca(row("SchulArtKZ"))
+                            str_GS_LO_NR = MyClass.RemoveLineBreaks(row("SchulArtKZ"))
 
                         End If
 
@@ -257,7 +257,7 @@ Partial Public Class MasterForm
                             strLO_int_Klasseladung_Nr = ""
                         Else
 
-                            strLO_int_Klasseladung_Nr = MyClass.ca(row("TageBuchNr"))
+                            strLO_int_Klasseladung_Nr = MyClass.RemoveLineBreaks(row("TageBuchNr"))
 
                         End If
 
@@ -274,7 +274,7 @@ Partial Public Class MasterForm
                             strLOKLNRSTRKUERZEL = strKlId_NR
                         Else
 
-                            strLOKLNRSTRKUERZEL = MyClass.ca(row("InterneBez"))
+                            strLOKLNRSTRKUERZEL = MyClass.RemoveLineBreaks(row("InterneBez"))
 
                         End If
                     Catch
@@ -287,7 +287,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("ParaKlassenNr")) Then
                             str_KL_NR = "0"
                         Else
-                            str_KL_NR = MyClass.ca(row("ParaKlassenNr"))
+                            str_KL_NR = MyClass.RemoveLineBreaks(row("ParaKlassenNr"))
 
                         End If
 
@@ -304,7 +304,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("IntegrKlasseJN")) Then
                             strbl_leer = "0"
                         Else
-                            strbl_leer = MyClass.ca(row("IntegrKlasseJN"))
+                            strbl_leer = MyClass.RemoveLineBreaks(row("IntegrKlasseJN"))
                             If strbl_leer = "J" Then
                                 strbl_leer = "1"
                             Else
@@ -321,7 +321,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("IstPlanKlasseJN")) Then
                             strLO_Fachklasse_Schule_1_2 = "0"
                         Else
-                            strLO_Fachklasse_Schule_1_2 = MyClass.ca(row("IstPlanKlasseJN"))
+                            strLO_Fachklasse_Schule_1_2 = MyClass.RemoveLineBreaks(row("IstPlanKlasseJN"))
                             If strLO_Fachklasse_Schule_1_2 = "J" Then
                                 strLO_Fachklasse_Schule_1_2 = "1"
                             Else
@@ -338,7 +338,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("PlanKlasseBez")) Then
                             strKopplStunden = ""
                         Else
-                            strKopplStunden = MyClass.ca(row("PlanKlasseBez"))
+                            strKopplStunden = MyClass.RemoveLineBreaks(row("PlanKlasseBez"))
 
                         End If
                     Catch
@@ -350,7 +350,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("Bemerkung")) Then
                             strSchienenNr = ""
                         Else
-                            strSchienenNr = MyClass.ca(row("Bemerkung"))
+                            strSchienenNr = MyClass.RemoveLineBreaks(row("Bemerkung"))
                         End If
                     Catch
                         strSchienenNr = ""
@@ -362,7 +362,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("AnzUWochen")) Then
                             strLO_Klasse_Schule_1_2 = "0"
                         Else
-                            strLO_Klasse_Schule_1_2 = MyClass.ca(row("AnzUWochen"))
+                            strLO_Klasse_Schule_1_2 = MyClass.RemoveLineBreaks(row("AnzUWochen"))
 
                         End If
                     Catch
@@ -375,7 +375,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("OberstufeJN")) Then
                             strDefFestraum = "0"
                         Else
-                            strDefFestraum = MyClass.ca(row("OberstufeJN"))
+                            strDefFestraum = MyClass.RemoveLineBreaks(row("OberstufeJN"))
                             If strDefFestraum = "J" Then
                                 strDefFestraum = "1"
                             Else
@@ -394,7 +394,7 @@ Partial Public Class MasterForm
                         Else
                             ' Both class teacher columns hold the KLLehrerKZ / KLLehrerKZ2
                             ' values themselves, empty when null.
-                            strLeh1 = MyClass.ca(CStr(row("KLLehrerKZ")))
+                            strLeh1 = MyClass.RemoveLineBreaks(CStr(row("KLLehrerKZ")))
                         End If
                     Catch
                         strLeh1 = ""
@@ -406,7 +406,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("KLLehrerKZ2")) Then
                             strLeh2 = ""
                         Else
-                            strLeh2 = MyClass.ca(CStr(row("KLLehrerKZ2")))
+                            strLeh2 = MyClass.RemoveLineBreaks(CStr(row("KLLehrerKZ2")))
                         End If
                     Catch
                         strLeh2 = ""
@@ -419,7 +419,7 @@ Partial Public Class MasterForm
                             strHk = "0"
 
                         Else
-                            strHk = MyClass.ca(row("AussenstelleJN"))
+                            strHk = MyClass.RemoveLineBreaks(row("AussenstelleJN"))
                             If strHk = "J" Then
                                 strHk = "1"
                             Else
@@ -438,7 +438,7 @@ Partial Public Class MasterForm
                             ' A missing Jahrgang value is written as "0".
                             strMinSchnitt = "0"
                         Else
-                            strMinSchnitt = MyClass.ca(row("Jahrgang"))
+                            strMinSchnitt = MyClass.RemoveLineBreaks(row("Jahrgang"))
                         End If
 
                     Catch
@@ -489,7 +489,7 @@ Partial Public Class MasterForm
                         If IsDBNull(row("KlassenArt")) Then
                             str_KLKOPPL_LO_NR = "0"
                         Else
-                            str_KLKOPPL_LO_NR = MyClass.ca(row("KlassenArt"))
+                            str_KLKOPPL_LO_NR = MyClass.RemoveLineBreaks(row("KlassenArt"))
                             ' Value list 24 is built on the first non-null KlassenArt, from
                             ' the "KlassenArt" and "WL_WERTELISTE_ID" columns of m_dsKlasse.
                             ' Later rows reuse the same mapping.
@@ -512,7 +512,7 @@ Partial Public Class MasterForm
                             str_FK_LO_NR = "0"
                         Else
 
-                            str_FK_LO_NR = MyClass.ca(row("BeiListIgnorJN"))
+                            str_FK_LO_NR = MyClass.RemoveLineBreaks(row("BeiListIgnorJN"))
                             ' This flag is inverted against the others. "J" gives "0" and any
                             ' other value gives "1", e.g. "N" gives "1". A null gives "0" as
                             ' well.

@@ -210,7 +210,7 @@ Partial Public Class MasterForm
                             KZ = ""
                             swLE.Write("~")
                         Else
-                            KZ = ca(CStr(dtrR("LehrerKZ")))
+                            KZ = RemoveLineBreaks(CStr(dtrR("LehrerKZ")))
                             swLE.Write(KZ + "~")
                         End If
                     Catch ex As Exception
@@ -222,7 +222,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Geschlecht")) Then
                             lGeschlecht = "0"
                         Else
-                            lGeschlecht = ca(dtrR("Geschlecht"))
+                            lGeschlecht = RemoveLineBreaks(dtrR("Geschlecht"))
                             ' Geschlecht is turned into a 0/1 flag. "1" becomes "0", and every
                             ' other value, including an empty one, becomes "1". A null or
                             ' unreadable value gives "0".
@@ -235,7 +235,7 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        ' Titel is written as read, without passing through ca().
+                        ' Titel is written as read, without passing through RemoveLineBreaks().
                         If IsDBNull(dtrR("Titel")) Then nummer = "" Else nummer = CStr(dtrR("Titel"))
                         swLE.Write(nummer + "~")
                     Catch ex As Exception
@@ -243,7 +243,7 @@ Partial Public Class MasterForm
                         swLE.Write(nummer + "~")
                     End Try
                     Try
-                        If IsDBNull(dtrR("LehrerName")) Then Name = "" Else Name = ca(dtrR("LehrerName"))
+                        If IsDBNull(dtrR("LehrerName")) Then Name = "" Else Name = RemoveLineBreaks(dtrR("LehrerName"))
                         swLE.Write(Name + "~")
                         ' The progress line is added only after the name field has been written,
                         ' so a failed read adds no line.
@@ -254,7 +254,7 @@ Partial Public Class MasterForm
                         swLE.Write(Name + "~")
                     End Try
                     Try
-                        If IsDBNull(dtrR("LehrerVorname")) Then Vorname = "" Else Vorname = ca(dtrR("LehrerVorname"))
+                        If IsDBNull(dtrR("LehrerVorname")) Then Vorname = "" Else Vorname = RemoveLineBreaks(dtrR("LehrerVorname"))
                         swLE.Write(Vorname + "~")
                     Catch ex As Exception
                         Vorname = ""
@@ -266,11 +266,11 @@ Partial Public Class MasterForm
                             HausNummer = ""
                         Else
                             Strasse = CStr(dtrR("Privatstrasse"))
-                            ' HausNr gets the street as read. ca() is applied to both parts only
+                            ' HausNr gets the street as read. RemoveLineBreaks() is applied to both parts only
                             ' afterwards.
                             HausNummer = HausNr(Strasse)
-                            Strasse = ca(Strasse)
-                            HausNummer = ca(HausNummer)
+                            Strasse = RemoveLineBreaks(Strasse)
+                            HausNummer = RemoveLineBreaks(HausNummer)
                         End If
                         swLE.Write(Strasse + "~")
                         swLE.Write(HausNummer + "~")
@@ -280,14 +280,14 @@ Partial Public Class MasterForm
                         swLE.Write("~~")
                     End Try
                     Try
-                        If IsDBNull(dtrR("Bundesland")) Then lBuLand = "" Else lBuLand = ca(dtrR("Bundesland"))
+                        If IsDBNull(dtrR("Bundesland")) Then lBuLand = "" Else lBuLand = RemoveLineBreaks(dtrR("Bundesland"))
                         swLE.Write(lBuLand + "~")
                     Catch ex As Exception
                         lBuLand = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        If IsDBNull(dtrR("LandRegion")) Then lRegion = "" Else lRegion = ca(dtrR("LandRegion"))
+                        If IsDBNull(dtrR("LandRegion")) Then lRegion = "" Else lRegion = RemoveLineBreaks(dtrR("LandRegion"))
                         swLE.Write(lRegion + "~")
                     Catch ex As Exception
                         lRegion = ""
@@ -326,7 +326,7 @@ Partial Public Class MasterForm
                         str_Ortsteil_anf = ""
                     End Try
                     Try
-                        If IsDBNull(dtrR("PrivatPLZ")) Then lPLZ = "" Else lPLZ = ca(dtrR("PrivatPLZ"))
+                        If IsDBNull(dtrR("PrivatPLZ")) Then lPLZ = "" Else lPLZ = RemoveLineBreaks(dtrR("PrivatPLZ"))
                         swLE.Write(lPLZ + "~")
                     Catch ex As Exception
                         swLE.Write("~")
@@ -342,7 +342,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("NationKZ")) Then
                             lStaatsAngehID = "118"
                         Else
-                            NatKZRD = ca(dtrR("NationKZ"))
+                            NatKZRD = RemoveLineBreaks(dtrR("NationKZ"))
 
                             If NatKZRD = "000" Or NatKZRD.ToLower = "d" Or NatKZRD.ToLower = "dt" Then
                                 lStaatsAngehID = "118"
@@ -367,7 +367,7 @@ Partial Public Class MasterForm
                         Else
                             ' LehrerID is wrapped in single quotes. A null ID gives an empty field
                             ' without quotes.
-                            APersNr = "'" + ca(dtrR("LehrerID")) + "'"
+                            APersNr = "'" + RemoveLineBreaks(dtrR("LehrerID")) + "'"
                         End If
                         swLE.Write(APersNr + "~")
                     Catch ex As Exception
@@ -378,7 +378,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("PrivatTelefon")) Then
                             Telefon = ""
                         Else
-                            Telefon = ca(dtrR("PrivatTelefon"))
+                            Telefon = RemoveLineBreaks(dtrR("PrivatTelefon"))
                         End If
                         swLE.Write(Telefon + "~")
                     Catch ex As Exception
@@ -389,7 +389,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("PrivatHandy")) Then
                             Mobil = ""
                         Else
-                            Mobil = ca(dtrR("PrivatHandy"))
+                            Mobil = RemoveLineBreaks(dtrR("PrivatHandy"))
                         End If
                         swLE.Write(Mobil + "~")
                     Catch ex As Exception
@@ -400,7 +400,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Schultelefon")) Then
                             LNr = ""
                         Else
-                            LNr = ca(dtrR("Schultelefon"))
+                            LNr = RemoveLineBreaks(dtrR("Schultelefon"))
                         End If
                         swLE.Write(LNr + "~")
                     Catch ex As Exception
@@ -411,7 +411,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("PrivatFax")) Then
                             Telefax = ""
                         Else
-                            Telefax = ca(dtrR("PrivatFax"))
+                            Telefax = RemoveLineBreaks(dtrR("PrivatFax"))
                         End If
                         swLE.Write(Telefax + "~")
                     Catch ex As Exception
@@ -423,7 +423,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("privateEMail")) Then
                             MailPriv = ""
                         Else
-                            MailPriv = ca(dtrR("privateEMail"))
+                            MailPriv = RemoveLineBreaks(dtrR("privateEMail"))
                         End If
                         swLE.Write(MailPriv + "~")
                     Catch ex As Exception
@@ -435,7 +435,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Geburtsort")) Then
                             Geburtsort = ""
                         Else
-                            Geburtsort = ca(dtrR("Geburtsort"))
+                            Geburtsort = RemoveLineBreaks(dtrR("Geburtsort"))
                         End If
                         swLE.Write(Geburtsort + "~")
                     Catch ex As Exception
@@ -447,7 +447,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Passwort")) Then
                             PASS = ""
                         Else
-                            PASS = ca(dtrR("Passwort"))
+                            PASS = RemoveLineBreaks(dtrR("Passwort"))
                         End If
                         swLE.Write(PASS + "~")
                     Catch ex As Exception
@@ -459,7 +459,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("LehrerAmtsbez")) Then
                             Amtsbez = ""
                         Else
-                            Amtsbez = ca(dtrR("LehrerAmtsbez"))
+                            Amtsbez = RemoveLineBreaks(dtrR("LehrerAmtsbez"))
                         End If
                         swLE.Write(Amtsbez + "~")
                     Catch ex As Exception
@@ -473,7 +473,7 @@ Partial Public Class MasterForm
                             ' null and failure.
                             Perli = "0"
                         Else
-                            Perli = ca(dtrR("PersonalNummer"))
+                            Perli = RemoveLineBreaks(dtrR("PersonalNummer"))
                         End If
                         swLE.Write(Perli + "~")
                     Catch ex As Exception
@@ -485,7 +485,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Funktionsstelle")) Then
                             Fun_Stelle = ""
                         Else
-                            Fun_Stelle = ca(dtrR("Funktionsstelle"))
+                            Fun_Stelle = RemoveLineBreaks(dtrR("Funktionsstelle"))
                         End If
                         swLE.Write(Fun_Stelle + "~")
                     Catch ex As Exception
@@ -497,7 +497,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("GFunktionsstell")) Then
                             GFun_Stelle = ""
                         Else
-                            GFun_Stelle = ca(dtrR("GFunktionsstell"))
+                            GFun_Stelle = RemoveLineBreaks(dtrR("GFunktionsstell"))
                         End If
                         swLE.Write(GFun_Stelle + "~")
                     Catch ex As Exception
@@ -508,7 +508,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("AbtNr")) Then
                             Abteilung = ""
                         Else
-                            Abteilung = ca(dtrR("AbtNr"))
+                            Abteilung = RemoveLineBreaks(dtrR("AbtNr"))
                         End If
                         swLE.Write(Abteilung + "~")
                     Catch ex As Exception
@@ -519,7 +519,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Konfession")) Then
                             Konfession = ""
                         Else
-                            Konfession = ca(dtrR("Konfession"))
+                            Konfession = RemoveLineBreaks(dtrR("Konfession"))
                         End If
                         swLE.Write(Konfession + "~")
                     Catch ex As Exception
@@ -530,7 +530,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Familienstand")) Then
                             Familienstand = ""
                         Else
-                            ' Familienstand is converted by getFamilienStand instead of ca().
+                            ' Familienstand is converted by getFamilienStand instead of RemoveLineBreaks().
                             Familienstand = getFamilienStand(CStr(dtrR("Familienstand")))
 
                         End If
@@ -543,7 +543,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("EStatLehAnzKind")) Then
                             Kinder = ""
                         Else
-                            Kinder = ca(dtrR("EStatLehAnzKind"))
+                            Kinder = RemoveLineBreaks(dtrR("EStatLehAnzKind"))
                         End If
                         swLE.Write(Kinder + "~")
                     Catch ex As Exception
@@ -565,7 +565,7 @@ Partial Public Class MasterForm
                         swLE.Write("~")
                     End Try
                     Try
-                        Auswirkung_kat = ca(dtrR("BehindKategorie").ToString)
+                        Auswirkung_kat = RemoveLineBreaks(dtrR("BehindKategorie").ToString)
                         swLE.Write(Auswirkung_kat + "~")
                     Catch ex As Exception
                         Auswirkung_kat = ""
@@ -576,7 +576,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("BehinderGrad")) Then
                             Auswirkung_grad = ""
                         Else
-                            Auswirkung_grad = ca(dtrR("BehinderGrad"))
+                            Auswirkung_grad = RemoveLineBreaks(dtrR("BehinderGrad"))
                         End If
                         swLE.Write(Auswirkung_grad + "~")
                     Catch ex As Exception
@@ -588,7 +588,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("SchulEMail")) Then
                             EMAIL = ""
                         Else
-                            EMAIL = ca(dtrR("SchulEMail"))
+                            EMAIL = RemoveLineBreaks(dtrR("SchulEMail"))
                         End If
                         swLE.Write(EMAIL + "~")
                     Catch ex As Exception
@@ -600,7 +600,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("Lehrerzimmer")) Then
                             LehrZi_KZ = ""
                         Else
-                            LehrZi_KZ = ca(dtrR("Lehrerzimmer"))
+                            LehrZi_KZ = RemoveLineBreaks(dtrR("Lehrerzimmer"))
                         End If
                         swLE.Write(LehrZi_KZ + "~")
                     Catch ex As Exception
@@ -611,7 +611,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("LehrerPfad")) Then
                             LehrPath = ""
                         Else
-                            LehrPath = ca(dtrR("LehrerPfad"))
+                            LehrPath = RemoveLineBreaks(dtrR("LehrerPfad"))
                         End If
                         swLE.Write(LehrPath + "~")
                     Catch ex As Exception
@@ -623,7 +623,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("LehrerStatus")) Then
                             LehrStat = ""
                         Else
-                            LehrStat = ca(dtrR("LehrerStatus"))
+                            LehrStat = RemoveLineBreaks(dtrR("LehrerStatus"))
                         End If
                         swLE.Write(LehrStat + "~")
                     Catch ex As Exception
@@ -635,7 +635,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("DienstArt")) Then
                             DienstArtKZ = ""
                         Else
-                            DienstArtKZ = ca(dtrR("DienstArt"))
+                            DienstArtKZ = RemoveLineBreaks(dtrR("DienstArt"))
                         End If
                         swLE.Write(DienstArtKZ + "~")
                     Catch ex As Exception
@@ -646,7 +646,7 @@ Partial Public Class MasterForm
                         If IsDBNull(dtrR("StatKennziffer")) Then
                             StatKZiff = ""
                         Else
-                            StatKZiff = ca(dtrR("StatKennziffer").ToString)
+                            StatKZiff = RemoveLineBreaks(dtrR("StatKennziffer").ToString)
                         End If
                         swLE.Write(StatKZiff + "~")
                     Catch ex As Exception
@@ -663,7 +663,7 @@ Partial Public Class MasterForm
                     End Try
                     Try
 
-                        Namenszusatz = ca(dtrR("Namenszusatz").ToString)
+                        Namenszusatz = RemoveLineBreaks(dtrR("Namenszusatz").ToString)
                         swLE.Write(Namenszusatz + "~")
                     Catch ex As Exception
                         Namenszusatz = ""
@@ -688,7 +688,7 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        Ansparphase = ca(dtrR("Ansparphase").ToString)
+                        Ansparphase = RemoveLineBreaks(dtrR("Ansparphase").ToString)
                         swLE.Write(Ansparphase + "~")
                     Catch ex As Exception
                         Ansparphase = ""
@@ -699,7 +699,7 @@ Partial Public Class MasterForm
                         ' EStatLehAnzKind is written a second time here. The earlier Kinder field
                         ' and this one each occupy their own column, so neither can be dropped
                         ' without moving every later column.
-                        Kinder = ca(dtrR("EStatLehAnzKind").ToString) 'ESTATLEHANZKIND
+                        Kinder = RemoveLineBreaks(dtrR("EStatLehAnzKind").ToString) 'ESTATLEHANZKIND
                         swLE.Write(Kinder + "~")
                     Catch ex As Exception
                         Kinder = ""
@@ -763,9 +763,9 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        ' LBVArbeitsGebt, BehinderGrad and StellvertrStd are passed to ca() as the
+                        ' LBVArbeitsGebt, BehinderGrad and StellvertrStd are passed to RemoveLineBreaks() as the
                         ' raw column value, without ToString and without an IsDBNull check.
-                        ArbeitszeitProzentTF = ca(dtrR("LBVArbeitsGebt"))
+                        ArbeitszeitProzentTF = RemoveLineBreaks(dtrR("LBVArbeitsGebt"))
                         swLE.Write(ArbeitszeitProzentTF + "~")
                     Catch ex As Exception
                         ArbeitszeitProzentTF = "0"
@@ -774,7 +774,7 @@ Partial Public Class MasterForm
                     Try
                         ' BehinderGrad is written a second time here, this time without an
                         ' IsDBNull check.
-                        BehinderungProzentTF = ca(dtrR("BehinderGrad"))
+                        BehinderungProzentTF = RemoveLineBreaks(dtrR("BehinderGrad"))
                         swLE.Write(BehinderungProzentTF + "~")
                     Catch ex As Exception
                         BehinderungProzentTF = "0"
@@ -808,63 +808,63 @@ Partial Public Class MasterForm
                         swLE.Write("~")
                     End Try
                     Try
-                        Ansparphase_aktuell = ca(dtrR("StellvertrStd"))
+                        Ansparphase_aktuell = RemoveLineBreaks(dtrR("StellvertrStd"))
                         swLE.Write(Ansparphase_aktuell + "~")
                     Catch ex As Exception
                         Ansparphase_aktuell = "0"
                         swLE.Write("~")
                     End Try
                     Try
-                        StaatsAngeh = ca(dtrR("Geburtsname"))
+                        StaatsAngeh = RemoveLineBreaks(dtrR("Geburtsname"))
                         swLE.Write(StaatsAngeh + "~")
                     Catch ex As Exception
                         StaatsAngeh = "0"
                         swLE.Write("~")
                     End Try
                     Try
-                        Zahlungsmodalitaet = ca(dtrR("MauAbzuRech").ToString)
+                        Zahlungsmodalitaet = RemoveLineBreaks(dtrR("MauAbzuRech").ToString)
                         swLE.Write(Zahlungsmodalitaet + "~")
                     Catch ex As Exception
                         Zahlungsmodalitaet = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        AendZahlMudTermin = ca(dtrR("MauMinusLJ").ToString)
+                        AendZahlMudTermin = RemoveLineBreaks(dtrR("MauMinusLJ").ToString)
                         swLE.Write(AendZahlMudTermin + "~")
                     Catch ex As Exception
                         AendZahlMudTermin = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        AendZahlMudTermin = ca(dtrR("MauMinusVJ").ToString)
+                        AendZahlMudTermin = RemoveLineBreaks(dtrR("MauMinusVJ").ToString)
                         swLE.Write(AendZahlMudTermin + "~")
                     Catch ex As Exception
                         AendZahlMudTermin = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        AendZahlMudTermin = ca(dtrR("MauPlusVJ").ToString)
+                        AendZahlMudTermin = RemoveLineBreaks(dtrR("MauPlusVJ").ToString)
                         swLE.Write(AendZahlMudTermin + "~")
                     Catch ex As Exception
                         AendZahlMudTermin = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        AendZahlMudTermin = ca(dtrR("MauPlusLJ").ToString)
+                        AendZahlMudTermin = RemoveLineBreaks(dtrR("MauPlusLJ").ToString)
                         swLE.Write(AendZahlMudTermin + "~")
                     Catch ex As Exception
                         AendZahlMudTermin = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Perli = ca(dtrR("UanFremdSchu").ToString)
+                        Perli = RemoveLineBreaks(dtrR("UanFremdSchu").ToString)
                         swLE.Write(Perli + "~")
                     Catch ex As Exception
                         Perli = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        sattstnr = ca(dtrR("SNr").ToString)
+                        sattstnr = RemoveLineBreaks(dtrR("SNr").ToString)
                         swLE.Write(sattstnr + "~")
                     Catch ex As Exception
                         sattstnr = ""
@@ -873,63 +873,63 @@ Partial Public Class MasterForm
                     Try
                         ' StatKennziffer was already written further up; this is its second
                         ' column.
-                        NatKZRD = ca(dtrR("StatKennziffer").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("StatKennziffer").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        NatKZRD = ca(dtrR("ZNr").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("ZNr").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        State = ca(dtrR("DNr").ToString)
+                        State = RemoveLineBreaks(dtrR("DNr").ToString)
                         swLE.Write(State + "~")
                     Catch ex As Exception
                         State = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        NatKZRD = ca(dtrR("LANr").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("LANr").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        NatKZRD = ca(dtrR("LNr").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("LNr").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        NatKZRD = ca(dtrR("ANr").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("ANr").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        NatKZRD = ca(dtrR("FremdeSchule").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("FremdeSchule").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         NatKZRD = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        State = ca(dtrR("DeputatSoll").ToString)
+                        State = RemoveLineBreaks(dtrR("DeputatSoll").ToString)
                         swLE.Write(State + "~")
                     Catch ex As Exception
                         State = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        State = ca(dtrR("DeputatIst").ToString)
+                        State = RemoveLineBreaks(dtrR("DeputatIst").ToString)
                         swLE.Write(State + "~")
                     Catch ex As Exception
                         State = ""
@@ -952,20 +952,20 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        NatKZRD = ca(dtrR("PlusMinusStd").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("PlusMinusStd").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        NatKZRD = ca(dtrR("ZuHaltendStd").ToString)
+                        NatKZRD = RemoveLineBreaks(dtrR("ZuHaltendStd").ToString)
                         swLE.Write(NatKZRD + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
                     Try
-                        kein_lbv_lehrerJN = ca(dtrR("KeinLBVLehrerJN").ToString)
+                        kein_lbv_lehrerJN = RemoveLineBreaks(dtrR("KeinLBVLehrerJN").ToString)
                         ' Only "J" becomes "1". Any other value, an empty one or a read failure
                         ' gives "0". The DStellenRed1JN to 5JN blocks below use the same mapping.
                         If kein_lbv_lehrerJN = "J" Then kein_lbv_lehrerJN = "1" Else kein_lbv_lehrerJN = "0"
@@ -975,7 +975,7 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        statistiktext = ca(dtrR("StatistikText").ToString)
+                        statistiktext = RemoveLineBreaks(dtrR("StatistikText").ToString)
                         swLE.Write(statistiktext + "~")
                     Catch ex As Exception
                         swLE.Write("~")
@@ -985,42 +985,42 @@ Partial Public Class MasterForm
                         ' ErmassStdZiff1 to 5 go into the Ermes_stunden variables, and ErmassStd1
                         ' to 5 go into Ermes_stunden_ziff further down. The variable names are
                         ' crossed; the file order follows the column names.
-                        Ermes_stunden1 = ca(dtrR("ErmassStdZiff1").ToString)
+                        Ermes_stunden1 = RemoveLineBreaks(dtrR("ErmassStdZiff1").ToString)
                         swLE.Write(Ermes_stunden1 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        Ermes_stunden2 = ca(dtrR("ErmassStdZiff2").ToString)
+                        Ermes_stunden2 = RemoveLineBreaks(dtrR("ErmassStdZiff2").ToString)
                         swLE.Write(Ermes_stunden2 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        Ermes_stunden3 = ca(dtrR("ErmassStdZiff3").ToString)
+                        Ermes_stunden3 = RemoveLineBreaks(dtrR("ErmassStdZiff3").ToString)
                         swLE.Write(Ermes_stunden3 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        Ermes_stunden4 = ca(dtrR("ErmassStdZiff4").ToString)
+                        Ermes_stunden4 = RemoveLineBreaks(dtrR("ErmassStdZiff4").ToString)
                         swLE.Write(Ermes_stunden4 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        Ermes_stunden5 = ca(dtrR("ErmassStdZiff5").ToString)
+                        Ermes_stunden5 = RemoveLineBreaks(dtrR("ErmassStdZiff5").ToString)
                         swLE.Write(Ermes_stunden5 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
 
                     Try
-                        Reduk_grund1 = ca(dtrR("ReduktionGrund1").ToString)
+                        Reduk_grund1 = RemoveLineBreaks(dtrR("ReduktionGrund1").ToString)
                         swLE.Write(Reduk_grund1 + "~")
                     Catch ex As Exception
                         Reduk_grund1 = ""
@@ -1028,7 +1028,7 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        Reduk_grund2 = ca(dtrR("ReduktionGrund2").ToString)
+                        Reduk_grund2 = RemoveLineBreaks(dtrR("ReduktionGrund2").ToString)
                         swLE.Write(Reduk_grund2 + "~")
                     Catch ex As Exception
                         Reduk_grund2 = ""
@@ -1036,21 +1036,21 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        Reduk_grund3 = ca(dtrR("ReduktionGrund3").ToString)
+                        Reduk_grund3 = RemoveLineBreaks(dtrR("ReduktionGrund3").ToString)
                         swLE.Write(Reduk_grund3 + "~")
                     Catch ex As Exception
                         Reduk_grund3 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Reduk_grund4 = ca(dtrR("ReduktionGrund4").ToString)
+                        Reduk_grund4 = RemoveLineBreaks(dtrR("ReduktionGrund4").ToString)
                         swLE.Write(Reduk_grund4 + "~")
                     Catch ex As Exception
                         Reduk_grund4 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Reduk_grund5 = ca(dtrR("ReduktionGrund5").ToString)
+                        Reduk_grund5 = RemoveLineBreaks(dtrR("ReduktionGrund5").ToString)
                         swLE.Write(Reduk_grund5 + "~")
                     Catch ex As Exception
                         Reduk_grund5 = ""
@@ -1059,14 +1059,14 @@ Partial Public Class MasterForm
 
 
                     Try
-                        Ermes_stunden_ziff1 = ca(dtrR("ErmassStd1").ToString)
+                        Ermes_stunden_ziff1 = RemoveLineBreaks(dtrR("ErmassStd1").ToString)
                         swLE.Write(Ermes_stunden_ziff1 + "~")
                     Catch ex As Exception
                         Ermes_stunden_ziff1 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Ermes_stunden_ziff2 = ca(dtrR("ErmassStd2").ToString)
+                        Ermes_stunden_ziff2 = RemoveLineBreaks(dtrR("ErmassStd2").ToString)
                         swLE.Write(Ermes_stunden_ziff2 + "~")
                     Catch ex As Exception
                         Ermes_stunden_ziff2 = ""
@@ -1074,28 +1074,28 @@ Partial Public Class MasterForm
                     End Try
 
                     Try
-                        Ermes_stunden_ziff3 = ca(dtrR("ErmassStd3").ToString)
+                        Ermes_stunden_ziff3 = RemoveLineBreaks(dtrR("ErmassStd3").ToString)
                         swLE.Write(Ermes_stunden_ziff3 + "~")
                     Catch ex As Exception
                         Ermes_stunden_ziff3 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Ermes_stunden_ziff4 = ca(dtrR("ErmassStd4").ToString)
+                        Ermes_stunden_ziff4 = RemoveLineBreaks(dtrR("ErmassStd4").ToString)
                         swLE.Write(Ermes_stunden_ziff4 + "~")
                     Catch ex As Exception
                         Ermes_stunden_ziff4 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        Ermes_stunden_ziff5 = ca(dtrR("ErmassStd5").ToString)
+                        Ermes_stunden_ziff5 = RemoveLineBreaks(dtrR("ErmassStd5").ToString)
                         swLE.Write(Ermes_stunden_ziff5 + "~")
                     Catch ex As Exception
                         Ermes_stunden_ziff5 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        stellen_anteil_reduziert1JN = ca(dtrR("DStellenRed1JN").ToString)
+                        stellen_anteil_reduziert1JN = RemoveLineBreaks(dtrR("DStellenRed1JN").ToString)
                         If stellen_anteil_reduziert1JN = "J" Then stellen_anteil_reduziert1JN = "1" Else stellen_anteil_reduziert1JN = "0"
                         swLE.Write(stellen_anteil_reduziert1JN + "~")
                     Catch ex As Exception
@@ -1103,7 +1103,7 @@ Partial Public Class MasterForm
                         swLE.Write("0~")
                     End Try
                     Try
-                        stellen_anteil_reduziert2JN = ca(dtrR("DStellenRed2JN").ToString)
+                        stellen_anteil_reduziert2JN = RemoveLineBreaks(dtrR("DStellenRed2JN").ToString)
                         If stellen_anteil_reduziert2JN = "J" Then stellen_anteil_reduziert2JN = "1" Else stellen_anteil_reduziert2JN = "0"
                         swLE.Write(stellen_anteil_reduziert2JN + "~")
                     Catch ex As Exception
@@ -1111,7 +1111,7 @@ Partial Public Class MasterForm
                         swLE.Write("0~")
                     End Try
                     Try
-                        stellen_anteil_reduziert3JN = ca(dtrR("DStellenRed3JN").ToString)
+                        stellen_anteil_reduziert3JN = RemoveLineBreaks(dtrR("DStellenRed3JN").ToString)
                         If stellen_anteil_reduziert3JN = "J" Then stellen_anteil_reduziert3JN = "1" Else stellen_anteil_reduziert3JN = "0"
                         swLE.Write(stellen_anteil_reduziert3JN + "~")
                     Catch ex As Exception
@@ -1119,7 +1119,7 @@ Partial Public Class MasterForm
                         swLE.Write("0~")
                     End Try
                     Try
-                        stellen_anteil_reduziert4JN = ca(dtrR("DStellenRed4JN").ToString)
+                        stellen_anteil_reduziert4JN = RemoveLineBreaks(dtrR("DStellenRed4JN").ToString)
                         If stellen_anteil_reduziert4JN = "J" Then stellen_anteil_reduziert4JN = "1" Else stellen_anteil_reduziert4JN = "0"
                         swLE.Write(stellen_anteil_reduziert4JN + "~")
                     Catch ex As Exception
@@ -1127,7 +1127,7 @@ Partial Public Class MasterForm
                         swLE.Write("0~")
                     End Try
                     Try
-                        stellen_anteil_reduziert5JN = ca(dtrR("DStellenRed5JN").ToString)
+                        stellen_anteil_reduziert5JN = RemoveLineBreaks(dtrR("DStellenRed5JN").ToString)
                         If stellen_anteil_reduziert5JN = "J" Then stellen_anteil_reduziert5JN = "1" Else stellen_anteil_reduziert5JN = "0"
                         swLE.Write(stellen_anteil_reduziert5JN + "~")
                     Catch ex As Exception
@@ -1136,7 +1136,7 @@ Partial Public Class MasterForm
                     End Try
                     Try
                         ' The ReduktionVon and ReduktionBis columns are written through ToString
-                        ' only, without ca(), like the other date columns.
+                        ' only, without RemoveLineBreaks(), like the other date columns.
                         Reduk_von1 = dtrR("ReduktionVon1").ToString
                         swLE.Write(Reduk_von1 + "~")
                     Catch ex As Exception
@@ -1206,72 +1206,72 @@ Partial Public Class MasterForm
                         Reduk_bis5 = ""
                         swLE.Write("~")
                     End Try
-                    ' ZusBemErmaes1 is passed to ca() as the raw value, while ZusBemErmaes2 to 5
+                    ' ZusBemErmaes1 is passed to RemoveLineBreaks() as the raw value, while ZusBemErmaes2 to 5
                     ' go through ToString first.
                     Try
-                        zusatzbemerk_ermes1 = ca(dtrR("ZusBemErmaes1"))
+                        zusatzbemerk_ermes1 = RemoveLineBreaks(dtrR("ZusBemErmaes1"))
                         swLE.Write(zusatzbemerk_ermes1 + "~")
                     Catch ex As Exception
                         swLE.Write("~")
                     End Try
                     Try
-                        zusatzbemerk_ermes2 = ca(dtrR("ZusBemErmaes2").ToString)
+                        zusatzbemerk_ermes2 = RemoveLineBreaks(dtrR("ZusBemErmaes2").ToString)
                         swLE.Write(zusatzbemerk_ermes2 + "~")
                     Catch ex As Exception
                         zusatzbemerk_ermes2 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        zusatzbemerk_ermes3 = ca(dtrR("ZusBemErmaes3").ToString)
+                        zusatzbemerk_ermes3 = RemoveLineBreaks(dtrR("ZusBemErmaes3").ToString)
                         swLE.Write(zusatzbemerk_ermes3 + "~")
                     Catch ex As Exception
                         zusatzbemerk_ermes3 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        zusatzbemerk_ermes4 = ca(dtrR("ZusBemErmaes4").ToString)
+                        zusatzbemerk_ermes4 = RemoveLineBreaks(dtrR("ZusBemErmaes4").ToString)
                         swLE.Write(zusatzbemerk_ermes4 + "~")
                     Catch ex As Exception
                         zusatzbemerk_ermes4 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        zusatzbemerk_ermes5 = ca(dtrR("ZusBemErmaes5").ToString)
+                        zusatzbemerk_ermes5 = RemoveLineBreaks(dtrR("ZusBemErmaes5").ToString)
                         swLE.Write(zusatzbemerk_ermes5 + "~")
                     Catch ex As Exception
                         zusatzbemerk_ermes5 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        PoolRD1 = ca(dtrR("RedPool1").ToString)
+                        PoolRD1 = RemoveLineBreaks(dtrR("RedPool1").ToString)
                         swLE.Write(PoolRD1 + "~")
                     Catch ex As Exception
                         PoolRD1 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        PoolRD2 = ca(dtrR("RedPool2").ToString)
+                        PoolRD2 = RemoveLineBreaks(dtrR("RedPool2").ToString)
                         swLE.Write(PoolRD2 + "~")
                     Catch ex As Exception
                         PoolRD2 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        PoolRD3 = ca(dtrR("RedPool3").ToString)
+                        PoolRD3 = RemoveLineBreaks(dtrR("RedPool3").ToString)
                         swLE.Write(PoolRD3 + "~")
                     Catch ex As Exception
                         PoolRD3 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        PoolRD4 = ca(dtrR("RedPool4").ToString)
+                        PoolRD4 = RemoveLineBreaks(dtrR("RedPool4").ToString)
                         swLE.Write(PoolRD4 + "~")
                     Catch ex As Exception
                         PoolRD4 = ""
                         swLE.Write("~")
                     End Try
                     Try
-                        PoolRD5 = ca(dtrR("RedPool5").ToString)
+                        PoolRD5 = RemoveLineBreaks(dtrR("RedPool5").ToString)
                         swLE.Write(PoolRD5 + "~")
                     Catch ex As Exception
                         PoolRD5 = ""

@@ -539,7 +539,7 @@ WriteRoot:
     ''' <summary>
     ''' Removes every CR and LF. Because Item is ByRef, the caller's variable is also changed.
     ''' </summary>
-    Public Function ca(ByRef Item As String) As String
+    Public Function RemoveLineBreaks(ByRef Item As String) As String
         Try
             Item = Item.Replace(vbCr, "")
             Return Item.Replace(vbLf, "")

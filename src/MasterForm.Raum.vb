@@ -121,7 +121,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("RaumText")) Then
                                         RaumText = ""
                                     Else
-                                        RaumText = ca(drr.Item("RaumText"))
+                                        RaumText = RemoveLineBreaks(drr.Item("RaumText"))
                                     End If
                                     fs.Write(RaumText & "~")
                                     Me.lbxInfo.SetSelected(Me.lbxInfo.Items.Count - 1, True)
@@ -142,7 +142,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("QM")) Then
                                         QM = ""
                                     Else
-                                        QM = ca(drr.Item("QM"))
+                                        QM = RemoveLineBreaks(drr.Item("QM"))
                                     End If
                                     fs.Write(QM & "~")
 
@@ -154,7 +154,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("RaumArt")) Then
                                         RaumArt = ""
                                     Else
-                                        RaumArt = ca(drr.Item("RaumArt"))
+                                        RaumArt = RemoveLineBreaks(drr.Item("RaumArt"))
                                     End If
 
 
@@ -169,7 +169,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("AbtNr")) Then
                                         AbtNr = ""
                                     Else
-                                        AbtNr = ca(drr.Item("AbtNr"))
+                                        AbtNr = RemoveLineBreaks(drr.Item("AbtNr"))
                                     End If
                                     fs.Write(AbtNr & "~")
 
@@ -182,7 +182,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("LehrerKZ")) Then
                                         LehrerKZ = ""
                                     Else
-                                        LehrerKZ = ca(drr.Item("LehrerKZ"))
+                                        LehrerKZ = RemoveLineBreaks(drr.Item("LehrerKZ"))
                                     End If
                                     fs.Write(LehrerKZ & "~")
 
@@ -195,7 +195,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("GebaudeTeil")) Then
                                         GebaudeTeil = ""
                                     Else
-                                        GebaudeTeil = ca(drr.Item("GebaudeTeil"))
+                                        GebaudeTeil = RemoveLineBreaks(drr.Item("GebaudeTeil"))
                                     End If
                                     fs.Write(GebaudeTeil & "~")
 
@@ -233,7 +233,7 @@ Partial Public Class MasterForm
                                         Telefon = ""
                                         TelefonJN = "0"
                                     Else
-                                        ' Telefon is written as read, without going through ca,
+                                        ' Telefon is written as read, without going through RemoveLineBreaks,
                                         ' unlike the other text fields.
                                         Telefon = drr.Item("Telefon")
                                         TelefonJN = "1"
@@ -314,7 +314,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("RaumNr")) Then 'Raum_Nr
                                         RaumNr = ""
                                     Else
-                                        RaumNr = ca(drr.Item("RaumNr"))
+                                        RaumNr = RemoveLineBreaks(drr.Item("RaumNr"))
                                     End If
                                     fs.Write(RaumNr & "~")
                                 Catch ex As System.Exception
@@ -326,7 +326,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("SchluesselNr")) Then 'SchluesselNr
                                         SchluesselNr = ""
                                     Else
-                                        SchluesselNr = ca(drr.Item("SchluesselNr"))
+                                        SchluesselNr = RemoveLineBreaks(drr.Item("SchluesselNr"))
                                     End If
                                     fs.Write(SchluesselNr & "~")
                                 Catch ex As System.Exception
@@ -338,7 +338,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("MaxSchulZahl")) Then
                                         MaxSchulZahl = ""
                                     Else
-                                        MaxSchulZahl = ca(drr.Item("MaxSchulZahl"))
+                                        MaxSchulZahl = RemoveLineBreaks(drr.Item("MaxSchulZahl"))
                                     End If
                                     fs.Write(MaxSchulZahl & "~")
                                 Catch ex As System.Exception
@@ -350,7 +350,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("SchluesselNrEV")) Then 'SchluesselNrEV
                                         SchluesselNrEV = ""
                                     Else
-                                        SchluesselNrEV = ca(drr.Item("SchluesselNrEV"))
+                                        SchluesselNrEV = RemoveLineBreaks(drr.Item("SchluesselNrEV"))
                                     End If
                                     fs.Write(SchluesselNrEV & "~")
                                 Catch ex As System.Exception
@@ -362,7 +362,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("SchluesselNrSch")) Then
                                         SchluesselNrSch = ""
                                     Else
-                                        SchluesselNrSch = ca(drr.Item("SchluesselNrSch"))
+                                        SchluesselNrSch = RemoveLineBreaks(drr.Item("SchluesselNrSch"))
                                     End If
                                     fs.Write(SchluesselNrSch & "~")
                                 Catch ex As System.Exception
@@ -374,7 +374,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("Bemerkung")) Then
                                         Bemerkung = ""
                                     Else
-                                        Bemerkung = ca(drr.Item("Bemerkung"))
+                                        Bemerkung = RemoveLineBreaks(drr.Item("Bemerkung"))
                                     End If
                                     fs.Write(Bemerkung & "~")
                                 Catch ex As System.Exception
@@ -386,7 +386,7 @@ Partial Public Class MasterForm
                                     If IsDBNull(drr.Item("HauptSchArt")) Then
                                         HauptSchArt = ""
                                     Else
-                                        HauptSchArt = ca(drr.Item("HauptSchArt"))
+                                        HauptSchArt = RemoveLineBreaks(drr.Item("HauptSchArt"))
                                     End If
                                     ' The last field uses WriteLine, so each room is one line of
                                     ' 18 fields, each followed by a tilde, including the last. The

@@ -258,7 +258,7 @@ Partial Public Class MasterForm
                 Try
                     ' A missing or unreadable class is written as "unbekannt" rather than left
                     ' empty.
-                    If IsDBNull(dr("KlassenKZ")) Then Klassenname = "unbekannt" Else Klassenname = ca(CStr(dr("KlassenKZ")))
+                    If IsDBNull(dr("KlassenKZ")) Then Klassenname = "unbekannt" Else Klassenname = RemoveLineBreaks(CStr(dr("KlassenKZ")))
                 Catch ex As Exception
                     Klassenname = "unbekannt"
                 End Try
@@ -274,7 +274,7 @@ Partial Public Class MasterForm
                 objWriter.Write(Schueler_ID & "~")
 
                 Try
-                    If IsDBNull(dr("Anrede")) Then Anrede = "" Else Anrede = ca(dr("Anrede"))
+                    If IsDBNull(dr("Anrede")) Then Anrede = "" Else Anrede = RemoveLineBreaks(dr("Anrede"))
 
                 Catch ex As Exception
                     Anrede = ""
@@ -282,14 +282,14 @@ Partial Public Class MasterForm
                 objWriter.Write(Anrede & "~")
 
                 Try
-                    If IsDBNull(dr("Schuelername")) Then Name = "" Else Name = ca(dr("Schuelername"))
+                    If IsDBNull(dr("Schuelername")) Then Name = "" Else Name = RemoveLineBreaks(dr("Schuelername"))
                 Catch ex As Exception
                     Name = ""
                 End Try
                 objWriter.Write(Name & "~")
 
                 Try
-                    If IsDBNull(dr("Namenszusatz")) Then NamZus = "" Else NamZus = ca(dr("Namenszusatz"))
+                    If IsDBNull(dr("Namenszusatz")) Then NamZus = "" Else NamZus = RemoveLineBreaks(dr("Namenszusatz"))
                 Catch ex As Exception
                     NamZus = ""
                 End Try
@@ -297,7 +297,7 @@ Partial Public Class MasterForm
 
 
                 Try
-                    If IsDBNull(dr("Vorname")) Then Vorname = "" Else Vorname = ca(dr("Vorname"))
+                    If IsDBNull(dr("Vorname")) Then Vorname = "" Else Vorname = RemoveLineBreaks(dr("Vorname"))
                 Catch ex As Exception
                     Vorname = ""
                 End Try
@@ -326,12 +326,12 @@ Partial Public Class MasterForm
                         Hausnummer = ""
                     Else
                         Strasse = dr("Strasse")
-                        ' HausNr receives the street value before ca is applied, and ca is applied
+                        ' HausNr receives the street value before RemoveLineBreaks is applied, and RemoveLineBreaks is applied
                         ' to both parts only afterwards. Changing this order would give HausNr the
                         ' processed string instead of the raw one.
                         Hausnummer = HausNr(Strasse)
-                        Strasse = ca(Strasse)
-                        Hausnummer = ca(Hausnummer)
+                        Strasse = RemoveLineBreaks(Strasse)
+                        Hausnummer = RemoveLineBreaks(Hausnummer)
                     End If
                 Catch ex As Exception
                     Strasse = ""
@@ -340,14 +340,14 @@ Partial Public Class MasterForm
                 objWriter.Write(Strasse & "~" & Hausnummer & "~")
 
                 Try
-                    If IsDBNull(dr("BlandWohnort")) Then BlandWohnort = "" Else BlandWohnort = ca(dr("BlandWohnort"))
+                    If IsDBNull(dr("BlandWohnort")) Then BlandWohnort = "" Else BlandWohnort = RemoveLineBreaks(dr("BlandWohnort"))
                 Catch ex As Exception
                     BlandWohnort = ""
                 End Try
                 objWriter.Write(BlandWohnort & "~")
 
                 Try
-                    If IsDBNull(dr("BundLand")) Then BundLand = "" Else BundLand = ca(dr("BundLand"))
+                    If IsDBNull(dr("BundLand")) Then BundLand = "" Else BundLand = RemoveLineBreaks(dr("BundLand"))
                 Catch ex As Exception
                     BundLand = ""
                 End Try
@@ -387,19 +387,19 @@ Partial Public Class MasterForm
                     Wohnort = ""
                     StrName = ""
                 End Try
-                ' In this field ca is applied at write time rather than when the value is read, so
+                ' In this field RemoveLineBreaks is applied at write time rather than when the value is read, so
                 ' Wohnort and StrName are mapped in their raw form above.
-                objWriter.Write(ca(Wohnort) & "~" & ca(StrName) & "~")
+                objWriter.Write(RemoveLineBreaks(Wohnort) & "~" & RemoveLineBreaks(StrName) & "~")
 
                 Try
-                    If IsDBNull(dr("PLZ")) Then PLZ = "" Else PLZ = ca(dr("PLZ"))
+                    If IsDBNull(dr("PLZ")) Then PLZ = "" Else PLZ = RemoveLineBreaks(dr("PLZ"))
                 Catch ex As Exception
                     PLZ = ""
                 End Try
                 objWriter.Write(PLZ & "~")
 
                 Try
-                    If IsDBNull(dr("Bild")) Then Bild = "" Else Bild = ca(dr("Bild"))
+                    If IsDBNull(dr("Bild")) Then Bild = "" Else Bild = RemoveLineBreaks(dr("Bild"))
                 Catch ex As Exception
                     Bild = ""
                 End Try
@@ -420,32 +420,32 @@ Partial Public Class MasterForm
                 Catch ex As Exception
                     Telefon = ""
                 End Try
-                objWriter.Write(ca(Telefon) & "~")
+                objWriter.Write(RemoveLineBreaks(Telefon) & "~")
 
                 Try
-                    If IsDBNull(dr("ProfilESID")) Then TeilnReligion = "0" Else TeilnReligion = ca(dr("ProfilESID"))
+                    If IsDBNull(dr("ProfilESID")) Then TeilnReligion = "0" Else TeilnReligion = RemoveLineBreaks(dr("ProfilESID"))
                 Catch Ex As Exception
                     TeilnReligion = "0"
                 End Try
-                objWriter.Write(ca(TeilnReligion) & "~")
+                objWriter.Write(RemoveLineBreaks(TeilnReligion) & "~")
 
                 Try
-                    If IsDBNull(dr("HandyNr")) Then Konf = "" Else Konf = ca(dr("HandyNr"))
+                    If IsDBNull(dr("HandyNr")) Then Konf = "" Else Konf = RemoveLineBreaks(dr("HandyNr"))
                 Catch ex As Exception
                     Konf = ""
                 End Try
 
-                objWriter.Write(ca(Konf) & "~")
+                objWriter.Write(RemoveLineBreaks(Konf) & "~")
 
                 Try
-                    If IsDBNull(dr("Telefax")) Then Geburtsort = "" Else Geburtsort = ca(dr("Telefax"))
+                    If IsDBNull(dr("Telefax")) Then Geburtsort = "" Else Geburtsort = RemoveLineBreaks(dr("Telefax"))
                 Catch ex As Exception
                     Geburtsort = ""
                 End Try
                 objWriter.Write(Geburtsort & "~")
 
                 Try
-                    If IsDBNull(dr("SchuleMail")) Then SchuleMail = "" Else SchuleMail = ca(dr("SchuleMail"))
+                    If IsDBNull(dr("SchuleMail")) Then SchuleMail = "" Else SchuleMail = RemoveLineBreaks(dr("SchuleMail"))
                 Catch ex As Exception
                     SchuleMail = ""
                 End Try
@@ -467,7 +467,7 @@ Partial Public Class MasterForm
                         ' alone selects the mapping, so the numbers 33, 26, 39, 64 and 90 must
                         ' stay paired with their columns. A null TeilnReligionIn gives "KE".
                         If m_WL_Mapper.CheckWLInitialised(33) = False Then GetWertelisteMapperInit(dsExcel, 33, "TeilnReligionIn", "WL_SCHLUESSEL")
-                        ReligionsTeilnahme = m_WL_Mapper.GetMappendValueForWL(ca(dr("TeilnReligionIn")), 33)
+                        ReligionsTeilnahme = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("TeilnReligionIn")), 33)
                     End If
                 Catch ex As Exception
                     ReligionsTeilnahme = "KE"
@@ -479,7 +479,7 @@ Partial Public Class MasterForm
                         Konfession = ""
                     Else
                         If m_WL_Mapper.CheckWLInitialised(26) = False Then GetWertelisteMapperInit(dsExcel, 26, "KonfessKnz", "WL_SCHLUESSEL")
-                        Konfession = m_WL_Mapper.GetMappendValueForWL(ca(dr("KonfessKnz")), 26)
+                        Konfession = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("KonfessKnz")), 26)
                     End If
                 Catch ex As Exception
                     Konfession = ""
@@ -487,7 +487,7 @@ Partial Public Class MasterForm
                 objWriter.Write(Konfession & "~")
 
                 Try
-                    If IsDBNull(dr("Geburtsort")) Then GebOrt = "" Else GebOrt = ca(dr("Geburtsort"))
+                    If IsDBNull(dr("Geburtsort")) Then GebOrt = "" Else GebOrt = RemoveLineBreaks(dr("Geburtsort"))
                 Catch ex As Exception
                     GebOrt = ""
                 End Try
@@ -506,7 +506,7 @@ Partial Public Class MasterForm
                         Muttersprache = ""
                         strSprache1 = ""
                     Else
-                        Muttersprache = m_WL_Mapper.GetMappendValueForWL(ca(dr("Sprache1")), 90)
+                        Muttersprache = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("Sprache1")), 90)
                     End If
                 Catch ex As Exception
                     Muttersprache = ""
@@ -519,7 +519,7 @@ Partial Public Class MasterForm
                         Passwort = ""
                         strSprache = ""
                     Else
-                        Passwort = m_WL_Mapper.GetMappendValueForWL(ca(dr("Sprache2")), 90)
+                        Passwort = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("Sprache2")), 90)
                     End If
                 Catch ex As Exception
                     Passwort = ""
@@ -533,7 +533,7 @@ Partial Public Class MasterForm
                         Firma = ""
                         strSprache2 = ""
                     Else
-                        Firma = m_WL_Mapper.GetMappendValueForWL(ca(dr("Sprache3")), 90)
+                        Firma = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("Sprache3")), 90)
                     End If
                 Catch ex As Exception
                     Firma = ""
@@ -563,7 +563,7 @@ Partial Public Class MasterForm
                         Berufsbez = ""
                     Else
                         If m_WL_Mapper.CheckWLInitialised(39) = False Then GetWertelisteMapperInit(dsExcel, 39, "Muttersprache", "WL_SCHLUESSEL")
-                        Berufsbez = m_WL_Mapper.GetMappendValueForWL(ca(dr("Muttersprache")), 39)
+                        Berufsbez = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("Muttersprache")), 39)
                     End If
                 Catch ex As Exception
                     Berufsbez = ""
@@ -573,7 +573,7 @@ Partial Public Class MasterForm
 
                 Try
                     ' A null value in this field gives "N" rather than an empty string.
-                    If IsDBNull(dr("Passwort")) Then Berufsfeld = "N" Else Berufsfeld = ca(dr("Passwort"))
+                    If IsDBNull(dr("Passwort")) Then Berufsfeld = "N" Else Berufsfeld = RemoveLineBreaks(dr("Passwort"))
                 Catch ex As Exception
                     Berufsfeld = "N"
                 End Try
@@ -585,7 +585,7 @@ Partial Public Class MasterForm
                         ' The company id is written with a leading minus, so 42 becomes "-42". A
                         ' null value gives "0" without a sign.
                         Dim Minus As String = "-"
-                        Herkunseg = Minus & ca(dr("FirmaId"))
+                        Herkunseg = Minus & RemoveLineBreaks(dr("FirmaId"))
                     End If
                 Catch ex As Exception
                     Herkunseg = "0"
@@ -593,27 +593,27 @@ Partial Public Class MasterForm
                 objWriter.Write(Herkunseg & "~")
 
                 Try
-                    If IsDBNull(dr("BerufsNr")) Then EntlassAusSchul = "" Else EntlassAusSchul = ca(dr("BerufsNr"))
+                    If IsDBNull(dr("BerufsNr")) Then EntlassAusSchul = "" Else EntlassAusSchul = RemoveLineBreaks(dr("BerufsNr"))
                 Catch ex As Exception
                     EntlassAusSchul = ""
                 End Try
                 objWriter.Write(EntlassAusSchul & "~")
 
                 Try
-                    If IsDBNull(dr("BerufsBezeichng")) Then BeginnAusbild = "" Else BeginnAusbild = ca(dr("BerufsBezeichng"))
+                    If IsDBNull(dr("BerufsBezeichng")) Then BeginnAusbild = "" Else BeginnAusbild = RemoveLineBreaks(dr("BerufsBezeichng"))
                 Catch ex As Exception
                     BeginnAusbild = ""
                 End Try
                 objWriter.Write(BeginnAusbild & "~")
 
                 Try
-                    If IsDBNull(dr("Berufsfeld")) Then EndeAusbild = "" Else EndeAusbild = ca(dr("Berufsfeld"))
+                    If IsDBNull(dr("Berufsfeld")) Then EndeAusbild = "" Else EndeAusbild = RemoveLineBreaks(dr("Berufsfeld"))
                 Catch ex As Exception
                     EndeAusbild = ""
                 End Try
                 objWriter.Write(EndeAusbild & "~")
                 Try
-                    If IsDBNull(dr("Herkunftsart")) Then Anlage = "" Else Anlage = ca(dr("Herkunftsart"))
+                    If IsDBNull(dr("Herkunftsart")) Then Anlage = "" Else Anlage = RemoveLineBreaks(dr("Herkunftsart"))
                 Catch ex As Exception
                     Anlage = ""
                 End Try
@@ -701,14 +701,14 @@ Partial Public Class MasterForm
                 objWriter.Write(EintrittAusbDat & "~")
 
                 Try
-                    If IsDBNull(dr("Vorbildung")) Then Vorbildung = "" Else Vorbildung = ca(dr("Vorbildung"))
+                    If IsDBNull(dr("Vorbildung")) Then Vorbildung = "" Else Vorbildung = RemoveLineBreaks(dr("Vorbildung"))
                 Catch ex As Exception
                     Vorbildung = ""
                 End Try
                 objWriter.Write(Vorbildung & "~")
 
                 Try
-                    If IsDBNull(dr("AngBildAbschlus")) Then AngBildABschluss = "" Else AngBildABschluss = ca(dr("AngBildAbschlus"))
+                    If IsDBNull(dr("AngBildAbschlus")) Then AngBildABschluss = "" Else AngBildABschluss = RemoveLineBreaks(dr("AngBildAbschlus"))
                 Catch ex As Exception
                     AngBildABschluss = ""
                 End Try
@@ -737,14 +737,14 @@ Partial Public Class MasterForm
                 objWriter.Write(PruefDat & "~")
 
                 Try
-                    If IsDBNull(dr("PruefungsNote")) Then PruefungsNote = 0 Else PruefungsNote = ca(dr("PruefungsNote"))
+                    If IsDBNull(dr("PruefungsNote")) Then PruefungsNote = 0 Else PruefungsNote = RemoveLineBreaks(dr("PruefungsNote"))
                 Catch ex As Exception
                     PruefungsNote = 666
                 End Try
                 objWriter.Write(PruefungsNote.ToString & "~")
 
                 Try
-                    If IsDBNull(dr("PruefungsPunkte")) Then PruefungsPunkte = 0 Else PruefungsPunkte = ca(dr("PruefungsPunkte"))
+                    If IsDBNull(dr("PruefungsPunkte")) Then PruefungsPunkte = 0 Else PruefungsPunkte = RemoveLineBreaks(dr("PruefungsPunkte"))
                 Catch ex As Exception
                     PruefungsPunkte = 666
                 End Try
@@ -779,7 +779,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("VorvertragJN")) Then
                         VorvertragJN = "0"
                     Else
-                        VorvertragJN = ca(dr("VorvertragJN"))
+                        VorvertragJN = RemoveLineBreaks(dr("VorvertragJN"))
                         If VorvertragJN = "J" Then VorvertragJN = "1" Else VorvertragJN = "0"
                     End If
                 Catch ex As Exception
@@ -788,14 +788,14 @@ Partial Public Class MasterForm
                 objWriter.Write(VorvertragJN & "~")
 
                 Try
-                    If IsDBNull(dr("EStatID")) Then EStatID = "0" Else EStatID = ca(dr("EStatID"))
+                    If IsDBNull(dr("EStatID")) Then EStatID = "0" Else EStatID = RemoveLineBreaks(dr("EStatID"))
                 Catch ex As Exception
                     EStatID = "0"
                 End Try
                 objWriter.Write(EStatID & "~")
 
                 Try
-                    If IsDBNull(dr("ESAdresseID")) Then ESAdresseID = "0" Else ESAdresseID = ca(dr("ESAdresseID"))
+                    If IsDBNull(dr("ESAdresseID")) Then ESAdresseID = "0" Else ESAdresseID = RemoveLineBreaks(dr("ESAdresseID"))
                 Catch ex As Exception
                     ESAdresseID = "0"
                 End Try
@@ -806,7 +806,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("ESFSFID1")) Then
                         strSprache1 = "0"
                     Else
-                        strSprache1 = ca(dr("ESFSFID1"))
+                        strSprache1 = RemoveLineBreaks(dr("ESFSFID1"))
                     End If
                 Catch ex As Exception
                     strSprache1 = "0"
@@ -814,7 +814,7 @@ Partial Public Class MasterForm
                 objWriter.Write(strSprache1 & "~")
 
                 Try
-                    If IsDBNull(dr("ESFSFID2")) Then strSprache = "0" Else strSprache = ca(dr("ESFSFID2"))
+                    If IsDBNull(dr("ESFSFID2")) Then strSprache = "0" Else strSprache = RemoveLineBreaks(dr("ESFSFID2"))
                 Catch ex As Exception
                     strSprache = "0"
                 End Try
@@ -824,7 +824,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("ESFSFID3")) Then
                         strSprache2 = "0"
                     Else
-                        strSprache2 = ca(dr("ESFSFID3"))
+                        strSprache2 = RemoveLineBreaks(dr("ESFSFID3"))
                     End If
                 Catch ex As Exception
                     strSprache2 = "0"
@@ -832,21 +832,21 @@ Partial Public Class MasterForm
                 objWriter.Write(strSprache2 & "~")
 
                 Try
-                    If IsDBNull(dr("VorbildArt")) Then VorbildArt = "" Else VorbildArt = ca(dr("VorbildArt"))
+                    If IsDBNull(dr("VorbildArt")) Then VorbildArt = "" Else VorbildArt = RemoveLineBreaks(dr("VorbildArt"))
                 Catch ex As Exception
                     VorbildArt = ""
                 End Try
                 objWriter.Write(VorbildArt & "~")
 
                 Try
-                    If IsDBNull(dr("VorbildVerbal")) Then VorbildVerb = "" Else VorbildVerb = ca(dr("VorbildVerbal"))
+                    If IsDBNull(dr("VorbildVerbal")) Then VorbildVerb = "" Else VorbildVerb = RemoveLineBreaks(dr("VorbildVerbal"))
                 Catch ex As Exception
                     VorbildVerb = ""
                 End Try
                 objWriter.Write(VorbildVerb & "~")
 
                 Try
-                    If IsDBNull(dr("Neuanfaenger")) Then Neuanfaenger = "" Else Neuanfaenger = ca(dr("Neuanfaenger"))
+                    If IsDBNull(dr("Neuanfaenger")) Then Neuanfaenger = "" Else Neuanfaenger = RemoveLineBreaks(dr("Neuanfaenger"))
                 Catch ex As Exception
                     Neuanfaenger = ""
                 End Try
@@ -854,7 +854,7 @@ Partial Public Class MasterForm
                 objWriter.Write(Neuanfaenger & "~")
 
                 Try
-                    If IsDBNull(dr("SchuelerStatus")) Then SchuelerStatus = "" Else SchuelerStatus = ca(dr("SchuelerStatus"))
+                    If IsDBNull(dr("SchuelerStatus")) Then SchuelerStatus = "" Else SchuelerStatus = RemoveLineBreaks(dr("SchuelerStatus"))
                 Catch ex As Exception
                     SchuelerStatus = ""
                 End Try
@@ -862,14 +862,14 @@ Partial Public Class MasterForm
 
 
                 Try
-                    If IsDBNull(dr("BetreuungsUmf")) Then BetreuungsUmf = "0" Else BetreuungsUmf = ca(dr("BetreuungsUmf"))
+                    If IsDBNull(dr("BetreuungsUmf")) Then BetreuungsUmf = "0" Else BetreuungsUmf = RemoveLineBreaks(dr("BetreuungsUmf"))
                 Catch ex As Exception
                     BetreuungsUmf = "0"
                 End Try
                 objWriter.Write(BetreuungsUmf & "~")
 
                 Try
-                    If IsDBNull(dr("BetreuungsArt")) Then BetreuungsArt = "0" Else BetreuungsArt = ca(dr("BetreuungsArt"))
+                    If IsDBNull(dr("BetreuungsArt")) Then BetreuungsArt = "0" Else BetreuungsArt = RemoveLineBreaks(dr("BetreuungsArt"))
                 Catch ex As Exception
                     BetreuungsArt = "0"
                 End Try
@@ -877,13 +877,13 @@ Partial Public Class MasterForm
 
 
                 Try
-                    If IsDBNull(dr("Schulpflicht")) Then Schulpflicht = "0" Else Schulpflicht = ca(dr("Schulpflicht"))
+                    If IsDBNull(dr("Schulpflicht")) Then Schulpflicht = "0" Else Schulpflicht = RemoveLineBreaks(dr("Schulpflicht"))
                 Catch ex As Exception
                     Schulpflicht = "0"
                 End Try
                 objWriter.Write(Schulpflicht & "~")
                 Try
-                    If IsDBNull(dr("PraktikumTage")) Then Praktikumstage = "0" Else Praktikumstage = ca(dr("PraktikumTage"))
+                    If IsDBNull(dr("PraktikumTage")) Then Praktikumstage = "0" Else Praktikumstage = RemoveLineBreaks(dr("PraktikumTage"))
                 Catch ex As Exception
                     Praktikumstage = "0"
                 End Try
@@ -893,7 +893,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("BenoetigtSonPU")) Then
                         BenoetigtPU = "0"
                     Else
-                        BenoetigtPU = ca(dr("BenoetigtSonPU"))
+                        BenoetigtPU = RemoveLineBreaks(dr("BenoetigtSonPU"))
                         If BenoetigtPU = "J" Then BenoetigtPU = "1" Else BenoetigtPU = "0"
                     End If
                 Catch ex As Exception
@@ -904,7 +904,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("HatSonderPU")) Then
                         HatSonderPU = "0"
                     Else
-                        HatSonderPU = ca(dr("HatSonderPU"))
+                        HatSonderPU = RemoveLineBreaks(dr("HatSonderPU"))
                         If HatSonderPU = "J" Then HatSonderPU = "1" Else HatSonderPU = "0"
                     End If
                 Catch ex As Exception
@@ -913,14 +913,14 @@ Partial Public Class MasterForm
                 objWriter.Write(HatSonderPU & "~")
 
                 Try
-                    If IsDBNull(dr("PraktikumWochen")) Then PraktikumWochen = "0" Else PraktikumWochen = ca(dr("PraktikumWochen"))
+                    If IsDBNull(dr("PraktikumWochen")) Then PraktikumWochen = "0" Else PraktikumWochen = RemoveLineBreaks(dr("PraktikumWochen"))
                 Catch ex As Exception
                     PraktikumWochen = "0"
                 End Try
                 objWriter.Write(PraktikumWochen & "~")
 
                 Try
-                    If IsDBNull(dr("ABZeitVerkuerzg")) Then AbzVerkuerzg = "0" Else AbzVerkuerzg = ca(dr("ABZeitVerkuerzg"))
+                    If IsDBNull(dr("ABZeitVerkuerzg")) Then AbzVerkuerzg = "0" Else AbzVerkuerzg = RemoveLineBreaks(dr("ABZeitVerkuerzg"))
                 Catch ex As Exception
                     AbzVerkuerzg = "0"
                 End Try
@@ -929,7 +929,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("AsylbewerberJN")) Then
                         Asylbew = "0"
                     Else
-                        Asylbew = ca(dr("AsylbewerberJN"))
+                        Asylbew = RemoveLineBreaks(dr("AsylbewerberJN"))
                         If Asylbew = "J" Then Asylbew = "1" Else Asylbew = "0"
                     End If
                 Catch ex As Exception
@@ -941,7 +941,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("AussiedlerJN")) Then
                         Aussiedler = "0"
                     Else
-                        Aussiedler = ca(dr("AussiedlerJN"))
+                        Aussiedler = RemoveLineBreaks(dr("AussiedlerJN"))
                         If Aussiedler = "J" Then Aussiedler = "1" Else Aussiedler = "0"
                     End If
                 Catch ex As Exception
@@ -952,7 +952,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("BaFoegJN")) Then
                         Bafoeg = "0"
                     Else
-                        Bafoeg = ca(dr("BaFoegJN"))
+                        Bafoeg = RemoveLineBreaks(dr("BaFoegJN"))
                         If Bafoeg = "J" Then Bafoeg = "1" Else Bafoeg = "0"
                     End If
                 Catch ex As Exception
@@ -963,7 +963,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("UmschuelerJN")) Then
                         Umschueler = "0"
                     Else
-                        Umschueler = ca(dr("UmschuelerJN"))
+                        Umschueler = RemoveLineBreaks(dr("UmschuelerJN"))
                         If Umschueler = "J" Then Umschueler = "1" Else Umschueler = "0"
                     End If
                 Catch ex As Exception
@@ -974,7 +974,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("BehinderungJN")) Then
                         Behinderung = "0"
                     Else
-                        Behinderung = ca(dr("BehinderungJN"))
+                        Behinderung = RemoveLineBreaks(dr("BehinderungJN"))
                         If Behinderung = "N" Then Behinderung = "0" Else Behinderung = "1"
                     End If
                 Catch ex As Exception
@@ -983,7 +983,7 @@ Partial Public Class MasterForm
                 objWriter.Write(Behinderung & "~")
 
                 Try
-                    If IsDBNull(dr("ArtBehinderung")) Then ArtBehind = "" Else ArtBehind = ca(dr("ArtBehinderung"))
+                    If IsDBNull(dr("ArtBehinderung")) Then ArtBehind = "" Else ArtBehind = RemoveLineBreaks(dr("ArtBehinderung"))
                 Catch ex As Exception
                     ArtBehind = ""
                 End Try
@@ -992,7 +992,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("PflichtFreiwill")) Then
                         PflichtfreiwilligenD = "0"
                     Else
-                        PflichtfreiwilligenD = ca(dr("PflichtFreiwill"))
+                        PflichtfreiwilligenD = RemoveLineBreaks(dr("PflichtFreiwill"))
                         If PflichtfreiwilligenD = "J" Then PflichtfreiwilligenD = "1" Else PflichtfreiwilligenD = "0"
                     End If
                 Catch ex As Exception
@@ -1001,23 +1001,23 @@ Partial Public Class MasterForm
                 objWriter.Write(PflichtfreiwilligenD & "~")
 
                 Try
-                    If IsDBNull(dr("Familienstand")) Then Familienstand = "" Else Familienstand = ca(dr("Familienstand"))
+                    If IsDBNull(dr("Familienstand")) Then Familienstand = "" Else Familienstand = RemoveLineBreaks(dr("Familienstand"))
                 Catch ex As Exception
                     Familienstand = ""
                 End Try
                 objWriter.Write(Familienstand & "~")
 
                 Try
-                    If IsDBNull(dr("Geburtsname")) Then Geburtsname = "" Else Geburtsname = ca(dr("Geburtsname"))
+                    If IsDBNull(dr("Geburtsname")) Then Geburtsname = "" Else Geburtsname = RemoveLineBreaks(dr("Geburtsname"))
                 Catch ex As Exception
                     Geburtsname = ""
                 End Try
                 objWriter.Write(Geburtsname & "~")
 
                 Try
-                    ' The birth country is converted through GetStaatsAngehViaSTring before ca,
+                    ' The birth country is converted through GetStaatsAngehViaSTring before RemoveLineBreaks,
                     ' unlike the two nationality fields, which use GetStaatsAngehID2.
-                    If IsDBNull(dr("Geburtsland")) Then Geburtsland = "" Else Geburtsland = ca(GetStaatsAngehViaSTring(dr("Geburtsland")))
+                    If IsDBNull(dr("Geburtsland")) Then Geburtsland = "" Else Geburtsland = RemoveLineBreaks(GetStaatsAngehViaSTring(dr("Geburtsland")))
                 Catch ex As Exception
                     Geburtsland = ""
                 End Try
@@ -1027,7 +1027,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("SozialEmpfJN")) Then
                         SozialEmpfJN = "0"
                     Else
-                        SozialEmpfJN = ca(dr("SozialEmpfJN"))
+                        SozialEmpfJN = RemoveLineBreaks(dr("SozialEmpfJN"))
                         If SozialEmpfJN = "J" Then SozialEmpfJN = "1" Else SozialEmpfJN = "0"
                     End If
                 Catch ex As Exception
@@ -1039,7 +1039,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("HeimJN")) Then
                         HeimJN = "0"
                     Else
-                        HeimJN = ca(dr("HeimJN"))
+                        HeimJN = RemoveLineBreaks(dr("HeimJN"))
                         If HeimJN = "N" Then HeimJN = "0" Else HeimJN = "1"
                     End If
                 Catch ex As Exception
@@ -1051,7 +1051,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("RealschuleJN")) Then
                         Realschulabschluss = "0"
                     Else
-                        Realschulabschluss = ca(dr("RealschuleJN"))
+                        Realschulabschluss = RemoveLineBreaks(dr("RealschuleJN"))
                         If Realschulabschluss = "J" Then Realschulabschluss = "1" Else Realschulabschluss = "0"
                     End If
                 Catch ex As Exception
@@ -1060,7 +1060,7 @@ Partial Public Class MasterForm
                 objWriter.Write(Realschulabschluss & "~")
 
                 Try
-                    If IsDBNull(dr("LetzteBesKlasse")) Then LetzteBesKlasse = "" Else LetzteBesKlasse = ca(dr("LetzteBesKlasse"))
+                    If IsDBNull(dr("LetzteBesKlasse")) Then LetzteBesKlasse = "" Else LetzteBesKlasse = RemoveLineBreaks(dr("LetzteBesKlasse"))
                 Catch ex As Exception
                     LetzteBesKlasse = ""
                 End Try
@@ -1070,7 +1070,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("UnzurDeutschJN")) Then
                         UnzurDeutschJN = "0"
                     Else
-                        UnzurDeutschJN = ca(dr("UnzurDeutschJN"))
+                        UnzurDeutschJN = RemoveLineBreaks(dr("UnzurDeutschJN"))
                         If UnzurDeutschJN = "J" Then UnzurDeutschJN = "1" Else UnzurDeutschJN = "0"
                     End If
                 Catch ex As Exception
@@ -1079,14 +1079,14 @@ Partial Public Class MasterForm
                 objWriter.Write(UnzurDeutschJN & "~")
 
                 Try
-                    If IsDBNull(dr("VtNr")) Then VtNr = "0" Else VtNr = ca(dr("VtNr"))
+                    If IsDBNull(dr("VtNr")) Then VtNr = "0" Else VtNr = RemoveLineBreaks(dr("VtNr"))
                 Catch ex As Exception
                     VtNr = "0"
                 End Try
                 objWriter.Write(VtNr & "~")
 
                 Try
-                    If IsDBNull(dr("ErrBildAbschlus")) Then ErrBildAbschlus = "" Else ErrBildAbschlus = ca(dr("ErrBildAbschlus"))
+                    If IsDBNull(dr("ErrBildAbschlus")) Then ErrBildAbschlus = "" Else ErrBildAbschlus = RemoveLineBreaks(dr("ErrBildAbschlus"))
                 Catch ex As Exception
                     ErrBildAbschlus = ""
                 End Try
@@ -1121,7 +1121,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("GastschuelerJN")) Then
                         Gastschuel = "0"
                     Else
-                        Gastschuel = ca(dr("GastschuelerJN"))
+                        Gastschuel = RemoveLineBreaks(dr("GastschuelerJN"))
                         If Gastschuel = "J" Then Gastschuel = "1" Else Gastschuel = "0"
                     End If
                 Catch ex As Exception
@@ -1134,7 +1134,7 @@ Partial Public Class MasterForm
                         ZugKZ = ""
                     Else
                         If m_WL_Mapper.CheckWLInitialised(64) = False Then GetWertelisteMapperInit(dsExcel, 64, "ZugKZ", "WL_SCHLUESSEL")
-                        ZugKZ = m_WL_Mapper.GetMappendValueForWL(ca(dr("ZugKZ")), 64)
+                        ZugKZ = m_WL_Mapper.GetMappendValueForWL(RemoveLineBreaks(dr("ZugKZ")), 64)
                     End If
                 Catch ex As Exception
                     ZugKZ = ""
@@ -1142,14 +1142,14 @@ Partial Public Class MasterForm
                 objWriter.Write(ZugKZ & "~")
 
                 Try
-                    If IsDBNull(dr("PrivatEMail")) Then PrivEMail = "" Else PrivEMail = ca(dr("PrivatEMail"))
+                    If IsDBNull(dr("PrivatEMail")) Then PrivEMail = "" Else PrivEMail = RemoveLineBreaks(dr("PrivatEMail"))
                 Catch ex As Exception
                     PrivEMail = ""
                 End Try
                 objWriter.Write(PrivEMail & "~")
 
                 Try
-                    If IsDBNull(dr("GeburtsKreis")) Then GebKreis = "" Else GebKreis = ca(dr("GeburtsKreis"))
+                    If IsDBNull(dr("GeburtsKreis")) Then GebKreis = "" Else GebKreis = RemoveLineBreaks(dr("GeburtsKreis"))
                 Catch ex As Exception
                     GebKreis = ""
                 End Try
@@ -1160,21 +1160,21 @@ Partial Public Class MasterForm
                     ' columns without a suffix (NameBezPers and so on), apart from eMailBezPers1,
                     ' LandOrtBP1, NationKZBP1, AnredeBezPers1, TitelBezPers1, OrtsteilBP1 and
                     ' EStatIDBP1.
-                    If IsDBNull(dr("NameBezPers2")) Then NameBezPers2 = "" Else NameBezPers2 = ca(dr("NameBezPers2"))
+                    If IsDBNull(dr("NameBezPers2")) Then NameBezPers2 = "" Else NameBezPers2 = RemoveLineBreaks(dr("NameBezPers2"))
                 Catch ex As Exception
                     NameBezPers2 = ""
                 End Try
                 objWriter.Write(NameBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("VNameBezPers2")) Then VNameBezPers2 = "" Else VNameBezPers2 = ca(dr("VNameBezPers2"))
+                    If IsDBNull(dr("VNameBezPers2")) Then VNameBezPers2 = "" Else VNameBezPers2 = RemoveLineBreaks(dr("VNameBezPers2"))
                 Catch ex As Exception
                     VNameBezPers2 = ""
                 End Try
                 objWriter.Write(VNameBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("StatusBezPers2")) Then StatusBezPers2 = "" Else StatusBezPers2 = ca(dr("StatusBezPers2"))
+                    If IsDBNull(dr("StatusBezPers2")) Then StatusBezPers2 = "" Else StatusBezPers2 = RemoveLineBreaks(dr("StatusBezPers2"))
                 Catch ex As Exception
                     StatusBezPers2 = ""
                 End Try
@@ -1188,8 +1188,8 @@ Partial Public Class MasterForm
                     Else
                         StraheBezPers2 = dr("StrasseBezPers2")
                         StrabeHausNRBezPers2 = HausNr(StraheBezPers2)
-                        StraheBezPers2 = ca(StraheBezPers2)
-                        StrabeHausNRBezPers2 = ca(StrabeHausNRBezPers2)
+                        StraheBezPers2 = RemoveLineBreaks(StraheBezPers2)
+                        StrabeHausNRBezPers2 = RemoveLineBreaks(StrabeHausNRBezPers2)
                     End If
                 Catch ex As Exception
                     StraheBezPers2 = ""
@@ -1198,7 +1198,7 @@ Partial Public Class MasterForm
 
 
                 Try
-                    If IsDBNull(dr("PLZBezPers2")) Then PLZBezPers2 = "" Else PLZBezPers2 = ca(dr("PLZBezPers2"))
+                    If IsDBNull(dr("PLZBezPers2")) Then PLZBezPers2 = "" Else PLZBezPers2 = RemoveLineBreaks(dr("PLZBezPers2"))
                 Catch ex As Exception
                     PLZBezPers2 = ""
                 End Try
@@ -1206,27 +1206,27 @@ Partial Public Class MasterForm
                 objWriter.Write(PLZBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("OrtBezPers2")) Then OrtBezPers2 = "" Else OrtBezPers2 = ca(dr("OrtBezPers2"))
+                    If IsDBNull(dr("OrtBezPers2")) Then OrtBezPers2 = "" Else OrtBezPers2 = RemoveLineBreaks(dr("OrtBezPers2"))
                 Catch ex As Exception
                     OrtBezPers2 = ""
                 End Try
                 objWriter.Write(OrtBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("TelefonBezPers2")) Then TelefonBezPers2 = "" Else TelefonBezPers2 = "" & ca(dr("TelefonBezPers2")) & ""
+                    If IsDBNull(dr("TelefonBezPers2")) Then TelefonBezPers2 = "" Else TelefonBezPers2 = "" & RemoveLineBreaks(dr("TelefonBezPers2")) & ""
                 Catch ex As Exception
                     TelefonBezPers2 = ""
                 End Try
                 objWriter.Write(TelefonBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("TelefaxBezPers2")) Then TelefaxBezPers2 = "" Else TelefaxBezPers2 = "" & ca(dr("TelefaxBezPers2")) & ""
+                    If IsDBNull(dr("TelefaxBezPers2")) Then TelefaxBezPers2 = "" Else TelefaxBezPers2 = "" & RemoveLineBreaks(dr("TelefaxBezPers2")) & ""
                 Catch ex As Exception
                     TelefaxBezPers2 = ""
                 End Try
                 objWriter.Write(TelefaxBezPers2 & "~")
                 Try
-                    If IsDBNull(dr("MobilTelBezPers2")) Then MobilBezPers2 = "" Else MobilBezPers2 = "" & ca(dr("MobilTelBezPers2")) & ""
+                    If IsDBNull(dr("MobilTelBezPers2")) Then MobilBezPers2 = "" Else MobilBezPers2 = "" & RemoveLineBreaks(dr("MobilTelBezPers2")) & ""
                 Catch ex As Exception
                     MobilBezPers2 = ""
                 End Try
@@ -1234,7 +1234,7 @@ Partial Public Class MasterForm
                 objWriter.Write(MobilBezPers2 & "~")
 
                 Try
-                    If IsDBNull(dr("eMailBezPers2")) Then eMailBezPers2 = "" Else eMailBezPers2 = "" & ca(dr("eMailBezPers2")) & ""
+                    If IsDBNull(dr("eMailBezPers2")) Then eMailBezPers2 = "" Else eMailBezPers2 = "" & RemoveLineBreaks(dr("eMailBezPers2")) & ""
                 Catch ex As Exception
                     eMailBezPers2 = ""
                 End Try
@@ -1243,7 +1243,7 @@ Partial Public Class MasterForm
                 Try
                     ' This reads the same BundLand column as the student's field. The person-1
                     ' block below reads it again, so the value appears three times on each line.
-                    If IsDBNull(dr("BundLand")) Then BundLand2 = "" Else BundLand2 = ca(dr("BundLand"))
+                    If IsDBNull(dr("BundLand")) Then BundLand2 = "" Else BundLand2 = RemoveLineBreaks(dr("BundLand"))
                 Catch ex As Exception
                     BundLand2 = ""
                 End Try
@@ -1251,7 +1251,7 @@ Partial Public Class MasterForm
                 objWriter.Write(BundLand2 & "~")
 
                 Try
-                    If IsDBNull(dr("LandOrtBP2")) Then LandOrtBP2 = "" Else LandOrtBP2 = ca(dr("LandOrtBP2"))
+                    If IsDBNull(dr("LandOrtBP2")) Then LandOrtBP2 = "" Else LandOrtBP2 = RemoveLineBreaks(dr("LandOrtBP2"))
                 Catch ex As Exception
                     LandOrtBP2 = ""
                 End Try
@@ -1260,21 +1260,21 @@ Partial Public Class MasterForm
                 Try
                     ' The related persons' nationality defaults to "000", unlike the student's
                     ' nationality fields, which default to "0".
-                    If IsDBNull(dr("NationKZBP2")) Then NationKZBP2 = "000" Else NationKZBP2 = ca(dr("NationKZBP2"))
+                    If IsDBNull(dr("NationKZBP2")) Then NationKZBP2 = "000" Else NationKZBP2 = RemoveLineBreaks(dr("NationKZBP2"))
                 Catch ex As Exception
                     NationKZBP2 = "000"
                 End Try
                 objWriter.Write(NationKZBP2 & "~")
 
                 Try
-                    If IsDBNull(dr("AnredeBezPers2")) Then AnredeBezPers2 = "" Else AnredeBezPers2 = ca(dr("AnredeBezPers2"))
+                    If IsDBNull(dr("AnredeBezPers2")) Then AnredeBezPers2 = "" Else AnredeBezPers2 = RemoveLineBreaks(dr("AnredeBezPers2"))
                 Catch ex As Exception
                     AnredeBezPers2 = ""
                 End Try
                 objWriter.Write(AnredeBezPers2 & "~")
 
                 Try
-                    TitelBezPers2 = ca(dr("TitelBezPers2"))
+                    TitelBezPers2 = RemoveLineBreaks(dr("TitelBezPers2"))
                 Catch ex As Exception
                     TitelBezPers2 = ""
                 End Try
@@ -1290,21 +1290,21 @@ Partial Public Class MasterForm
                 objWriter.Write(Geburtsdatum & "~")
 
                 Try
-                    If IsDBNull(dr("OrtsteilBP2")) Then OrtsteilBP2 = "" Else OrtsteilBP2 = ca(dr("OrtsteilBP2"))
+                    If IsDBNull(dr("OrtsteilBP2")) Then OrtsteilBP2 = "" Else OrtsteilBP2 = RemoveLineBreaks(dr("OrtsteilBP2"))
                 Catch ex As Exception
                     OrtsteilBP2 = ""
                 End Try
                 objWriter.Write(OrtsteilBP2 & "~")
 
                 Try
-                    If IsDBNull(dr("EStatIDBP2")) Then EStatIDBP2 = "0" Else EStatIDBP2 = ca(dr("EStatIDBP2"))
+                    If IsDBNull(dr("EStatIDBP2")) Then EStatIDBP2 = "0" Else EStatIDBP2 = RemoveLineBreaks(dr("EStatIDBP2"))
                 Catch ex As Exception
                     EStatIDBP2 = "0"
                 End Try
                 objWriter.Write(EStatIDBP2 & "~")
 
                 Try
-                    If IsDBNull(dr("ESAdresseIDBP2")) Then ESAdresseIDBP2 = "0" Else ESAdresseIDBP2 = ca(dr("ESAdresseIDBP2"))
+                    If IsDBNull(dr("ESAdresseIDBP2")) Then ESAdresseIDBP2 = "0" Else ESAdresseIDBP2 = RemoveLineBreaks(dr("ESAdresseIDBP2"))
                 Catch ex As Exception
                     ESAdresseIDBP2 = "0"
                 End Try
@@ -1338,21 +1338,21 @@ Partial Public Class MasterForm
                 objWriter.Write(BP2SorgJN & "~")
 
                 Try
-                    If IsDBNull(dr("NameBezPers")) Then NameBezPers1 = "" Else NameBezPers1 = ca(dr("NameBezPers"))
+                    If IsDBNull(dr("NameBezPers")) Then NameBezPers1 = "" Else NameBezPers1 = RemoveLineBreaks(dr("NameBezPers"))
                 Catch ex As Exception
                     NameBezPers1 = ""
                 End Try
                 objWriter.Write(NameBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("VNameBezPers")) Then VNameBezPers1 = "" Else VNameBezPers1 = ca(dr("VNameBezPers"))
+                    If IsDBNull(dr("VNameBezPers")) Then VNameBezPers1 = "" Else VNameBezPers1 = RemoveLineBreaks(dr("VNameBezPers"))
                 Catch ex As Exception
                     VNameBezPers1 = ""
                 End Try
                 objWriter.Write(VNameBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("StatusBezPers")) Then StatusBezPers1 = "" Else StatusBezPers1 = ca(dr("StatusBezPers"))
+                    If IsDBNull(dr("StatusBezPers")) Then StatusBezPers1 = "" Else StatusBezPers1 = RemoveLineBreaks(dr("StatusBezPers"))
                 Catch ex As Exception
                     StatusBezPers1 = ""
                 End Try
@@ -1369,8 +1369,8 @@ Partial Public Class MasterForm
                         ' addresses.
                         StrabeHausNRBezPers1 = dr("StrasseBezPers")
                         StraheBezPers1 = HausNr(StrabeHausNRBezPers1)
-                        StrabeHausNRBezPers1 = ca(StrabeHausNRBezPers1)
-                        StraheBezPers1 = ca(StraheBezPers1)
+                        StrabeHausNRBezPers1 = RemoveLineBreaks(StrabeHausNRBezPers1)
+                        StraheBezPers1 = RemoveLineBreaks(StraheBezPers1)
                     End If
                 Catch ex As Exception
                     StrabeHausNRBezPers1 = ""
@@ -1378,48 +1378,48 @@ Partial Public Class MasterForm
                 objWriter.Write(StrabeHausNRBezPers1 & "~" & StraheBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("PLZBezPers")) Then PLZBezPers1 = "" Else PLZBezPers1 = ca(dr("PLZBezPers"))
+                    If IsDBNull(dr("PLZBezPers")) Then PLZBezPers1 = "" Else PLZBezPers1 = RemoveLineBreaks(dr("PLZBezPers"))
                 Catch ex As Exception
                     PLZBezPers1 = ""
                 End Try
                 objWriter.Write(PLZBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("OrtBezPers")) Then OrtBezPers1 = "" Else OrtBezPers1 = ca(dr("OrtBezPers"))
+                    If IsDBNull(dr("OrtBezPers")) Then OrtBezPers1 = "" Else OrtBezPers1 = RemoveLineBreaks(dr("OrtBezPers"))
                 Catch ex As Exception
                     OrtBezPers1 = ""
                 End Try
                 objWriter.Write(OrtBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("TelefonBezPers")) Then TelefonBezPers1 = "" Else TelefonBezPers1 = "" & ca(dr("TelefonBezPers")) & ""
+                    If IsDBNull(dr("TelefonBezPers")) Then TelefonBezPers1 = "" Else TelefonBezPers1 = "" & RemoveLineBreaks(dr("TelefonBezPers")) & ""
                 Catch ex As Exception
                     TelefonBezPers1 = ""
                 End Try
                 objWriter.Write(TelefonBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("TelefaxBezPers")) Then TelefaxBezPers1 = "" Else TelefaxBezPers1 = "" & ca(dr("TelefaxBezPers")) & ""
+                    If IsDBNull(dr("TelefaxBezPers")) Then TelefaxBezPers1 = "" Else TelefaxBezPers1 = "" & RemoveLineBreaks(dr("TelefaxBezPers")) & ""
                 Catch ex As Exception
                     TelefaxBezPers1 = ""
                 End Try
                 objWriter.Write(TelefaxBezPers1 & "~")
                 Try
-                    If IsDBNull(dr("MobilTelBezPers")) Then MobilBezPers1 = "" Else MobilBezPers1 = "" & ca(dr("MobilTelBezPers")) & ""
+                    If IsDBNull(dr("MobilTelBezPers")) Then MobilBezPers1 = "" Else MobilBezPers1 = "" & RemoveLineBreaks(dr("MobilTelBezPers")) & ""
                 Catch ex As Exception
                     MobilBezPers1 = ""
                 End Try
                 objWriter.Write(MobilBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("eMailBezPers1")) Then eMailBezPers1 = "" Else eMailBezPers1 = "" & ca(dr("eMailBezPers1")) & ""
+                    If IsDBNull(dr("eMailBezPers1")) Then eMailBezPers1 = "" Else eMailBezPers1 = "" & RemoveLineBreaks(dr("eMailBezPers1")) & ""
                 Catch ex As Exception
                     eMailBezPers1 = ""
                 End Try
                 objWriter.Write(eMailBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("BundLand")) Then BundLand1 = "" Else BundLand1 = ca(dr("BundLand"))
+                    If IsDBNull(dr("BundLand")) Then BundLand1 = "" Else BundLand1 = RemoveLineBreaks(dr("BundLand"))
                 Catch ex As Exception
                     BundLand1 = ""
                 End Try
@@ -1427,49 +1427,49 @@ Partial Public Class MasterForm
                 objWriter.Write(BundLand1 & "~")
 
                 Try
-                    If IsDBNull(dr("LandOrtBP1")) Then LandOrtBP1 = "" Else LandOrtBP1 = ca(dr("LandOrtBP1"))
+                    If IsDBNull(dr("LandOrtBP1")) Then LandOrtBP1 = "" Else LandOrtBP1 = RemoveLineBreaks(dr("LandOrtBP1"))
                 Catch ex As Exception
                     LandOrtBP1 = ""
                 End Try
                 objWriter.Write(LandOrtBP1 & "~")
 
                 Try
-                    If IsDBNull(dr("NationKZBP1")) Then NationKZBP1 = "000" Else NationKZBP1 = ca(dr("NationKZBP1"))
+                    If IsDBNull(dr("NationKZBP1")) Then NationKZBP1 = "000" Else NationKZBP1 = RemoveLineBreaks(dr("NationKZBP1"))
                 Catch ex As Exception
                     NationKZBP1 = "000"
                 End Try
                 objWriter.Write(NationKZBP1 & "~")
 
                 Try
-                    If IsDBNull(dr("AnredeBezPers1")) Then AnredeBezPers1 = "" Else AnredeBezPers1 = ca(dr("AnredeBezPers1"))
+                    If IsDBNull(dr("AnredeBezPers1")) Then AnredeBezPers1 = "" Else AnredeBezPers1 = RemoveLineBreaks(dr("AnredeBezPers1"))
                 Catch ex As Exception
                     AnredeBezPers1 = ""
                 End Try
                 objWriter.Write(AnredeBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("TitelBezPers1")) Then TitelBezPers1 = "" Else TitelBezPers1 = ca(dr("TitelBezPers1"))
+                    If IsDBNull(dr("TitelBezPers1")) Then TitelBezPers1 = "" Else TitelBezPers1 = RemoveLineBreaks(dr("TitelBezPers1"))
                 Catch ex As Exception
                     TitelBezPers1 = ""
                 End Try
                 objWriter.Write(TitelBezPers1 & "~")
 
                 Try
-                    If IsDBNull(dr("OrtsteilBP1")) Then OrtsteilBP1 = "" Else OrtsteilBP1 = ca(dr("OrtsteilBP1"))
+                    If IsDBNull(dr("OrtsteilBP1")) Then OrtsteilBP1 = "" Else OrtsteilBP1 = RemoveLineBreaks(dr("OrtsteilBP1"))
                 Catch ex As Exception
                     OrtsteilBP1 = ""
                 End Try
                 objWriter.Write(OrtsteilBP1 & "~")
 
                 Try
-                    If IsDBNull(dr("EStatIDBP1")) Then EStatIDBP1 = "0" Else EStatIDBP1 = ca(dr("EStatIDBP1"))
+                    If IsDBNull(dr("EStatIDBP1")) Then EStatIDBP1 = "0" Else EStatIDBP1 = RemoveLineBreaks(dr("EStatIDBP1"))
                 Catch ex As Exception
                     EStatIDBP1 = "0"
                 End Try
                 objWriter.Write(EStatIDBP1 & "~")
 
                 Try
-                    If IsDBNull(dr("ESAdresseIDBP1")) Then ESAdresseIDBP1 = "0" Else ESAdresseIDBP1 = ca(dr("ESAdresseIDBP1"))
+                    If IsDBNull(dr("ESAdresseIDBP1")) Then ESAdresseIDBP1 = "0" Else ESAdresseIDBP1 = RemoveLineBreaks(dr("ESAdresseIDBP1"))
                 Catch ex As Exception
                     ESAdresseIDBP1 = "0"
                 End Try
@@ -1479,7 +1479,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("GeschlBezPers")) Then
                         GeschlBezPers1 = "0"
                     Else
-                        GeschlBezPers1 = ca(dr("GeschlBezPers"))
+                        GeschlBezPers1 = RemoveLineBreaks(dr("GeschlBezPers"))
                         If GeschlBezPers1 = "W" Then GeschlBezPers1 = "1" Else GeschlBezPers1 = "0"
                     End If
                 Catch ex As Exception
@@ -1491,7 +1491,7 @@ Partial Public Class MasterForm
                     If IsDBNull(dr("BP1SorgeRechtJN")) Then
                         BP2SorgJN1 = "0"
                     Else
-                        BP2SorgJN1 = ca(dr("BP1SorgeRechtJN"))
+                        BP2SorgJN1 = RemoveLineBreaks(dr("BP1SorgeRechtJN"))
                         If BP2SorgJN1 = "J" Then BP2SorgJN1 = "1" Else BP2SorgJN1 = "0"
                     End If
                 Catch ex As Exception
@@ -1500,7 +1500,7 @@ Partial Public Class MasterForm
                 objWriter.Write(BP2SorgJN1 & "~")
 
                 Try
-                    If IsDBNull(dr("Jahrgang")) Then Jahrgang = "0" Else Jahrgang = ca(dr("Jahrgang"))
+                    If IsDBNull(dr("Jahrgang")) Then Jahrgang = "0" Else Jahrgang = RemoveLineBreaks(dr("Jahrgang"))
                 Catch ex As Exception
                     Jahrgang = "0"
                 End Try

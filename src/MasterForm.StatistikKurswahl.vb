@@ -101,7 +101,7 @@ Partial Public Class MasterForm
                             ' has 15 fields, each followed by "~", so the line also ends in "~".
                             ' The order of the Write calls is the column order of the file.
                             Try
-                                LehrerKZ = ca(row.Item("LehrerKZ").ToString())
+                                LehrerKZ = RemoveLineBreaks(row.Item("LehrerKZ").ToString())
                             Catch ex As Exception
                                 LehrerKZ = ""
                             End Try
