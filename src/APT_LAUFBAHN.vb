@@ -204,7 +204,7 @@ Public Class APT_LAUFBAHN
     ''' Doubles single quotes for use inside SQL string literals, e.g. it's becomes it''s; Nothing
     ''' returns "".
     ''' </summary>
-    Public Shared Function ca(ByVal strToEscape As String) As String
+    Public Shared Function EscapeQuotes(ByVal strToEscape As String) As String
         Dim CleanString As String
 
         CleanString = ""

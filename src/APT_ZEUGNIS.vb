@@ -316,18 +316,18 @@ Public Class APT_ZEUGNIS
     End Function
     Public Function DBUpdateAPT_ZEUGNIS() As Boolean
         Dim basestring As String
-        ' Integer values stay unquoted, and every text value goes through ca.
+        ' Integer values stay unquoted, and every text value goes through EscapeQuotes.
         basestring = "UPDATE APT_ZEUGNIS SET       ZEU_ZA_ZEUGNIS_ART_ID = " & ZEU_ZA_ZEUGNIS_ART_ID & ", " & _
-        "ZEU_KUERZEL = '" & ca(ZEU_KUERZEL) & "', " & _
-        "ZEU_NAME = '" & ca(ZEU_NAME) & "', " & _
-        "ZEU_BUNDESLAND = '" & ca(ZEU_BUNDESLAND) & "', " & _
-        "ZEU_SCHULART = '" & ca(ZEU_SCHULART) & "', " & _
+        "ZEU_KUERZEL = '" & EscapeQuotes(ZEU_KUERZEL) & "', " & _
+        "ZEU_NAME = '" & EscapeQuotes(ZEU_NAME) & "', " & _
+        "ZEU_BUNDESLAND = '" & EscapeQuotes(ZEU_BUNDESLAND) & "', " & _
+        "ZEU_SCHULART = '" & EscapeQuotes(ZEU_SCHULART) & "', " & _
         "ZEU_ANLAGEDATUM = '" & ZEU_ANLAGEDATUM.Month & "." & ZEU_ANLAGEDATUM.Day & "." & ZEU_ANLAGEDATUM.Year & "', " & _
-        "ZEU_NAME_LLDATEI = '" & ca(ZEU_NAME_LLDATEI) & "', " & _
+        "ZEU_NAME_LLDATEI = '" & EscapeQuotes(ZEU_NAME_LLDATEI) & "', " & _
         "ZEU_PUNKTESYSTEM_JN = '" & ZEU_PUNKTESYSTEM_JN & "', " & _
         "ZEU_AN_SCHULE_AKTIV = '" & ZEU_AN_SCHULE_AKTIV & "', " & _
-        "ZEU_TITEL_1 = '" & ca(ZEU_TITEL_1) & "', ZEU_TITEL_2 = '" & ca(ZEU_TITEL_2) & "', " & _
-        "ZEU_TITEL_3 = '" & ca(ZEU_TITEL_3) & "' " & _
+        "ZEU_TITEL_1 = '" & EscapeQuotes(ZEU_TITEL_1) & "', ZEU_TITEL_2 = '" & EscapeQuotes(ZEU_TITEL_2) & "', " & _
+        "ZEU_TITEL_3 = '" & EscapeQuotes(ZEU_TITEL_3) & "' " & _
         "WHERE (ZEU_ZEUGNIS_ID = " & ZEU_ZEUGNIS_ID & ")"
         ' The flag is cleared here after the text is built, the same as after loading.
         Me.hasChanges = False
@@ -347,13 +347,13 @@ Public Class APT_ZEUGNIS
     ''' it''s. The argument is passed ByRef but is not modified. If Item is Nothing, the literal
     ''' text "fehler bei ca" is returned instead.
     ''' </summary>
-    Public Function ca(ByRef Item As String) As String
+    Public Function EscapeQuotes(ByRef Item As String) As String
         Try
-            ca = Item.Replace("'", "''")
+            EscapeQuotes = Item.Replace("'", "''")
         Catch ex As Exception
-            ca = "fehler bei ca"
+            EscapeQuotes = "fehler bei ca"
         End Try
-        Return ca
+        Return EscapeQuotes
     End Function
 
 End Class

@@ -955,7 +955,7 @@ Public Class APT_ZEUGNIS_KOPF
         Return True
 
     End Function
-    Public Function ca(ByRef Item As String) As String
+    Public Function EscapeQuotes(ByRef Item As String) As String
         Try
             Return Item.Replace("'", "''")
         Catch ex As Exception
@@ -1010,157 +1010,157 @@ Public Class APT_ZEUGNIS_KOPF
             If Me.ZEK_ZEUGNIS_BEMERKUNG_1 = "" Then
                 ZEK_ZEUGNIS_BEMERKUNG_1 = "NULL"
             Else
-                ZEK_ZEUGNIS_BEMERKUNG_1 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_1) & "'"
+                ZEK_ZEUGNIS_BEMERKUNG_1 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_1) & "'"
             End If
             Dim ZEK_ZEUGNIS_BEMERKUNG_2 As String
             If Me.ZEK_ZEUGNIS_BEMERKUNG_2 = "" Then
                 ZEK_ZEUGNIS_BEMERKUNG_2 = "NULL"
             Else
-                ZEK_ZEUGNIS_BEMERKUNG_2 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_2) & "'"
+                ZEK_ZEUGNIS_BEMERKUNG_2 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_2) & "'"
             End If
             Dim ZEK_ZEUGNIS_BEMERKUNG_3 As String
             If Me.ZEK_ZEUGNIS_BEMERKUNG_3 = "" Then
                 ZEK_ZEUGNIS_BEMERKUNG_3 = "NULL"
             Else
-                ZEK_ZEUGNIS_BEMERKUNG_3 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_3) & "'"
+                ZEK_ZEUGNIS_BEMERKUNG_3 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_3) & "'"
             End If
             Dim ZEK_BLDG_BEGINN As String
             If Me.ZEK_BLDG_BEGINN = "" Then
                 ZEK_BLDG_BEGINN = "NULL"
             Else
-                ZEK_BLDG_BEGINN = "'" & Me.ca(Me.ZEK_BLDG_BEGINN) & "'"
+                ZEK_BLDG_BEGINN = "'" & Me.EscapeQuotes(Me.ZEK_BLDG_BEGINN) & "'"
             End If
             Dim ZEK_BLDG_ENDE As String
             If Me.ZEK_BLDG_ENDE = "" Then
                 ZEK_BLDG_ENDE = "NULL"
             Else
-                ZEK_BLDG_ENDE = "'" & Me.ca(Me.ZEK_BLDG_ENDE) & "'"
+                ZEK_BLDG_ENDE = "'" & Me.EscapeQuotes(Me.ZEK_BLDG_ENDE) & "'"
             End If
             Dim ZEK_SEMESTER_BEGINN As String
             If Me.ZEK_SEMESTER_BEGINN = "" Then
                 ZEK_SEMESTER_BEGINN = "NULL"
             Else
-                ZEK_SEMESTER_BEGINN = "'" & Me.ca(Me.ZEK_SEMESTER_BEGINN) & "'"
+                ZEK_SEMESTER_BEGINN = "'" & Me.EscapeQuotes(Me.ZEK_SEMESTER_BEGINN) & "'"
             End If
             Dim ZEK_SEMESTER_ENDE As String
             If Me.ZEK_SEMESTER_ENDE = "" Then
                 ZEK_SEMESTER_ENDE = "NULL"
             Else
-                ZEK_SEMESTER_ENDE = "'" & Me.ca(Me.ZEK_SEMESTER_ENDE) & "'"
+                ZEK_SEMESTER_ENDE = "'" & Me.EscapeQuotes(Me.ZEK_SEMESTER_ENDE) & "'"
             End If
             Dim ZEK_FORMULAR_3 As String
             If Me.ZEK_FORMULAR_3 = "" Then
                 ZEK_FORMULAR_3 = "NULL"
             Else
-                ZEK_FORMULAR_3 = "'" & Me.ca(Me.ZEK_FORMULAR_3) & "'"
+                ZEK_FORMULAR_3 = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_3) & "'"
             End If
             Dim ZEK_FORMULAR_4 As String
             If Me.ZEK_FORMULAR_4 = "" Then
                 ZEK_FORMULAR_4 = "NULL"
             Else
-                ZEK_FORMULAR_4 = "'" & Me.ca(Me.ZEK_FORMULAR_4) & "'"
+                ZEK_FORMULAR_4 = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_4) & "'"
             End If
             Dim ZEK_FORMULAR_URKU As String
             If Me.ZEK_FORMULAR_URKU = "" Then
                 ZEK_FORMULAR_URKU = "NULL"
             Else
-                ZEK_FORMULAR_URKU = "'" & Me.ca(Me.ZEK_FORMULAR_URKU) & "'"
+                ZEK_FORMULAR_URKU = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_URKU) & "'"
             End If
             Dim ZEK_ZEUGNISABSCHLUSS_1 As String
             If Me.ZEK_ZEUGNISABSCHLUSS_1 = "" Then
                 ZEK_ZEUGNISABSCHLUSS_1 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_1 = "'" & Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_1) & "'"
+                ZEK_ZEUGNISABSCHLUSS_1 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_1) & "'"
             End If
             Dim ZEK_ZEUGNISABSCHLUSS_2 As String
             If Me.ZEK_ZEUGNISABSCHLUSS_2 = "" Then
                 ZEK_ZEUGNISABSCHLUSS_2 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_2 = "'" & Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_2) & "'"
+                ZEK_ZEUGNISABSCHLUSS_2 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_2) & "'"
             End If
             Dim ZEK_ZEUGNISABSCHLUSS_3 As String
             If Me.ZEK_ZEUGNISABSCHLUSS_3 = "" Then
                 ZEK_ZEUGNISABSCHLUSS_3 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_3 = "'" & Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_3) & "'"
+                ZEK_ZEUGNISABSCHLUSS_3 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_3) & "'"
             End If
             Dim ZEK_EINTRITTSDATUM_KL As String
             If Me.ZEK_EINTRITTSDATUM_KL = "" Then
                 ZEK_EINTRITTSDATUM_KL = "NULL"
             Else
-                ZEK_EINTRITTSDATUM_KL = "'" & Me.ca(Me.ZEK_EINTRITTSDATUM_KL) & "'"
+                ZEK_EINTRITTSDATUM_KL = "'" & Me.EscapeQuotes(Me.ZEK_EINTRITTSDATUM_KL) & "'"
             End If
             Dim ZEK_BD_BERUFSFELD As String
             If Me.ZEK_BD_BERUFSFELD = "" Then
                 ZEK_BD_BERUFSFELD = "NULL"
             Else
-                ZEK_BD_BERUFSFELD = "'" & Me.ca(Me.ZEK_BD_BERUFSFELD) & "'"
+                ZEK_BD_BERUFSFELD = "'" & Me.EscapeQuotes(Me.ZEK_BD_BERUFSFELD) & "'"
             End If
             Dim ZEK_BD_SCHULART As String
             If Me.ZEK_BD_SCHULART = "" Then
                 ZEK_BD_SCHULART = "NULL"
             Else
-                ZEK_BD_SCHULART = "'" & Me.ca(Me.ZEK_BD_SCHULART) & "'"
+                ZEK_BD_SCHULART = "'" & Me.EscapeQuotes(Me.ZEK_BD_SCHULART) & "'"
             End If
             Dim ZEK_BD_SCHULFORM As String
             If Me.ZEK_BD_SCHULFORM = "" Then
                 ZEK_BD_SCHULFORM = "NULL"
             Else
-                ZEK_BD_SCHULFORM = "'" & Me.ca(Me.ZEK_BD_SCHULFORM) & "'"
+                ZEK_BD_SCHULFORM = "'" & Me.EscapeQuotes(Me.ZEK_BD_SCHULFORM) & "'"
             End If
             Dim ZEK_BERUFSBEZEICHNUNG_AB As String
             If Me.ZEK_BERUFSBEZEICHNUNG_AB = "" Then
                 ZEK_BERUFSBEZEICHNUNG_AB = "NULL"
             Else
-                ZEK_BERUFSBEZEICHNUNG_AB = "'" & Me.ca(Me.ZEK_BERUFSBEZEICHNUNG_AB) & "'"
+                ZEK_BERUFSBEZEICHNUNG_AB = "'" & Me.EscapeQuotes(Me.ZEK_BERUFSBEZEICHNUNG_AB) & "'"
             End If
             Dim ZEK_PRAKTIKUMSNOTE As String
             If Me.ZEK_PRAKTIKUMSNOTE = "" Then
                 ZEK_PRAKTIKUMSNOTE = "NULL"
             Else
-                ZEK_PRAKTIKUMSNOTE = "'" & Me.ca(Me.ZEK_PRAKTIKUMSNOTE) & "'"
+                ZEK_PRAKTIKUMSNOTE = "'" & Me.EscapeQuotes(Me.ZEK_PRAKTIKUMSNOTE) & "'"
             End If
             Dim ZEK_SILBEN_KURZSCHNITT As String
             If Me.ZEK_SILBEN_KURZSCHNITT = "" Then
                 ZEK_SILBEN_KURZSCHNITT = "NULL"
             Else
-                ZEK_SILBEN_KURZSCHNITT = "'" & Me.ca(Me.ZEK_SILBEN_KURZSCHNITT) & "'"
+                ZEK_SILBEN_KURZSCHNITT = "'" & Me.EscapeQuotes(Me.ZEK_SILBEN_KURZSCHNITT) & "'"
             End If
             Dim ZEK_ANSCHLAEGE_IN_TV As String
             If Me.ZEK_ANSCHLAEGE_IN_TV = "" Then
                 ZEK_ANSCHLAEGE_IN_TV = "NULL"
             Else
-                ZEK_ANSCHLAEGE_IN_TV = "'" & Me.ca(Me.ZEK_ANSCHLAEGE_IN_TV) & "'"
+                ZEK_ANSCHLAEGE_IN_TV = "'" & Me.EscapeQuotes(Me.ZEK_ANSCHLAEGE_IN_TV) & "'"
             End If
             Dim ZEK_DURCHSCHNITTSNOTE_STUDIUM As String
             If Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM = "" Then
                 ZEK_DURCHSCHNITTSNOTE_STUDIUM = "NULL"
             Else
-                ZEK_DURCHSCHNITTSNOTE_STUDIUM = "'" & Me.ca(Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM) & "'"
+                ZEK_DURCHSCHNITTSNOTE_STUDIUM = "'" & Me.EscapeQuotes(Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM) & "'"
             End If
             Dim ZEK_SCHULJAHR_NR As String
             If Me.ZEK_SCHULJAHR_NR = "" Then
                 ZEK_SCHULJAHR_NR = "NULL"
             Else
-                ZEK_SCHULJAHR_NR = "'" & Me.ca(Me.ZEK_SCHULJAHR_NR) & "'"
+                ZEK_SCHULJAHR_NR = "'" & Me.EscapeQuotes(Me.ZEK_SCHULJAHR_NR) & "'"
             End If
             Dim ZEK_FACHRICHTUNG As String
             If Me.ZEK_FACHRICHTUNG = "" Then
                 ZEK_FACHRICHTUNG = "NULL"
             Else
-                ZEK_FACHRICHTUNG = "'" & Me.ca(Me.ZEK_FACHRICHTUNG) & "'"
+                ZEK_FACHRICHTUNG = "'" & Me.EscapeQuotes(Me.ZEK_FACHRICHTUNG) & "'"
             End If
             Dim ZEK_KOPFNOTEN_TEXT As String
             If Me.ZEK_KOPFNOTEN_TEXT = "" Then
                 ZEK_KOPFNOTEN_TEXT = "NULL"
             Else
-                ZEK_KOPFNOTEN_TEXT = "'" & Me.ca(Me.ZEK_KOPFNOTEN_TEXT) & "'"
+                ZEK_KOPFNOTEN_TEXT = "'" & Me.EscapeQuotes(Me.ZEK_KOPFNOTEN_TEXT) & "'"
             End If
             Dim ZEK_TEXTBAUSTEIN As String
             If Me.ZEK_TEXTBAUSTEIN = "" Then
                 ZEK_TEXTBAUSTEIN = "NULL"
             Else
-                ZEK_TEXTBAUSTEIN = "'" & Me.ca(Me.ZEK_TEXTBAUSTEIN) & "'"
+                ZEK_TEXTBAUSTEIN = "'" & Me.EscapeQuotes(Me.ZEK_TEXTBAUSTEIN) & "'"
             End If
             Dim STR_SQL As String = "INSERT INTO APT_ZEUGNIS_KOPF " & _
                                     "(ZEK_TEXTBAUSTEIN,ZEK_FACHRICHTUNG, ZEK_SCHULJAHR_NR,ZEK_DURCHSCHNITTSNOTE_STUDIUM,ZEK_SCH_SCHUELER_ID,ZEK_ZEU_ZEUGNIS_ID, ZEK_ZEJ_ZEUGNIS_JAHRGANG_ID, " & _
@@ -1177,7 +1177,7 @@ Public Class APT_ZEUGNIS_KOPF
                                     "ZEK_UNENTSCHULDIGTE_TAGE, ZEK_VERSAEUMTE_STUNDEN, " & _
                                     "ZEK_VERSAEUMTE_TAGE, ZEK_VERSETZT_JN, " & _
                                     "ZEK_ZEUGNIS_BEILAGE, ZEK_ZEUGNIS_URKUNDE, ZEK_ZEUGNIS_BEMERKUNG_1, " & _
-                                    "ZEK_ZEUGNIS_BEMERKUNG_2, ZEK_ZEUGNIS_BEMERKUNG_3,ZEK_BLDG_BEGINN,ZEK_BLDG_ENDE,ZEK_SEMESTER_BEGINN,ZEK_SEMESTER_ENDE,ZEK_FORMULAR_3,ZEK_FORMULAR_4,ZEK_FORMULAR_URKU,ZEK_ZEUGNISABSCHLUSS_1,ZEK_ZEUGNISABSCHLUSS_2,ZEK_ZEUGNISABSCHLUSS_3, ZEK_EINTRITTSDATUM_KL,ZEK_BD_BERUFSFELD,ZEK_BD_SCHULART,ZEK_BD_SCHULFORM,ZEK_BERUFSBEZEICHNUNG_AB,ZEK_PRAKTIKUMSNOTE,ZEK_SILBEN_KURZSCHNITT, ZEK_ANSCHLAEGE_IN_TV) VALUES     (" & ZEK_TEXTBAUSTEIN & ", " & ZEK_FACHRICHTUNG & ", " & ZEK_SCHULJAHR_NR & ", " & ZEK_DURCHSCHNITTSNOTE_STUDIUM & ", " & Me.ZEK_SCH_SCHUELER_ID & ", " & Me.ZEK_ZEU_ZEUGNIS_ID & ", " & Me.ZEK_ZEJ_ZEUGNIS_JAHRGANG_ID & ", " & ZEK_ABSCHL_HAUPTSCHULE_JNH & ", " & ZEK_ABSCHL_REALSCHULE_JNH & ", " & ZEK_ABSCHLUSSKLASSE_JNH & ", '" & Me.ca(Me.ZEK_ANGELEGT_VON) & "', '" & Me.ZEK_AUSGABE_DATUM & "', " & ZEK_BELOBIGUNG_JNH & ", '" & Me.ca(Me.ZEK_BERUFSFELD) & "', '" & Me.ZEK_DURCHSCHNITTSNOTE & "', " & ZEK_FACHHOCHSCHULREIFE_JNH & ", '" & Me.ZEK_KONFERENZ_DATUM & "', " & ZEK_KOPFNOTEN_TEXT & ", '" & Me.ZEK_LEHRER_BEZEICHNUNG & "', '" & Me.ca(Me.ZEK_LEHRER_NAME) & "', '" & Me.ca(Me.ZEK_LEHRER_TITEL) & "', " & ZEK_PREIS_JNH & ", '" & Me.ca(Me.ZEK_PRUEFER_BEZEICHNUNG) & "', '" & Me.ca(Me.ZEK_PRUEFER_NAME) & "', '" & Me.ca(Me.ZEK_PRUEFER_TITEL) & "', '" & Me.ca(Me.ZEK_RELIGIONSTEILNAHME_IN) & "', '" & Me.ZEK_UNENTSCHULDIGTE_STUNDEN & "', '" & Me.ca(Me.ZEK_SCHULLEITER_BEZEICHNUNG) & "', '" & Me.ca(Me.ZEK_SCHULLEITER_NAME) & "', '" & Me.ca(Me.ZEK_SCHULLEITER_TITEL) & "', '" & Me.ca(Me.ZEK_SCHWERPUNKT) & "', '" & Me.ca(Me.ZEK_TEXT_PRAKTIKUM) & "', '" & Me.ca(Me.ZEK_THEMA_JAHRESARBEIT) & "', " & Me.ca(Me.ZEK_UNENTSCHULDIGTE_TAGE) & ", " & Me.ca(Me.ZEK_VERSAEUMTE_STUNDEN) & ", " & Me.ZEK_VERSAEUMTE_TAGE & ", " & ZEK_VERSETZT_JNH & ", '" & Me.ca(Me.ZEK_ZEUGNIS_BEILAGE) & "', '" & Me.ca(Me.ZEK_ZEUGNIS_URKUNDE) & "', " & ZEK_ZEUGNIS_BEMERKUNG_1 & ", " & ZEK_ZEUGNIS_BEMERKUNG_2 & ", " & ZEK_ZEUGNIS_BEMERKUNG_3 & ", " & ZEK_BLDG_BEGINN & " ," & ZEK_BLDG_ENDE & " ," & ZEK_SEMESTER_BEGINN & " ," & ZEK_SEMESTER_ENDE & "," & ZEK_FORMULAR_3 & "," & ZEK_FORMULAR_4 & "," & ZEK_FORMULAR_URKU & "," & ZEK_ZEUGNISABSCHLUSS_1 & "," & ZEK_ZEUGNISABSCHLUSS_2 & "," & ZEK_ZEUGNISABSCHLUSS_3 & "," & ZEK_EINTRITTSDATUM_KL & "," & ZEK_BD_BERUFSFELD & "," & ZEK_BD_SCHULART & "," & ZEK_BD_SCHULFORM & "," & ZEK_BERUFSBEZEICHNUNG_AB & "," & ZEK_PRAKTIKUMSNOTE & "," & ZEK_SILBEN_KURZSCHNITT & "," & ZEK_ANSCHLAEGE_IN_TV & ")"
+                                    "ZEK_ZEUGNIS_BEMERKUNG_2, ZEK_ZEUGNIS_BEMERKUNG_3,ZEK_BLDG_BEGINN,ZEK_BLDG_ENDE,ZEK_SEMESTER_BEGINN,ZEK_SEMESTER_ENDE,ZEK_FORMULAR_3,ZEK_FORMULAR_4,ZEK_FORMULAR_URKU,ZEK_ZEUGNISABSCHLUSS_1,ZEK_ZEUGNISABSCHLUSS_2,ZEK_ZEUGNISABSCHLUSS_3, ZEK_EINTRITTSDATUM_KL,ZEK_BD_BERUFSFELD,ZEK_BD_SCHULART,ZEK_BD_SCHULFORM,ZEK_BERUFSBEZEICHNUNG_AB,ZEK_PRAKTIKUMSNOTE,ZEK_SILBEN_KURZSCHNITT, ZEK_ANSCHLAEGE_IN_TV) VALUES     (" & ZEK_TEXTBAUSTEIN & ", " & ZEK_FACHRICHTUNG & ", " & ZEK_SCHULJAHR_NR & ", " & ZEK_DURCHSCHNITTSNOTE_STUDIUM & ", " & Me.ZEK_SCH_SCHUELER_ID & ", " & Me.ZEK_ZEU_ZEUGNIS_ID & ", " & Me.ZEK_ZEJ_ZEUGNIS_JAHRGANG_ID & ", " & ZEK_ABSCHL_HAUPTSCHULE_JNH & ", " & ZEK_ABSCHL_REALSCHULE_JNH & ", " & ZEK_ABSCHLUSSKLASSE_JNH & ", '" & Me.EscapeQuotes(Me.ZEK_ANGELEGT_VON) & "', '" & Me.ZEK_AUSGABE_DATUM & "', " & ZEK_BELOBIGUNG_JNH & ", '" & Me.EscapeQuotes(Me.ZEK_BERUFSFELD) & "', '" & Me.ZEK_DURCHSCHNITTSNOTE & "', " & ZEK_FACHHOCHSCHULREIFE_JNH & ", '" & Me.ZEK_KONFERENZ_DATUM & "', " & ZEK_KOPFNOTEN_TEXT & ", '" & Me.ZEK_LEHRER_BEZEICHNUNG & "', '" & Me.EscapeQuotes(Me.ZEK_LEHRER_NAME) & "', '" & Me.EscapeQuotes(Me.ZEK_LEHRER_TITEL) & "', " & ZEK_PREIS_JNH & ", '" & Me.EscapeQuotes(Me.ZEK_PRUEFER_BEZEICHNUNG) & "', '" & Me.EscapeQuotes(Me.ZEK_PRUEFER_NAME) & "', '" & Me.EscapeQuotes(Me.ZEK_PRUEFER_TITEL) & "', '" & Me.EscapeQuotes(Me.ZEK_RELIGIONSTEILNAHME_IN) & "', '" & Me.ZEK_UNENTSCHULDIGTE_STUNDEN & "', '" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_BEZEICHNUNG) & "', '" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_NAME) & "', '" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_TITEL) & "', '" & Me.EscapeQuotes(Me.ZEK_SCHWERPUNKT) & "', '" & Me.EscapeQuotes(Me.ZEK_TEXT_PRAKTIKUM) & "', '" & Me.EscapeQuotes(Me.ZEK_THEMA_JAHRESARBEIT) & "', " & Me.EscapeQuotes(Me.ZEK_UNENTSCHULDIGTE_TAGE) & ", " & Me.EscapeQuotes(Me.ZEK_VERSAEUMTE_STUNDEN) & ", " & Me.ZEK_VERSAEUMTE_TAGE & ", " & ZEK_VERSETZT_JNH & ", '" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEILAGE) & "', '" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_URKUNDE) & "', " & ZEK_ZEUGNIS_BEMERKUNG_1 & ", " & ZEK_ZEUGNIS_BEMERKUNG_2 & ", " & ZEK_ZEUGNIS_BEMERKUNG_3 & ", " & ZEK_BLDG_BEGINN & " ," & ZEK_BLDG_ENDE & " ," & ZEK_SEMESTER_BEGINN & " ," & ZEK_SEMESTER_ENDE & "," & ZEK_FORMULAR_3 & "," & ZEK_FORMULAR_4 & "," & ZEK_FORMULAR_URKU & "," & ZEK_ZEUGNISABSCHLUSS_1 & "," & ZEK_ZEUGNISABSCHLUSS_2 & "," & ZEK_ZEUGNISABSCHLUSS_3 & "," & ZEK_EINTRITTSDATUM_KL & "," & ZEK_BD_BERUFSFELD & "," & ZEK_BD_SCHULART & "," & ZEK_BD_SCHULFORM & "," & ZEK_BERUFSBEZEICHNUNG_AB & "," & ZEK_PRAKTIKUMSNOTE & "," & ZEK_SILBEN_KURZSCHNITT & "," & ZEK_ANSCHLAEGE_IN_TV & ")"
             Me.hasChanges = False
             Return True
         Catch ex As Exception
@@ -1231,68 +1231,68 @@ Public Class APT_ZEUGNIS_KOPF
         If Me.ZEK_ZEUGNIS_BEMERKUNG_1 = "" Then
             ZEK_ZEUGNIS_BEMERKUNG_1 = "NULL"
         Else
-            ZEK_ZEUGNIS_BEMERKUNG_1 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_1) & "'"
+            ZEK_ZEUGNIS_BEMERKUNG_1 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_1) & "'"
         End If
         Dim ZEK_ZEUGNIS_BEMERKUNG_2 As String
         If Me.ZEK_ZEUGNIS_BEMERKUNG_2 = "" Then
             ZEK_ZEUGNIS_BEMERKUNG_2 = "NULL"
         Else
-            ZEK_ZEUGNIS_BEMERKUNG_2 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_2) & "'"
+            ZEK_ZEUGNIS_BEMERKUNG_2 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_2) & "'"
         End If
         Dim ZEK_ZEUGNIS_BEMERKUNG_3 As String
         If Me.ZEK_ZEUGNIS_BEMERKUNG_3 = "" Then
             ZEK_ZEUGNIS_BEMERKUNG_3 = "NULL"
         Else
-            ZEK_ZEUGNIS_BEMERKUNG_3 = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEMERKUNG_3) & "'"
+            ZEK_ZEUGNIS_BEMERKUNG_3 = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEMERKUNG_3) & "'"
         End If
         Dim ZEK_BLDG_BEGINN As String
         If Me.ZEK_BLDG_BEGINN = "" Then
             ZEK_BLDG_BEGINN = "NULL"
         Else
-            ZEK_BLDG_BEGINN = "'" & Me.ca(Me.ZEK_BLDG_BEGINN) & "'"
+            ZEK_BLDG_BEGINN = "'" & Me.EscapeQuotes(Me.ZEK_BLDG_BEGINN) & "'"
         End If
         Dim ZEK_BLDG_ENDE As String
         If Me.ZEK_BLDG_ENDE = "" Then
             ZEK_BLDG_ENDE = "NULL"
         Else
-            ZEK_BLDG_ENDE = "'" & Me.ca(Me.ZEK_BLDG_ENDE) & "'"
+            ZEK_BLDG_ENDE = "'" & Me.EscapeQuotes(Me.ZEK_BLDG_ENDE) & "'"
         End If
         Dim ZEK_SEMESTER_BEGINN As String
         If Me.ZEK_SEMESTER_BEGINN = "" Then
             ZEK_SEMESTER_BEGINN = "NULL"
         Else
-            ZEK_SEMESTER_BEGINN = "'" & Me.ca(Me.ZEK_SEMESTER_BEGINN) & "'"
+            ZEK_SEMESTER_BEGINN = "'" & Me.EscapeQuotes(Me.ZEK_SEMESTER_BEGINN) & "'"
         End If
         Dim ZEK_SEMESTER_ENDE As String
         If Me.ZEK_SEMESTER_ENDE = "" Then
             ZEK_SEMESTER_ENDE = "NULL"
         Else
-            ZEK_SEMESTER_ENDE = "'" & Me.ca(Me.ZEK_SEMESTER_ENDE) & "'"
+            ZEK_SEMESTER_ENDE = "'" & Me.EscapeQuotes(Me.ZEK_SEMESTER_ENDE) & "'"
         End If
         Dim ZEK_FORMULAR_3 As String
         If Me.ZEK_FORMULAR_3 = "" Then
             ZEK_FORMULAR_3 = "NULL"
         Else
-            ZEK_FORMULAR_3 = "'" & Me.ca(Me.ZEK_FORMULAR_3) & "'"
+            ZEK_FORMULAR_3 = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_3) & "'"
         End If
         Dim ZEK_FORMULAR_4 As String
         If Me.ZEK_FORMULAR_4 = "" Then
             ZEK_FORMULAR_4 = "NULL"
         Else
-            ZEK_FORMULAR_4 = "'" & Me.ca(Me.ZEK_FORMULAR_4) & "'"
+            ZEK_FORMULAR_4 = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_4) & "'"
         End If
         Dim ZEK_FORMULAR_URKU As String
         If Me.ZEK_FORMULAR_URKU = "" Then
             ZEK_FORMULAR_URKU = "NULL"
         Else
-            ZEK_FORMULAR_URKU = "'" & Me.ca(Me.ZEK_FORMULAR_URKU) & "'"
+            ZEK_FORMULAR_URKU = "'" & Me.EscapeQuotes(Me.ZEK_FORMULAR_URKU) & "'"
         End If
         Dim ZEK_ZEUGNISABSCHLUSS_1 As String
         Try
             If Me.ZEK_ZEUGNISABSCHLUSS_1 = 0 Then
                 ZEK_ZEUGNISABSCHLUSS_1 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_1 = Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_1)
+                ZEK_ZEUGNISABSCHLUSS_1 = Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_1)
             End If
         Catch ex As Exception
             ZEK_ZEUGNISABSCHLUSS_1 = "NULL"
@@ -1303,7 +1303,7 @@ Public Class APT_ZEUGNIS_KOPF
             If Me.ZEK_ZEUGNISABSCHLUSS_2 = 0 Then
                 ZEK_ZEUGNISABSCHLUSS_2 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_2 = Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_2)
+                ZEK_ZEUGNISABSCHLUSS_2 = Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_2)
             End If
         Catch ex As Exception
             ZEK_ZEUGNISABSCHLUSS_2 = "NULL"
@@ -1314,7 +1314,7 @@ Public Class APT_ZEUGNIS_KOPF
             If Me.ZEK_ZEUGNISABSCHLUSS_3 = 0 Then
                 ZEK_ZEUGNISABSCHLUSS_3 = "NULL"
             Else
-                ZEK_ZEUGNISABSCHLUSS_3 = Me.ca(Me.ZEK_ZEUGNISABSCHLUSS_3)
+                ZEK_ZEUGNISABSCHLUSS_3 = Me.EscapeQuotes(Me.ZEK_ZEUGNISABSCHLUSS_3)
             End If
         Catch ex As Exception
             ZEK_ZEUGNISABSCHLUSS_3 = "NULL"
@@ -1325,177 +1325,177 @@ Public Class APT_ZEUGNIS_KOPF
         If Me.ZEK_EINTRITTSDATUM_KL = "" Then
             ZEK_EINTRITTSDATUM_KL = "NULL"
         Else
-            ZEK_EINTRITTSDATUM_KL = "'" & Me.ca(Me.ZEK_EINTRITTSDATUM_KL) & "'"
+            ZEK_EINTRITTSDATUM_KL = "'" & Me.EscapeQuotes(Me.ZEK_EINTRITTSDATUM_KL) & "'"
         End If
 
         Dim ZEK_BD_BERUFSFELD As String
         If Me.ZEK_BD_BERUFSFELD = "" Then
             ZEK_BD_BERUFSFELD = "NULL"
         Else
-            ZEK_BD_BERUFSFELD = "'" & Me.ca(Me.ZEK_BD_BERUFSFELD) & "'"
+            ZEK_BD_BERUFSFELD = "'" & Me.EscapeQuotes(Me.ZEK_BD_BERUFSFELD) & "'"
         End If
         Dim ZEK_BD_SCHULART As String
         If Me.ZEK_BD_SCHULART = "" Then
             ZEK_BD_SCHULART = "NULL"
         Else
-            ZEK_BD_SCHULART = "'" & Me.ca(Me.ZEK_BD_SCHULART) & "'"
+            ZEK_BD_SCHULART = "'" & Me.EscapeQuotes(Me.ZEK_BD_SCHULART) & "'"
         End If
         Dim ZEK_BD_SCHULFORM As String
         If Me.ZEK_BD_SCHULFORM = "" Then
             ZEK_BD_SCHULFORM = "NULL"
         Else
-            ZEK_BD_SCHULFORM = "'" & Me.ca(Me.ZEK_BD_SCHULFORM) & "'"
+            ZEK_BD_SCHULFORM = "'" & Me.EscapeQuotes(Me.ZEK_BD_SCHULFORM) & "'"
         End If
         Dim ZEK_BERUFSBEZEICHNUNG_AB As String
         If Me.ZEK_BERUFSBEZEICHNUNG_AB = "" Then
             ZEK_BERUFSBEZEICHNUNG_AB = "NULL"
         Else
-            ZEK_BERUFSBEZEICHNUNG_AB = "'" & Me.ca(Me.ZEK_BERUFSBEZEICHNUNG_AB) & "'"
+            ZEK_BERUFSBEZEICHNUNG_AB = "'" & Me.EscapeQuotes(Me.ZEK_BERUFSBEZEICHNUNG_AB) & "'"
         End If
         Dim ZEK_PRAKTIKUMSNOTE As String
         If Me.ZEK_PRAKTIKUMSNOTE = "" Then
             ZEK_PRAKTIKUMSNOTE = "NULL"
         Else
-            ZEK_PRAKTIKUMSNOTE = "'" & Me.ca(Me.ZEK_PRAKTIKUMSNOTE) & "'"
+            ZEK_PRAKTIKUMSNOTE = "'" & Me.EscapeQuotes(Me.ZEK_PRAKTIKUMSNOTE) & "'"
         End If
         Dim ZEK_SILBEN_KURZSCHNITT As String
         If Me.ZEK_SILBEN_KURZSCHNITT = "" Then
             ZEK_SILBEN_KURZSCHNITT = "NULL"
         Else
-            ZEK_SILBEN_KURZSCHNITT = "'" & Me.ca(Me.ZEK_SILBEN_KURZSCHNITT) & "'"
+            ZEK_SILBEN_KURZSCHNITT = "'" & Me.EscapeQuotes(Me.ZEK_SILBEN_KURZSCHNITT) & "'"
         End If
 
         Dim ZEK_ANSCHLAEGE_IN_TV As String
         If Me.ZEK_ANSCHLAEGE_IN_TV = "" Then
             ZEK_ANSCHLAEGE_IN_TV = "NULL"
         Else
-            ZEK_ANSCHLAEGE_IN_TV = "'" & Me.ca(Me.ZEK_ANSCHLAEGE_IN_TV) & "'"
+            ZEK_ANSCHLAEGE_IN_TV = "'" & Me.EscapeQuotes(Me.ZEK_ANSCHLAEGE_IN_TV) & "'"
         End If
         Dim ZEK_PRUEFER_NAME As String
         If Me.ZEK_PRUEFER_NAME = "" Then
             ZEK_PRUEFER_NAME = "NULL"
         Else
-            ZEK_PRUEFER_NAME = "'" & Me.ca(Me.ZEK_PRUEFER_NAME) & "'"
+            ZEK_PRUEFER_NAME = "'" & Me.EscapeQuotes(Me.ZEK_PRUEFER_NAME) & "'"
         End If
         Dim ZEK_PRUEFER_BEZEICHNUNG As String
         If Me.ZEK_PRUEFER_BEZEICHNUNG = "" Then
             ZEK_PRUEFER_BEZEICHNUNG = "NULL"
         Else
-            ZEK_PRUEFER_BEZEICHNUNG = "'" & Me.ca(Me.ZEK_PRUEFER_BEZEICHNUNG) & "'"
+            ZEK_PRUEFER_BEZEICHNUNG = "'" & Me.EscapeQuotes(Me.ZEK_PRUEFER_BEZEICHNUNG) & "'"
         End If
         Dim ZEK_PRUEFER_TITEL As String
         If Me.ZEK_PRUEFER_TITEL = "" Then
             ZEK_PRUEFER_TITEL = "NULL"
         Else
-            ZEK_PRUEFER_TITEL = "'" & Me.ca(Me.ZEK_PRUEFER_TITEL) & "'"
+            ZEK_PRUEFER_TITEL = "'" & Me.EscapeQuotes(Me.ZEK_PRUEFER_TITEL) & "'"
         End If
         Dim ZEK_LEHRER_BEZEICHNUNG As String
         If Me.ZEK_LEHRER_BEZEICHNUNG = "" Then
             ZEK_LEHRER_BEZEICHNUNG = "NULL"
         Else
-            ZEK_LEHRER_BEZEICHNUNG = "'" & Me.ca(Me.ZEK_LEHRER_BEZEICHNUNG) & "'"
+            ZEK_LEHRER_BEZEICHNUNG = "'" & Me.EscapeQuotes(Me.ZEK_LEHRER_BEZEICHNUNG) & "'"
         End If
         Dim ZEK_LEHRER_NAME As String
         If Me.ZEK_LEHRER_NAME = "" Then
             ZEK_LEHRER_NAME = "NULL"
         Else
-            ZEK_LEHRER_NAME = "'" & Me.ca(Me.ZEK_LEHRER_NAME) & "'"
+            ZEK_LEHRER_NAME = "'" & Me.EscapeQuotes(Me.ZEK_LEHRER_NAME) & "'"
         End If
         Dim ZEK_LEHRER_TITEL As String
         If Me.ZEK_LEHRER_TITEL = "" Then
             ZEK_LEHRER_TITEL = "NULL"
         Else
-            ZEK_LEHRER_TITEL = "'" & Me.ca(Me.ZEK_LEHRER_TITEL) & "'"
+            ZEK_LEHRER_TITEL = "'" & Me.EscapeQuotes(Me.ZEK_LEHRER_TITEL) & "'"
         End If
         Dim ZEK_DURCHSCHNITTSNOTE As String
         If Me.ZEK_DURCHSCHNITTSNOTE = "" Then
             ZEK_DURCHSCHNITTSNOTE = "NULL"
         Else
-            ZEK_DURCHSCHNITTSNOTE = "'" & Me.ca(Me.ZEK_DURCHSCHNITTSNOTE) & "'"
+            ZEK_DURCHSCHNITTSNOTE = "'" & Me.EscapeQuotes(Me.ZEK_DURCHSCHNITTSNOTE) & "'"
         End If
         Dim ZEK_KOPFNOTEN_TEXT As String
         If Me.ZEK_KOPFNOTEN_TEXT = "" Then
             ZEK_KOPFNOTEN_TEXT = "NULL"
         Else
-            ZEK_KOPFNOTEN_TEXT = "'" & Me.ca(Me.ZEK_KOPFNOTEN_TEXT) & "'"
+            ZEK_KOPFNOTEN_TEXT = "'" & Me.EscapeQuotes(Me.ZEK_KOPFNOTEN_TEXT) & "'"
         End If
         Dim ZEK_RELIGIONSTEILNAHME_IN As String
         If Me.ZEK_RELIGIONSTEILNAHME_IN = "" Then
             ZEK_RELIGIONSTEILNAHME_IN = "NULL"
         Else
-            ZEK_RELIGIONSTEILNAHME_IN = "'" & Me.ca(Me.ZEK_RELIGIONSTEILNAHME_IN) & "'"
+            ZEK_RELIGIONSTEILNAHME_IN = "'" & Me.EscapeQuotes(Me.ZEK_RELIGIONSTEILNAHME_IN) & "'"
         End If
         Dim ZEK_SCHULLEITER_BEZEICHNUNG As String
         If Me.ZEK_SCHULLEITER_BEZEICHNUNG = "" Then
             ZEK_SCHULLEITER_BEZEICHNUNG = "NULL"
         Else
-            ZEK_SCHULLEITER_BEZEICHNUNG = "'" & Me.ca(Me.ZEK_SCHULLEITER_BEZEICHNUNG) & "'"
+            ZEK_SCHULLEITER_BEZEICHNUNG = "'" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_BEZEICHNUNG) & "'"
         End If
         Dim ZEK_SCHULLEITER_NAME As String
         If Me.ZEK_SCHULLEITER_NAME = "" Then
             ZEK_SCHULLEITER_NAME = "NULL"
         Else
-            ZEK_SCHULLEITER_NAME = "'" & Me.ca(Me.ZEK_SCHULLEITER_NAME) & "'"
+            ZEK_SCHULLEITER_NAME = "'" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_NAME) & "'"
         End If
         Dim ZEK_SCHULLEITER_TITEL As String
         If Me.ZEK_SCHULLEITER_TITEL = "" Then
             ZEK_SCHULLEITER_TITEL = "NULL"
         Else
-            ZEK_SCHULLEITER_TITEL = "'" & Me.ca(Me.ZEK_SCHULLEITER_TITEL) & "'"
+            ZEK_SCHULLEITER_TITEL = "'" & Me.EscapeQuotes(Me.ZEK_SCHULLEITER_TITEL) & "'"
         End If
         Dim ZEK_SCHWERPUNKT As String
         If Me.ZEK_SCHWERPUNKT = "" Then
             ZEK_SCHWERPUNKT = "NULL"
         Else
-            ZEK_SCHWERPUNKT = "'" & Me.ca(Me.ZEK_SCHWERPUNKT) & "'"
+            ZEK_SCHWERPUNKT = "'" & Me.EscapeQuotes(Me.ZEK_SCHWERPUNKT) & "'"
         End If
         Dim ZEK_TEXT_PRAKTIKUM As String
         If Me.ZEK_TEXT_PRAKTIKUM = "" Then
             ZEK_TEXT_PRAKTIKUM = "NULL"
         Else
-            ZEK_TEXT_PRAKTIKUM = "'" & Me.ca(Me.ZEK_TEXT_PRAKTIKUM) & "'"
+            ZEK_TEXT_PRAKTIKUM = "'" & Me.EscapeQuotes(Me.ZEK_TEXT_PRAKTIKUM) & "'"
         End If
         Dim ZEK_THEMA_JAHRESARBEIT As String
         If Me.ZEK_THEMA_JAHRESARBEIT = "" Then
             ZEK_THEMA_JAHRESARBEIT = "NULL"
         Else
-            ZEK_THEMA_JAHRESARBEIT = "'" & Me.ca(Me.ZEK_THEMA_JAHRESARBEIT) & "'"
+            ZEK_THEMA_JAHRESARBEIT = "'" & Me.EscapeQuotes(Me.ZEK_THEMA_JAHRESARBEIT) & "'"
         End If
         Dim ZEK_ZEUGNIS_BEILAGE As String
         If Me.ZEK_ZEUGNIS_BEILAGE = "" Then
             ZEK_ZEUGNIS_BEILAGE = "NULL"
         Else
-            ZEK_ZEUGNIS_BEILAGE = "'" & Me.ca(Me.ZEK_ZEUGNIS_BEILAGE) & "'"
+            ZEK_ZEUGNIS_BEILAGE = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_BEILAGE) & "'"
         End If
         Dim ZEK_ZEUGNIS_URKUNDE As String
         If Me.ZEK_ZEUGNIS_URKUNDE = "" Then
             ZEK_ZEUGNIS_URKUNDE = "NULL"
         Else
-            ZEK_ZEUGNIS_URKUNDE = "'" & Me.ca(Me.ZEK_ZEUGNIS_URKUNDE) & "'"
+            ZEK_ZEUGNIS_URKUNDE = "'" & Me.EscapeQuotes(Me.ZEK_ZEUGNIS_URKUNDE) & "'"
         End If
         Dim ZEK_DURCHSCHNITTSNOTE_STUDIUM As String
         If Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM = "" Then
             ZEK_DURCHSCHNITTSNOTE_STUDIUM = "NULL"
         Else
-            ZEK_DURCHSCHNITTSNOTE_STUDIUM = "'" & Me.ca(Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM) & "'"
+            ZEK_DURCHSCHNITTSNOTE_STUDIUM = "'" & Me.EscapeQuotes(Me.ZEK_DURCHSCHNITTSNOTE_STUDIUM) & "'"
         End If
         Dim ZEK_SCHULJAHR_NR As String
         If Me.ZEK_SCHULJAHR_NR = "" Then
             ZEK_SCHULJAHR_NR = "NULL"
         Else
-            ZEK_SCHULJAHR_NR = "'" & Me.ca(Me.ZEK_SCHULJAHR_NR) & "'"
+            ZEK_SCHULJAHR_NR = "'" & Me.EscapeQuotes(Me.ZEK_SCHULJAHR_NR) & "'"
         End If
         Dim ZEK_FACHRICHTUNG As String
         If Me.ZEK_FACHRICHTUNG = "" Then
             ZEK_FACHRICHTUNG = "NULL"
         Else
-            ZEK_FACHRICHTUNG = "'" & Me.ca(Me.ZEK_FACHRICHTUNG) & "'"
+            ZEK_FACHRICHTUNG = "'" & Me.EscapeQuotes(Me.ZEK_FACHRICHTUNG) & "'"
         End If
         Dim ZEK_TEXTBAUSTEIN As String
         If Me.ZEK_TEXTBAUSTEIN = "" Then
             ZEK_TEXTBAUSTEIN = "NULL"
         Else
-            ZEK_TEXTBAUSTEIN = "'" & Me.ca(Me.ZEK_TEXTBAUSTEIN) & "'"
+            ZEK_TEXTBAUSTEIN = "'" & Me.EscapeQuotes(Me.ZEK_TEXTBAUSTEIN) & "'"
         End If
         Dim STR_SQL As String = "UPDATE    APT_ZEUGNIS_KOPF SET   " & _
                                 "ZEK_TEXTBAUSTEIN =" & ZEK_TEXTBAUSTEIN & ",  " & _
@@ -1511,7 +1511,7 @@ Public Class APT_ZEUGNIS_KOPF
                                 ", ZEK_ANGELEGT_VON = '" & Me.ZEK_ANGELEGT_VON & _
                                 "', ZEK_AUSGABE_DATUM = '" & Me.ZEK_AUSGABE_DATUM & _
                                 "',  ZEK_BELOBIGUNG_JN = " & ZEK_BELOBIGUNG_JNH & _
-                                ", ZEK_BERUFSFELD = '" & Me.ca(Me.ZEK_BERUFSFELD) & _
+                                ", ZEK_BERUFSFELD = '" & Me.EscapeQuotes(Me.ZEK_BERUFSFELD) & _
                                 "', ZEK_DURCHSCHNITTSNOTE = " & ZEK_DURCHSCHNITTSNOTE & _
                                 ", ZEK_FACHHOCHSCHULREIFE_JN = " & ZEK_FACHHOCHSCHULREIFE_JNH & _
                                 ",  ZEK_KONFERENZ_DATUM = '" & Me.ZEK_KONFERENZ_DATUM & _

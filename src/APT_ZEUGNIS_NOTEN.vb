@@ -228,7 +228,7 @@ Public Class APT_ZEUGNIS_NOTEN
     End Sub
 
     ''' <summary>
-    ''' Builds the INSERT text by concatenation; every quoted text value goes through ca so a single
+    ''' Builds the INSERT text by concatenation; every quoted text value goes through EscapeQuotes so a single
     ''' quote inside it does not end the SQL literal.
     ''' </summary>
     Public Function DBInsertAPT_ZEUGNIS_NOTEN() As Boolean
@@ -251,12 +251,12 @@ Public Class APT_ZEUGNIS_NOTEN
             If Me.ZNO_FACHART = "" Then
                 strZNO_FACHART = "NULL"
             Else
-                strZNO_FACHART = "'" & Me.ca(Me.ZNO_FACHART) & "'"
+                strZNO_FACHART = "'" & Me.EscapeQuotes(Me.ZNO_FACHART) & "'"
             End If
             If Me.ZNO_KURSART = "" Then
                 strZNO_KURSART = "NULL"
             Else
-                strZNO_KURSART = "'" & Me.ca(Me.ZNO_KURSART) & "'"
+                strZNO_KURSART = "'" & Me.EscapeQuotes(Me.ZNO_KURSART) & "'"
             End If
 
             Try
@@ -276,7 +276,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_FACHNAME = "" Then
                     strZNO_FACHNAME = "NULL"
                 Else
-                    strZNO_FACHNAME = "'" & Me.ca(Me.ZNO_FACHNAME) & "'"
+                    strZNO_FACHNAME = "'" & Me.EscapeQuotes(Me.ZNO_FACHNAME) & "'"
                 End If
             Catch ex As Exception
                 strZNO_FACHNAME = "NULL"
@@ -286,7 +286,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_FACHNAME_KURZ_BEZ = "" Then
                     strZNO_FACHNAME_KURZ_BEZ = "NULL"
                 Else
-                    strZNO_FACHNAME_KURZ_BEZ = "'" & Me.ca(Me.ZNO_FACHNAME_KURZ_BEZ) & "'"
+                    strZNO_FACHNAME_KURZ_BEZ = "'" & Me.EscapeQuotes(Me.ZNO_FACHNAME_KURZ_BEZ) & "'"
                 End If
             Catch ex As Exception
                 strZNO_FACHNAME_KURZ_BEZ = "NULL"
@@ -296,7 +296,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_FACHNAME_LANG_BEZ = "" Then
                     strZNO_FACHNAME_LANG_BEZ = "NULL"
                 Else
-                    strZNO_FACHNAME_LANG_BEZ = "'" & Me.ca(Me.ZNO_FACHNAME_LANG_BEZ) & "'"
+                    strZNO_FACHNAME_LANG_BEZ = "'" & Me.EscapeQuotes(Me.ZNO_FACHNAME_LANG_BEZ) & "'"
                 End If
             Catch ex As Exception
                 strZNO_FACHNAME_LANG_BEZ = "NULL"
@@ -306,7 +306,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_NOTENWERT = "" Then
                     strZNO_NOTENWERT = "NULL"
                 Else
-                    strZNO_NOTENWERT = "'" & Me.ca(Me.ZNO_NOTENWERT) & "'"
+                    strZNO_NOTENWERT = "'" & Me.EscapeQuotes(Me.ZNO_NOTENWERT) & "'"
                 End If
             Catch ex As Exception
                 strZNO_NOTENWERT = "NULL"
@@ -316,7 +316,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_NOTENWERT_LANG_BEZ = "" Then
                     strZNO_NOTENWERT_LANG_BEZ = "NULL"
                 Else
-                    strZNO_NOTENWERT_LANG_BEZ = "'" & Me.ca(Me.ZNO_NOTENWERT_LANG_BEZ) & "'"
+                    strZNO_NOTENWERT_LANG_BEZ = "'" & Me.EscapeQuotes(Me.ZNO_NOTENWERT_LANG_BEZ) & "'"
                 End If
             Catch ex As Exception
                 strZNO_NOTENWERT_LANG_BEZ = "NULL"
@@ -325,7 +325,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_NOTENWERT_NUMERISCH = "" Then
                     strZNO_NOTENWERT_NUMERISCH = "NULL"
                 Else
-                    strZNO_NOTENWERT_NUMERISCH = "'" & Me.ca(Me.ZNO_NOTENWERT_NUMERISCH) & "'"
+                    strZNO_NOTENWERT_NUMERISCH = "'" & Me.EscapeQuotes(Me.ZNO_NOTENWERT_NUMERISCH) & "'"
                 End If
             Catch ex As Exception
                 strZNO_NOTENWERT_NUMERISCH = "NULL"
@@ -335,7 +335,7 @@ Public Class APT_ZEUGNIS_NOTEN
                 If Me.ZNO_WERTIGKEIT = "" Then
                     strZNO_WERTIGKEIT = "NULL"
                 Else
-                    strZNO_WERTIGKEIT = "'" & Me.ca(Me.ZNO_WERTIGKEIT) & "'"
+                    strZNO_WERTIGKEIT = "'" & Me.EscapeQuotes(Me.ZNO_WERTIGKEIT) & "'"
                 End If
             Catch ex As Exception
                 strZNO_WERTIGKEIT = "NULL"
@@ -348,7 +348,7 @@ Public Class APT_ZEUGNIS_NOTEN
             strSQLInsertStatement = "INSERT INTO APT_ZEUGNIS_NOTEN(ZNO_FACHNAME_KURZ_BEZ,ZNO_FACHNAME_LANG_BEZ,ZNO_NOTENWERT_LANG_BEZ,ZNO_NOTENWERT_NUMERISCH,ZNO_WERTIGKEIT,ZNO_DRUCKFOLGE, ZNO_ZEK_ZEUGNIS_KOPF_ID, " & _
             "ZNO_FACHNAME, ZNO_MITARBEIT, ZNO_NOTENWERT, ZNO_VERHALTEN,ZNO_KURSART,ZNO_FACHART) " & _
            "VALUES    " & _
-            " (" & strZNO_FACHNAME_KURZ_BEZ & ", " & strZNO_FACHNAME_LANG_BEZ & ", " & strZNO_NOTENWERT_LANG_BEZ & ", " & strZNO_NOTENWERT_NUMERISCH & ", " & strZNO_WERTIGKEIT & ", " & strZNO_DRUCKFOLGE & ", " & Me.ZNO_ZEK_ZEUGNIS_KOPF_ID & ", " & strZNO_FACHNAME & ", '" & Me.ca(Me.ZNO_MITARBEIT) & "', " & strZNO_NOTENWERT & ", '" & Me.ca(Me.ZNO_VERHALTEN) & "'," & strZNO_KURSART & ", " & strZNO_FACHART & ")"
+            " (" & strZNO_FACHNAME_KURZ_BEZ & ", " & strZNO_FACHNAME_LANG_BEZ & ", " & strZNO_NOTENWERT_LANG_BEZ & ", " & strZNO_NOTENWERT_NUMERISCH & ", " & strZNO_WERTIGKEIT & ", " & strZNO_DRUCKFOLGE & ", " & Me.ZNO_ZEK_ZEUGNIS_KOPF_ID & ", " & strZNO_FACHNAME & ", '" & Me.EscapeQuotes(Me.ZNO_MITARBEIT) & "', " & strZNO_NOTENWERT & ", '" & Me.EscapeQuotes(Me.ZNO_VERHALTEN) & "'," & strZNO_KURSART & ", " & strZNO_FACHART & ")"
 
             If Not dtAPT_ZEUGNIS_NOTEN.TableName = "Fehler" Then
                 Return True
@@ -364,12 +364,12 @@ Public Class APT_ZEUGNIS_NOTEN
     ''' it''s. A Nothing argument makes Replace throw, and the result is then the text "fehler bei
     ''' ca".
     ''' </summary>
-    Function ca(ByRef Item As String) As String
+    Function EscapeQuotes(ByRef Item As String) As String
         'Dient dazu die 'Hochkommas zu ersetzen
         Try
-            ca = (Item.Replace("'", "''"))
+            EscapeQuotes = (Item.Replace("'", "''"))
         Catch ex As Exception
-            ca = "fehler bei ca"
+            EscapeQuotes = "fehler bei ca"
         End Try
     End Function
 #End Region
